@@ -26,7 +26,7 @@ Class CFP_Template
   Public mUserFPTemplate(USER_FP_TEMPLATESIZE) As Byte
   Public mDataByteArray(USER_FP_TEMPLATESIZE) As Byte
   Public mBinaryImportArray(IMPORT_TEMPLATESIZE) As Byte
-  Public mModType As KeyControl.KW_DB_Mgr.DBModType
+  Public mModType As KW_DB_Mgr.DBModType
 
 #End Region
 

@@ -296,7 +296,7 @@ Public Class frmMain
         frmReport = Nothing
     End Sub
 
-    Private Sub oSCM_Control_Mgr_KWFunctionComplete(ByVal KWFunction As SCM.SCM_ControlMgr.KW_FunctionType) Handles oSCM_Control_Mgr.KWFunctionComplete
+    Private Sub oSCM_Control_Mgr_KWFunctionComplete(ByVal KWFunction As SCM_ControlMgr.KW_FunctionType) Handles oSCM_Control_Mgr.KWFunctionComplete
         Dim KWName As String
         Select Case KWFunction
             Case SCM_ControlMgr.KW_FunctionType.DOWNLOAD_DB

@@ -1,5 +1,5 @@
 Option Strict On
-Imports KeyControl.KeyList_KW
+Imports KeyPro.KeyList_KW
 
 Public Class frmRemoveReturnKeyMain
 
@@ -566,11 +566,11 @@ Public Class frmRemoveReturnKeyMain
 
 
     Private Sub Key_List_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Key_List.Click
-        Dim kw As KeyControl.KeyList_KW
+        Dim kw As KeyList_KW
         If Me.Key_List.SelectedIndex > -1 Then
             ' Key_List holds only items from GetKeyNameCollection, which this cast expects to be
             ' KeyList_KW.
-            kw = CType(Key_List.SelectedItem, KeyControl.KeyList_KW)
+            kw = CType(Key_List.SelectedItem, KeyList_KW)
 
             RaiseEvent UserSelectKey(kw.mKeyNo)
         End If
@@ -646,7 +646,7 @@ Public Class frmRemoveReturnKeyMain
     Private Sub Key_List_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles Key_List.KeyPress
         Dim strText As String
         Dim ipos As Integer
-        Dim kw As KeyControl.KeyList_KW
+        Dim kw As KeyList_KW
         If e.KeyChar = Chr(CType(Keys.Enter, Byte)) Then
             ' SelectedText is the highlighted part of the edit text. FindString selects the first
             ' item whose text starts with it, ignoring case.
@@ -654,7 +654,7 @@ Public Class frmRemoveReturnKeyMain
             ipos = Key_List.FindString(strText)
             If ipos >= 0 Then
                 Key_List.SelectedIndex = ipos
-                kw = CType(Key_List.SelectedItem, KeyControl.KeyList_KW)
+                kw = CType(Key_List.SelectedItem, KeyList_KW)
 
                 RaiseEvent UserSelectKey(kw.mKeyNo)
 

@@ -5,7 +5,6 @@ Imports KeyControl
 Partial Public Class frmReportMain
     Inherits System.Windows.Forms.Form
 
-    Private Property frmRptScreen As frmReportViewer
 
 #Region "Report Parameter Input Events"
 

@@ -97,7 +97,7 @@ Partial Public Class frmSetup
 			
 			' Re-enables the button that UpdateDoorSensorCmd_Click disables. This happens even
 			' when byte 1 is 0 and the list is empty.
-			MelvaRen.Enabled = True
+			UpdateDoorSensorCmd.Enabled = True
 			
 		End If
 	End Sub
@@ -672,11 +672,11 @@ Partial Public Class frmSetup
 		RaiseEvent UpdateCardReader(CRType)
 		
 	End Sub
-	Private Sub UpdateDoorSensorCmd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MelvaRen.Click
+	Private Sub UpdateDoorSensorCmd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles UpdateDoorSensorCmd.Click
 		
 		' Stays disabled until the next SlaveSettingInfo reply with byte 0 clear, which blocks
 		' repeat sends. An empty or non-numeric box ID gives box 0.
-		MelvaRen.Enabled = False
+		UpdateDoorSensorCmd.Enabled = False
 		
 		If Door_Enable_Rad.Checked Then
 			
