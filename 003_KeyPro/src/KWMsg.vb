@@ -234,6 +234,31 @@ Public Class KWMsg
         BackDoor = 1
     End Enum
 
+    ''' <summary>
+    ''' Status byte 0 of a transaction reply (AUX_REQ_TRANSACTION_DL_START_REPLY, AUX_GET_TRANSACTION_REPLY).
+    ''' </summary>
+    Public Enum MsgStatus
+        empty_nullPacket = 0        ' a record follows
+        No_More_Data = 68           ' = KWStatusReply.AUX_TRANSACTION_DB_EMPTY
+        SSN_Invalid = &H60          ' serial number does not match the cabinet
+    End Enum
+
+    ''' <summary>
+    ''' Status byte 0 of a back-door user/key query reply.
+    ''' </summary>
+    Public Enum ParamType
+        Success = 0
+        VERIFY = 1                  ' cabinet asks to verify the back-door password
+        Error_Invalid_Logon = 2
+    End Enum
+
+    ''' <summary>
+    ''' Event byte 1 of an AUX_GET_SM_STATUS_SLASH_CONT_REPLY whose byte 0 has bit 1 set.
+    ''' </summary>
+    Public Enum MsgMode
+        KEY_ACCESS_GRANTED = 5      ' a key was taken or put back; key number at bytes 2-3
+    End Enum
+
     Private Const mlCRC_SEED As Long = &H0           'MAGIC 64 BIT CONSTANT (LSB First)
     Private Const MAX_BUFF_SIZE As Integer = 512 'Same as MAX_MESSAGE_BLOCK
 
@@ -479,10 +504,10 @@ Public Class KWMsg
     End Function
 
     ''' <summary>
-    ''' Lets callers index the message directly, as msg(i), with i from 0 to 512. Set can only store
-    ''' 0 to 255 because Value is a Byte.
+    ''' Lets callers index the message directly, as msg(i) or msg.Item(i), with i from 0 to 512. Set
+    ''' can only store 0 to 255 because Value is a Byte.
     ''' </summary>
-    Default Property MsgDataByte(ByVal index As Integer) As Byte
+    Default Property Item(ByVal index As Integer) As Byte
         Get
             ' Array.Initialize leaves Integer entries unchanged, so a read does not clear the
             ' data.
@@ -493,5 +518,72 @@ Public Class KWMsg
             MsgData(index) = Value
         End Set
     End Property
+
+    ' ----- The names the data bytes had in earlier revisions; all are views of MsgData.
+    Property Data(ByVal index As Integer) As Byte
+        Get
+            Return MsgData(index)
+        End Get
+        Set(ByVal Value As Byte)
+            MsgData(index) = Value
+        End Set
+    End Property
+
+    Property mMsgArray(ByVal index As Integer) As Byte
+        Get
+            Return MsgData(index)
+        End Get
+        Set(ByVal Value As Byte)
+            MsgData(index) = Value
+        End Set
+    End Property
+
+    ReadOnly Property DKeyDataArray(ByVal index As Integer) As Byte
+        Get
+            Return MsgData(index)
+        End Get
+    End Property
+
+    Function GetByte(ByVal NPtr As Integer) As Byte
+        Return MsgData(NPtr)
+    End Function
+
+    ''' <summary>
+    ''' The 16-bit number at NPtr, high byte first (as GetInteger).
+    ''' </summary>
+    Function DataInt(ByVal NPtr As Integer) As Integer
+        Return MsgData(NPtr) * 256 + MsgData(NPtr + 1)
+    End Function
+
+    ''' <summary>
+    ''' mData(i) and mData.mbytes(i) are the data bytes of this message.
+    ''' </summary>
+    Public ReadOnly mData As New MsgBytes(Me)
+
+    Public Class MsgBytes
+        Private oMsg As KWMsg
+
+        Friend Sub New(ByVal Msg As KWMsg)
+            oMsg = Msg
+        End Sub
+
+        Default Property Item(ByVal index As Integer) As Byte
+            Get
+                Return oMsg(index)
+            End Get
+            Set(ByVal Value As Byte)
+                oMsg(index) = Value
+            End Set
+        End Property
+
+        Property mbytes(ByVal index As Integer) As Byte
+            Get
+                Return oMsg(index)
+            End Get
+            Set(ByVal Value As Byte)
+                oMsg(index) = Value
+            End Set
+        End Property
+    End Class
 
 End Class
