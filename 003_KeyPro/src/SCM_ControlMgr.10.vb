@@ -517,6 +517,124 @@ Partial Public Class SCM_ControlMgr
 
         End Sub
 
+        ''' <summary>
+        ''' Shared by all three login forms. Stores the ID and PIN for user 1, 2 or 3 by mLoginMode (a
+        ''' negative PIN asks for the fingerprint logon) and asks the cabinet, still in back door, whether
+        ''' this user may go on: user 1 by AUX_CONFIRM_USER_PIN, users 2 and 3 by
+        ''' AUX_QUERY_MU_LOGIN_4_KEYLIST with their keys. WaitOnMsg parses the reply and picks the next
+        ''' state; then the bot resumes.
+        ''' </summary>
+        Private Sub KWLogin_Login(ByVal UID As Integer, ByVal PIN As Integer)
+
+            If PIN < 0 Then PIN = oFP_Mgr.DoFingerPrintLogon(UID, CLng(Val(oKWConfigMgr.KW_Info.mSerial)))
+            Select Case mLoginMode
+                Case LoginModes.BD_L1 : frm_KWLogin1.Visible = False
+                Case LoginModes.BD_L2 : frm_KWLogin2.Visible = False
+                Case LoginModes.BD_L3 : frm_KWLogin3.Visible = False
+            End Select
+            Application.DoEvents()
+            If PIN < 0 Then
+                oBotStateControl.mActiveState = FuncSt.InvalidLogonFD
+            Else
+                Select Case mLoginMode
+                    Case LoginModes.BD_L1
+                        mUID_1 = UID
+                        mPIN_1 = PIN
+                        BuildUserQueryPacket(KWMsg.Cmds.AUX_CONFIRM_USER_PIN, 1, UID, PIN, Nothing)
+                        oSCMptr.Send_KW_Msg(ComPacket, True)
+                        WaitOnMsg(KWMsg.Cmds.AUX_CONFIRM_USER_PIN_REPLY, FuncSt.User1Validated, FuncSt.BadLogon1ResponceBD, OptProc.ParseBD_UID_PIN_Query)
+                    Case LoginModes.BD_L2
+                        mUID_2 = UID
+                        mPIN_2 = PIN
+                        BuildUserQueryPacket(KWMsg.Cmds.AUX_QUERY_MU_LOGIN_4_KEYLIST, 2, UID, PIN, mMultiKeyList)
+                        oSCMptr.Send_KW_Msg(ComPacket, True)
+                        WaitOnMsg(KWMsg.Cmds.AUX_QUERY_MU_LOGIN_4_KEYLIST_REPLY, FuncSt.User2Validated, FuncSt.CommError, OptProc.User2_ParseKeyListAccess)
+                    Case LoginModes.BD_L3
+                        mUID_3 = UID
+                        mPIN_3 = PIN
+                        BuildUserQueryPacket(KWMsg.Cmds.AUX_QUERY_MU_LOGIN_4_KEYLIST, 3, UID, PIN, mTripKeyList)
+                        oSCMptr.Send_KW_Msg(ComPacket, True)
+                        WaitOnMsg(KWMsg.Cmds.AUX_QUERY_MU_LOGIN_4_KEYLIST_REPLY, FuncSt.User3Validated, FuncSt.CommError, OptProc.User3_ParseKeyListAccess)
+                End Select
+            End If
+            BotStateControler()
+
+        End Sub
+
+        ''' <summary>
+        ''' Back-door user query: byte 0 the login number (1-3), 1-2 the UID and 3-4 the PIN (each sent as
+        ''' Encryptor_CRC of its two bytes), 5 the key count, then the keys, high byte first. The reply
+        ''' has the status in byte 0 and from byte 5 one record per key: key (2) and status (1 = allowed).
+        ''' </summary>
+        Private Sub BuildUserQueryPacket(ByVal Cmd As KWMsg.Cmds, ByVal LoginNo As Integer, ByVal UID As Integer, ByVal PIN As Integer, ByVal KeyList() As Integer)
+
+            Dim nIndex As Integer
+            Dim nPos As Integer = 6
+
+            ComPacket.Reset()
+            ComPacket.mCommand = Cmd
+            ComPacket.mComMode = KWMsg.ComModeType.BackDoor
+            ComPacket.mData(0) = CByte(LoginNo)
+            PutCRCWord(1, UID)
+            PutCRCWord(3, PIN)
+            If KeyList IsNot Nothing Then
+                For nIndex = 0 To UBound(KeyList)
+                    If KeyList(nIndex) > 0 Then
+                        ComPacket.mData(nPos) = SCM_Glbl.gf_GetHighByte(KeyList(nIndex))
+                        ComPacket.mData(nPos + 1) = SCM_Glbl.gf_GetLowByte(KeyList(nIndex))
+                        nPos += 2
+                    End If
+                Next
+            End If
+            ComPacket.mData(5) = SCM_Glbl.gf_GetLowByte((nPos - 6) \ 2)
+            ComPacket.mMsgSize = nPos
+
+        End Sub
+
+        ''' <summary>
+        ''' Puts Encryptor_CRC of the two bytes of a UID or PIN at nPos, high byte first.
+        ''' </summary>
+        Private Sub PutCRCWord(ByVal nPos As Integer, ByVal nValue As Integer)
+
+            Dim nCRC As Integer = Encryptor_CRC(Chr(SCM_Glbl.gf_GetHighByte(nValue)) & Chr(SCM_Glbl.gf_GetLowByte(nValue)))
+            ComPacket.mData(nPos) = SCM_Glbl.gf_GetHighByte(nCRC)
+            ComPacket.mData(nPos + 1) = SCM_Glbl.gf_GetLowByte(nCRC)
+
+        End Sub
+
+        ''' <summary>
+        ''' AUX_REMOVE_KEY_LIST: users 2 and 3 as in the multi-user login (UID2, PIN2, UID3, PIN3, each
+        ''' Encryptor_CRC of its two bytes; 65535 when that user did not log in), byte 8 the key count, then
+        ''' for each key chosen on the form its number and note ID (2 bytes each, high byte first). False
+        ''' when no key is chosen.
+        ''' </summary>
+        Private Function BuildRemoveKeyComPacket() As Boolean
+
+            Dim nIndex As Integer
+            Dim nPos As Integer = 9
+
+            mKeyList = frm_RemoveKey.GetTotalKeyList()
+            ComPacket.Reset()
+            ComPacket.mCommand = KWMsg.Cmds.AUX_REMOVE_KEY_LIST
+            PutCRCWord(0, mUID_2)
+            PutCRCWord(2, mPIN_2)
+            PutCRCWord(4, mUID_3)
+            PutCRCWord(6, mPIN_3)
+            For nIndex = 0 To UBound(mKeyList) - 1 Step 2
+                If mKeyList(nIndex) > 0 Then
+                    ComPacket.mData(nPos) = SCM_Glbl.gf_GetHighByte(mKeyList(nIndex))
+                    ComPacket.mData(nPos + 1) = SCM_Glbl.gf_GetLowByte(mKeyList(nIndex))
+                    ComPacket.mData(nPos + 2) = SCM_Glbl.gf_GetHighByte(mKeyList(nIndex + 1))
+                    ComPacket.mData(nPos + 3) = SCM_Glbl.gf_GetLowByte(mKeyList(nIndex + 1))
+                    nPos += 4
+                End If
+            Next
+            ComPacket.mData(8) = SCM_Glbl.gf_GetLowByte((nPos - 9) \ 4)
+            ComPacket.mMsgSize = nPos
+            Return nPos > 9
+
+        End Function
+
         Public Sub BotMsgTimeout()
 
             mMsgTimeOutFlag = True
@@ -647,7 +765,7 @@ Partial Public Class SCM_ControlMgr
 
         Private Sub frm_RemoveKey_OK_Continue(ByVal KeyList() As Integer) Handles frm_RemoveKey.OK_Continue
 
-            System.Array.Copy(KeyList, mKeyList, UBound(KeyList))
+            System.Array.Copy(KeyList, mKeyList, KeyList.Length)
             ' The copied list is checked again before any back-door log-off happens.
             oBotStateControl.mActiveState = FuncSt.QueryKeyAvailability
             BotStateControler()
@@ -656,7 +774,7 @@ Partial Public Class SCM_ControlMgr
 
         Private Sub frm_RemoveKey_OK_Multi(ByVal KeyList() As Integer) Handles frm_RemoveKey.OK_Multi
 
-            System.Array.Copy(KeyList, mMultiKeyList, UBound(KeyList))
+            System.Array.Copy(KeyList, mMultiKeyList, KeyList.Length)
             ' Starts the second user login directly from the form, without going through the state
             ' loop.
             mLoginMode = LoginModes.BD_L2
@@ -667,7 +785,7 @@ Partial Public Class SCM_ControlMgr
 
         Private Sub frm_RemoveKey_OK_Trip(ByVal KeyList() As Integer) Handles frm_RemoveKey.OK_Trip
 
-            System.Array.Copy(KeyList, mTripKeyList, UBound(KeyList))
+            System.Array.Copy(KeyList, mTripKeyList, KeyList.Length)
             mLoginMode = LoginModes.BD_L3
             frm_KWLogin3 = New frmLogin(mSCM_KPBioModeFlag)
             frm_KWLogin3.ShowDialog()

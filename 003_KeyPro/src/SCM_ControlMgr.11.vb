@@ -157,9 +157,9 @@ Partial Public Class SCM_ControlMgr
                               FuncSt.QueryKeyReturnAvailability, _
                               FuncSt.CommError, _
                               OptProc.ProccessReturnViolationStats)
+                        Else
+                            oBotStateControl.mActiveState = FuncSt.QueryKeyReturnAvailability
                         End If
-
-                        oBotStateControl.mActiveState = FuncSt.QueryKeyReturnAvailability
 
                     Case FuncSt.QueryKeyReturnAvailability
                         ' The ping timer is stopped before the key list is read and the back

@@ -95,6 +95,26 @@ Partial Public Class SCM_ControlMgr
             Terminate = 253
             Msg_TimeOut = 254
             CommError = 255
+
+            '*** The names the controller (SCM_ControlMgr.11.vb, other revision) uses for the same states
+            BotStart = Init                                 ' Start sets mNextState only, so the first state must be 0
+            LoadReturnKeyForm = User1Validated
+            Addition_BD_LogonProc = User2Validated
+            ReturnKeyForm_Continue = User3Validated
+            Addition_BD_LogonProc_2 = DualUserLoginStart
+            Addition_BD_LogonProc_3 = TripUserLoginStart
+            InvalidLogon = BadLogon1ResponceBD
+            InvalidLogon_BD_LogOff = InvalidLogonBD_L1
+            QueryReturnViolationStatus = UpdateReturnViolationStatus
+            BD_LogOff_StartKeyReturn = BackDoorLogOut_GoFrontDoor
+            WaitFor_UserInput = Wait_and_Hold
+            WaitFor_PingTimer = PollingForStatus
+            vb_DistributionComplete = KeyReturnActionComplete
+            FD_LogOff_Exit = LogOff_FD
+            vb_SilentTimeoutOccurance = KW_Lockout
+            Ext_CancelProcess = User_Cancel
+            Ext_ExitCommError_Operation = Msg_TimeOut
+            Ext_LocalSystemBusy = 249
         End Enum
 
         Enum OptProc
@@ -603,13 +623,13 @@ Partial Public Class SCM_ControlMgr
         End Sub
 
         Private Sub frm_ReturnKey_OK_Continue(ByVal KeyList() As Integer) Handles frm_ReturnKey.OK_Continue
-            Array.Copy(KeyList, mKeyList, UBound(KeyList))
+            Array.Copy(KeyList, mKeyList, KeyList.Length)
             oBotStateControl.mActiveState = FuncSt.UpdateReturnViolationStatus
             BotStateControler()
         End Sub
 
         Private Sub frm_ReturnKey_OK_Multi(ByVal KeyList() As Integer) Handles frm_ReturnKey.OK_Multi
-            Array.Copy(KeyList, mMultiKeyList, UBound(KeyList))
+            Array.Copy(KeyList, mMultiKeyList, KeyList.Length)
             ' The login mode must be set before ShowDialog, which does not return until the login
             ' form closes.
             mLoginMode = LoginModes.BD_L2
@@ -618,7 +638,7 @@ Partial Public Class SCM_ControlMgr
         End Sub
 
         Private Sub frm_ReturnKey_OK_Trip(ByVal KeyList() As Integer) Handles frm_ReturnKey.OK_Trip
-            Array.Copy(KeyList, mTripKeyList, UBound(KeyList))
+            Array.Copy(KeyList, mTripKeyList, KeyList.Length)
             ' Same order as the two-user case. The mode must be in place before the blocking
             ' dialog opens.
             mLoginMode = LoginModes.BD_L3
@@ -665,6 +685,100 @@ Partial Public Class SCM_ControlMgr
             oBotStateControl.mActiveState = FuncSt.User_Cancel
             BotStateControler()
         End Sub
+
+        ''' <summary>
+        ''' Stores the ID and PIN for user 1, 2 or 3 by mLoginMode (a negative PIN asks for the
+        ''' fingerprint logon) and asks the cabinet, still in back door, whether this user may go on:
+        ''' user 1 by AUX_CONFIRM_USER_PIN, users 2 and 3 by AUX_QUERY_MU_LOGIN_4_KEYLIST with their keys.
+        ''' WaitOnMsg parses the reply and picks the next state; then the bot resumes.
+        ''' </summary>
+        Private Sub frm_KWLogin_Login(ByVal UID As Integer, ByVal PIN As Integer) Handles frm_KWLogin.Login
+            If PIN < 0 Then PIN = oFP_Mgr.DoFingerPrintLogon(UID, CLng(Val(oKWConfigMgr.KW_Info.mSerial)))
+            frm_KWLogin.Visible = False
+            Application.DoEvents()
+            If PIN < 0 Then
+                oBotStateControl.mActiveState = FuncSt.InvalidLogon
+            Else
+                Select Case mLoginMode
+                    Case LoginModes.BD_L1
+                        mUID_1 = UID
+                        mPIN_1 = PIN
+                        BuildUserQueryPacket(KWMsg.Cmds.AUX_CONFIRM_USER_PIN, 1, UID, PIN, Nothing)
+                        oSCMptr.Send_KW_Msg(ComPacket, True)
+                        WaitOnMsg(KWMsg.Cmds.AUX_CONFIRM_USER_PIN_REPLY, FuncSt.User1Validated, FuncSt.CommError, OptProc.ParseBD_UID_PIN_Query)
+                    Case LoginModes.BD_L2
+                        mUID_2 = UID
+                        mPIN_2 = PIN
+                        BuildUserQueryPacket(KWMsg.Cmds.AUX_QUERY_MU_LOGIN_4_KEYLIST, 2, UID, PIN, mMultiKeyList)
+                        oSCMptr.Send_KW_Msg(ComPacket, True)
+                        WaitOnMsg(KWMsg.Cmds.AUX_QUERY_MU_LOGIN_4_KEYLIST_REPLY, FuncSt.User2Validated, FuncSt.CommError, OptProc.User2_ParseKeyListAccess)
+                    Case LoginModes.BD_L3
+                        mUID_3 = UID
+                        mPIN_3 = PIN
+                        BuildUserQueryPacket(KWMsg.Cmds.AUX_QUERY_MU_LOGIN_4_KEYLIST, 3, UID, PIN, mTripKeyList)
+                        oSCMptr.Send_KW_Msg(ComPacket, True)
+                        WaitOnMsg(KWMsg.Cmds.AUX_QUERY_MU_LOGIN_4_KEYLIST_REPLY, FuncSt.User3Validated, FuncSt.CommError, OptProc.User3_ParseKeyListAccess)
+                End Select
+            End If
+            BotStateControler()
+        End Sub
+
+        ''' <summary>
+        ''' Back-door user query: byte 0 the login number (1-3), 1-2 the UID and 3-4 the PIN (each sent as
+        ''' Encryptor_CRC of its two bytes, as in the multi-user login), 5 the key count, then the keys,
+        ''' high byte first. The reply has the status in byte 0 and from byte 5 one record per key:
+        ''' key (2) and status (1 = allowed).
+        ''' </summary>
+        Private Sub BuildUserQueryPacket(ByVal Cmd As KWMsg.Cmds, ByVal LoginNo As Integer, ByVal UID As Integer, ByVal PIN As Integer, ByVal KeyList() As Integer)
+            Dim I As Integer
+            Dim J As Integer = 6
+            ComPacket.Reset()
+            ComPacket.mCommand = Cmd
+            ComPacket.mComMode = KWMsg.ComModeType.BackDoor
+            ComPacket.Data(0) = LoginNo
+            mtempInt = Encryptor_CRC(Chr(gf_GetHighByte(UID)) & Chr(gf_GetLowByte(UID)))
+            ComPacket.Data(1) = gf_GetHighByte(mtempInt)
+            ComPacket.Data(2) = gf_GetLowByte(mtempInt)
+            mtempInt = Encryptor_CRC(Chr(gf_GetHighByte(PIN)) & Chr(gf_GetLowByte(PIN)))
+            ComPacket.Data(3) = gf_GetHighByte(mtempInt)
+            ComPacket.Data(4) = gf_GetLowByte(mtempInt)
+            If KeyList IsNot Nothing Then
+                For I = 0 To UBound(KeyList)
+                    If KeyList(I) > 0 Then
+                        ComPacket.Data(J) = gf_GetHighByte(KeyList(I))
+                        ComPacket.Data(J + 1) = gf_GetLowByte(KeyList(I))
+                        J += 2
+                    End If
+                Next
+            End If
+            ComPacket.Data(5) = gf_GetLowByte((J - 6) \ 2)
+            ComPacket.mMsgSize = J
+        End Sub
+
+        ''' <summary>
+        ''' AUX_RETURN_KEY_LIST: byte 0 the key count, then for each key chosen on the list form its
+        ''' number and note ID (2 bytes each, high byte first). The auto and manual paths send the same
+        ''' packet with byte 0 replaced by the key count or the box number. False when no key is chosen.
+        ''' </summary>
+        Private Function BuildReturnKeyComPacket() As Boolean
+            Dim I As Integer
+            Dim J As Integer = 1
+            mKeyList = frm_ReturnKey.GetTotalKeyList
+            ComPacket.Reset()
+            ComPacket.mCommand = KWMsg.Cmds.AUX_RETURN_KEY_LIST
+            For I = 0 To UBound(mKeyList) - 1 Step 2
+                If mKeyList(I) > 0 Then
+                    ComPacket.Data(J) = gf_GetHighByte(mKeyList(I))
+                    ComPacket.Data(J + 1) = gf_GetLowByte(mKeyList(I))
+                    ComPacket.Data(J + 2) = gf_GetHighByte(mKeyList(I + 1))
+                    ComPacket.Data(J + 3) = gf_GetLowByte(mKeyList(I + 1))
+                    J += 4
+                End If
+            Next
+            ComPacket.Data(0) = gf_GetLowByte((J - 1) \ 4)
+            ComPacket.mMsgSize = J
+            Return J > 1
+        End Function
 
     End Class
 

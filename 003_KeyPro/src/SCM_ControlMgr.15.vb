@@ -541,7 +541,7 @@ Partial Public Class SCM_ControlMgr
 
                 Select Case oBotStateControl.mActiveState
 
-                    Case FuncSt.START
+                    Case FuncSt.UserValidated
                         mfrmRel_Loc = New frmRelLocation
                         ComPacket.mCommand = KWMsg.Cmds.AUX_REL_LOCATION_REQ
                         ComPacket.mMsgSize = 0
@@ -554,12 +554,12 @@ Partial Public Class SCM_ControlMgr
                         MsgBox(msgString, MsgBoxStyle.Information)
                         oBotStateControl.mActiveState = FuncSt.NoAccess
 
-                    ' ShowDialog blocks, so WaitOnGUI only runs after the release form closes.
+                    ' ShowDialog blocks, so Wait_n_Hold only runs after the release form closes.
                     Case FuncSt.ShowGUI
                         mfrmRel_Loc.ShowDialog()
-                        oBotStateControl.mActiveState = FuncSt.WaitOnGUI
+                        oBotStateControl.mActiveState = FuncSt.Wait_n_Hold
 
-                    Case FuncSt.WaitOnGUI
+                    Case FuncSt.Wait_n_Hold
                         mContinueFlag = False
 
                     Case FuncSt.CommError
@@ -574,13 +574,13 @@ Partial Public Class SCM_ControlMgr
                         mBotExitCode = KW_BotEventType.Invalid_Logon
                         oBotStateControl.mActiveState = FuncSt.BotExit
 
-                    ' NoAccess keeps its exit code but goes through UpdateData, so LogOff is still
+                    ' NoAccess keeps its exit code but goes through LogOff, so LogOff is still
                     ' sent.
                     Case FuncSt.NoAccess
                         mBotExitCode = KW_BotEventType.NoAccess
-                        oBotStateControl.mActiveState = FuncSt.UpdateData
+                        oBotStateControl.mActiveState = FuncSt.LogOff
 
-                    Case FuncSt.LogonResponceError
+                    Case FuncSt.LogonResponceError, FuncSt.NeedUpdate
                         If (oSCMptr.mRx_Msg.mCommand = KWMsg.Cmds.AUX_ERROR And _
                            oSCMptr.mRx_Msg(0) = 3) Then
                             mBotExitCode = KW_BotEventType.SystemBusy
@@ -593,16 +593,16 @@ Partial Public Class SCM_ControlMgr
                         mBotExitCode = KW_BotEventType.UserCancel
                         oBotStateControl.mActiveState = FuncSt.BotExit
 
-                    Case FuncSt.VendComplete
+                    Case FuncSt.NormalExit
                         mBotExitCode = KW_BotEventType.FunctionComplete
                         oBotStateControl.mActiveState = FuncSt.BotExit
 
-                    Case FuncSt.UpdateData
+                    Case FuncSt.LogOff
                         oSCMptr.LogOff()
                         WaitOnMsg(KWMsg.Cmds.AUX_LOGOFF_REPLY, FuncSt.Terminate, _
                                    FuncSt.Terminate, OptProc.NoOp)
 
-                    ' In this class BotExit ends without LogOff. Only the UpdateData path sends
+                    ' In this class BotExit ends without LogOff. Only the LogOff path sends
                     ' it.
                     Case FuncSt.Terminate, FuncSt.BotExit
                         Bot_CleanExit()

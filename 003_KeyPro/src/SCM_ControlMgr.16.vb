@@ -183,6 +183,7 @@ Partial Public Class SCM_ControlMgr
             NormalExit = 100
             UserCancel = 101
             NoAccess = 102
+            NoAccessMsg = 103
             BotExit = 200
             Terminate = 250
             LogonResponceError = 251

@@ -198,6 +198,7 @@ Partial Public Class SCM_ControlMgr
                         WaitOnMsg(KWMsg.Cmds.AUX_SET_DB_FLAG_SIGS_REPLY, FuncSt.LogOut, FuncSt.CommError, OptProc.NoOp)
 
                     Case FuncSt.LogOut
+                        mBotExitCode = KW_BotEventType.FunctionComplete
                         oSCMptr.LogOff()
                         ' Logoff success and failure both lead to BotExit, so the exit code set
                         ' earlier is kept.

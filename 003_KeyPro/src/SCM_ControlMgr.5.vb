@@ -20,34 +20,35 @@ Partial Public Class SCM_ControlMgr
             InvalidLogon
             StartUserBackup
             StreamUsers
-            CommitUserDB
+            StoreUserDB
             StartRestBackup
             StreamRest
-            CommitRestDB
+            StoreRest
             StartKeyBackup
             StreamKey
-            CommitKeyDB
-            StartGrpsBackup
+            StoreKey
+            StartGrpBackup
             StreamGrps
-            CommittGrpDB
+            StoreGrp
             StartTZBackup
             StreamTZ
-            CommittTZDB
+            StoreTZ
             ''' <summary>
-            ''' Codes from 50 count on implicitly: LogOut is 51 and SetDBSigs is 52. From 249
-            ''' they run BotExit 250 through NoAccess 254, so adding a member before NoAccess
-            ''' would duplicate Terminate's 255.
+            ''' Codes from 50 count on implicitly: LogOut is 51, SetBackUpSigs 52, ReSync 53. From 249
+            ''' they run BotExit 250 through BadResponceCreateAccount 254, so adding a member there
+            ''' would duplicate Cancel's 255.
             ''' </summary>
             LogonResponceError = 50
             LogOut
-            SetDBSigs
-            AB_SwitchError = 249
+            SetBackUpSigs
+            ReSync
+            BiometricDisabled = 249
             BotExit
-            Msg_TimeOut
+            KwServiceError
             CommError
-            BadSN
-            NoAccess
-            Terminate = 255
+            InvalidSN
+            BadResponceCreateAccount
+            Cancel = 255
         End Enum
 
         Public Enum OptProc As Integer

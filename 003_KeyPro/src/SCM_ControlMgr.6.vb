@@ -111,7 +111,7 @@ Partial Public Class SCM_ControlMgr
                 Case 13
                     ComPacket.mCommand = KWMsg.Cmds.AUX_UPD_BIO_TEMPLATE
                     If oDB_ListColl.Count >= 1 Then
-                        oFPT_Record = CType(oDB_ListColl.Item(1), KeyWatcherObjects.DBObjects.CFP_Template)
+                        oFPT_Record = CType(oDB_ListColl.Item(1), CFP_Template)
                         If oFPT_Record IsNot Nothing Then
                             oFPT_Record.FreezeDry(True)
 

@@ -289,6 +289,21 @@ Partial Public Class SCM_ControlMgr
         Private oDBMgrPtr As KW_DB_Mgr
         Public mKWActive As String
 
+        ''' <summary>
+        ''' Event codes of the follow-up records PushTransRecord folds into the record before them
+        ''' (values of DB_Transaction.KW3_T).
+        ''' </summary>
+        Enum DBTransCode As Integer
+            AcceptOpen = DB_Transaction.KW3_T.EVENT_KEY_DUAL_USER_REMOVE_P2
+            KEYACCESS = DB_Transaction.KW3_T.EVENT_KEY_TRIP_USER_REMOVE_P2
+            NearLiftEvent = DB_Transaction.KW3_T.EVENT_KEY_DUAL_USER_RETURN_P2
+            AcceptClose = DB_Transaction.KW3_T.EVENT_KEY_TRIP_USER_RETURN_P2
+            FullLiftEvent = DB_Transaction.KW3_T.EVENT_KEY_TRIP_USER_REMOVE_P3
+            Relock_Event = DB_Transaction.KW3_T.EVENT_KEY_TRIP_USER_RETURN_P3
+            GoodMatch = DB_Transaction.KW3_T.EVENT_KEY_NAME_2
+            AddNote = DB_Transaction.KW3_T.EVENT_NOTE
+        End Enum
+
         Enum FuncSt As Integer
             Init = 0
             BackDoorLogin = 1

@@ -87,7 +87,7 @@ Partial Public Class SCM_ControlMgr
             ' A new KWParams for each cabinet, so one cabinet's schedule settings never carry
             ' into the next.
             Dim NewDevice As New KeyPro.KWParams
-            KW_ID = oKWConfigMgr.mKW_List.Item(i)
+            KW_ID = oKWConfigMgr.mKW_List(i)
             ' Must come before the test below, which reads KW_Info for this cabinet.
             oKWConfigMgr.LoadKW_Config_Params(KW_ID)
             ' VB And does not short-circuit, so both sides are always evaluated. Only cabinets
