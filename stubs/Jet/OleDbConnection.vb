@@ -12,13 +12,6 @@ Namespace Global.System.Data.OleDb
         ''' <summary>The open SQLite connection to the file; Nothing while closed.</summary>
         Friend oSqlite As SqliteConnection
 
-        Public Sub New()
-        End Sub
-
-        Public Sub New(ByVal connectionString As String)
-            Me.ConnectionString = connectionString
-        End Sub
-
         Public Overrides Property ConnectionString As String = ""
 
         Public Overrides ReadOnly Property Database As String

@@ -13,13 +13,6 @@ Namespace Global.System.Data.OleDb
         ''' <summary>Raised before each row is written; the command builder listens to it.</summary>
         Public Event RowUpdating As EventHandler(Of RowUpdatingEventArgs)
 
-        Public Sub New()
-        End Sub
-
-        Public Sub New(ByVal selectCommand As OleDbCommand)
-            Me.SelectCommand = selectCommand
-        End Sub
-
         Public Sub New(ByVal selectCommandText As String, ByVal selectConnection As OleDbConnection)
             Me.SelectCommand = New OleDbCommand(selectCommandText, selectConnection)
         End Sub
