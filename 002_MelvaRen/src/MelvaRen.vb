@@ -52,6 +52,21 @@ Public Class MelvaRen
         KeySlotTripP2OK                    '10
         KeyRemove_Note                     '11
         KeyReturn_Note                     '12
+        ' Request results KeyPro's UserReq handlers list; no status call here shows them.
+        P1ReqBlank                         '13
+        P1ReqOutOfBounds                   '14
+        P2ReqBlank                         '15
+        P2ReqOutOfBounds                   '16
+        P2ReqSlamOK                        '17
+        ' KeyPro's names for statuses a note button raises: the remove note on a key in, the
+        ' return violations (cabinet codes 9 to 11 translate to the RV warning) and the
+        ' multi-user returns.
+        RemoveDueInOverDue = KeySlotKeyIn
+        ReturnDueOutOverDue = KeySlotOut_OKReturn_RVWarning
+        ReturnDueOutCheckedIn = KeySlotOut_OKReturn_RVWarning
+        vbaReturnedPastDue = KeySlotOut_OKReturn_RVWarning
+        P2ReadyReturnMultiManager = KeySlotDualAcc
+        P2ReadyReturnMultiNonManager = KeySlotTripAcc
     End Enum
  
     ''' <summary>
