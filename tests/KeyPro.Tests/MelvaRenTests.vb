@@ -88,7 +88,7 @@ Public Class MelvaRenTests
     Public Sub NoteButton_RaisesUserReq_WithItsSlotsKeyAndStatus()
         Dim oCtl As New MelvaRen.MelvaRen
         Dim aReq As New List(Of String)
-        AddHandler oCtl.UserReq, Sub(KeyNo As Integer, KeyStatus As MelvaRen.MelvaRen.KPKeyStatus) aReq.Add(KeyNo & ":" & KeyStatus.ToString())
+        AddHandler oCtl.UserReq, Sub(KeyNo As Integer, KeyStatus As MelvaRen.MelvaRen.KPKeyStatus) aReq.Add(KeyNo & ":" & CInt(KeyStatus))
         oCtl.SetSlot_KeyRemoveStatus(4, 1, 0)
         oCtl.SetSlot_KeyRemoveStatus(6, 3, 0)
         oCtl.SetSlot_KeyRemoveStatus(2, 2, 0)
@@ -96,6 +96,6 @@ Public Class MelvaRenTests
         Assert.False(Find(oCtl, "Note_Cmd3").Visible)
         CType(Find(oCtl, "Note_Cmd2"), Button).PerformClick()
         CType(Find(oCtl, "Note_Cmd1"), Button).PerformClick()
-        Assert.Equal(New String() {"6:KeySlotDualAcc", "4:KeySlotKeyIn"}, aReq.ToArray())
+        Assert.Equal(New String() {"6:" & CInt(MelvaRen.MelvaRen.KPKeyStatus.KeySlotDualAcc), "4:" & CInt(MelvaRen.MelvaRen.KPKeyStatus.KeySlotKeyIn)}, aReq.ToArray())
     End Sub
 End Class
