@@ -37,6 +37,9 @@ Public Class DB_StaticVar
         'added on 04/2005
         EMA_Alarm_SecureKeyReturn = 21
 
+        KWNote = UnresolvedKWNote
+        KeyReturnReasons = UserDefinedNotes
+
 
     End Enum
 End Class

@@ -455,6 +455,30 @@ Public Class DB_Transaction
     End Enum
 
     ''' <summary>
+    ''' The events an e-mail alert is sent for, by the cabinet's event codes; the same events
+    ''' BuildEMailAlertDescriptor writes a message for.
+    ''' </summary>
+    Public Enum EventCodeList
+        AccessGrantedKey = KW3_T.EVENT_KEY_REMOVE
+        ReRmvWithLOut = KW3_T.EVENT_KEY_DUAL_USER_REMOVE
+        ReRmvMultiWithLOut = KW3_T.EVENT_KEY_TRIP_USER_REMOVE
+        RetKeyOverMaxAllowableOut = KW3_T.EVENT_KEY_RETURN
+        ReRtnWithLOutCodeOne = KW3_T.EVENT_KEY_DUAL_USER_RETURN
+        ReRtnMulkeyWithLoutCodeOne = KW3_T.EVENT_KEY_TRIP_USER_RETURN
+        KeyOverDue = KW3_T.EVENT_KEY_ALM_OVERDUE
+        KeyNotTaken = KW3_T.EVENT_KEY_ALM_NOT_TAKEN
+        DoorLeftOpen = KW3_T.EVENT_MISC_ALARM_DOOR_LEFT_OPEN
+        IllegalEntry = KW3_T.EVENT_MISC_ALARM_ILLEGAL_ENTRY
+        IllegalAccess = KW3_T.EVENT_MISC_ILLEGAL_ACCESS
+        IllegalKeyReturn = KW3_T.EVENT_KEY_ALM_ILLGL_RETURN_NR
+        ProblemKey = KW3_T.EVENT_KEY_ALARM_ILLGL_REMOVAL
+        CancelAlarm = KW3_T.EVENT_ALARM_CANCEL_USER
+        AcPowerLoss = KW3_T.EVENT_SYS_AC_POWER_LOSS
+        AcPowerDown = KW3_T.EVENT_SYS_AC_SLAVE_POWER_LOSS
+        ReRtnMulKeyWithoutRmvCodeTwo = KW3_T.EVENT_KEY_ALM_RETURN_VIOLATION
+    End Enum
+
+    ''' <summary>
     ''' Builds the "old&gt;new" text for a DB edit. Old values generally start at offset 15 and new
     ''' values follow them; each case reads its own widths.
     ''' </summary>

@@ -12,6 +12,9 @@ Partial Public Class KW_DB_Mgr
         Update = 3
         Unconditional = 4
         MainDataChanged = 5
+        UnChanged = FromSystem
+        Ignore = MainDataChanged
+        Sync = Update
     End Enum
     Public Enum KWDBType
         Users = 1

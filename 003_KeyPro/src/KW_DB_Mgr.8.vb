@@ -132,8 +132,7 @@ Partial Public Class KW_DB_Mgr
         For i = 0 To UBound(iTP)
             If iTP(i) IsNot Nothing Then
                 If iTP(i).mNoteID <> 0 Then
-                    ' Only the UnresolvedKWNote rows for this note ID are removed. The KWNote rows
-                    ' that GetNoteInfo reads are kept.
+                    ' Removes the note rows for this note ID once GetNoteInfo has read them.
                     iSQL = "N5=" & iTP(i).mNoteID & " AND StaticVarID=" & DB_StaticVar.StaticVarTypes.UnresolvedKWNote
                     DeleteTableData(KWDBType.StaticDB, iSQL)
                 End If

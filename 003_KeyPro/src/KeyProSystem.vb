@@ -82,6 +82,87 @@ End Class
 #End Region
 
 #Region "Alarm"
+''' <summary>
+''' The SKR error code an alarm carries; 0 is none.
+''' </summary>
+Public Enum KWViolation As Integer
+    kwViolationNone = 0
+End Enum
+
+''' <summary>
+''' Event names gf_GetEventDescriptor tests, joined to the cabinet's event codes
+''' (DB_Transaction.KW3_T) where one means the same. The others name no event the cabinet sends
+''' and take -1, which no event code has, so their texts are never shown.
+''' </summary>
+Public Enum KWEvent As Integer
+    kwEvent_Nothing = DB_Transaction.KW3_T.EVENT_NULL_EVENT
+    kwEvent_AccessGranted_Key_Card = DB_Transaction.KW3_T.EVENT_USER_LOGON
+    kwEvent_KeyReturned = DB_Transaction.KW3_T.EVENT_KEY_RETURN
+    kwEvent_KeyWasRemoved = DB_Transaction.KW3_T.EVENT_KEY_REMOVE
+    kwEvent_EmergencyOpenOn = DB_Transaction.KW3_T.EVENT_KEY_REMOVE_EMERGENCY_REL
+    kwEvent_SKRViolation = DB_Transaction.KW3_T.EVENT_KEY_ALM_RETURN_VIOLATION
+    kwEvent_HostDownlineLoad = DB_Transaction.KW3_T.EVENT_MISC_DATABASE_DL
+    kwEvent_UserValidationFailure = DB_Transaction.KW3_T.EVENT_MISC_ILLEGAL_ACCESS
+    kwEvent_CommLost = DB_Transaction.KW3_T.EVENT_SYS_ALARM_COMM_LOST
+    kwEvent_AccessGranted_Door_Card = -1
+    kwEvent_KeyAccessModeRemoval = -1
+    kwEvent_DoorAccessMode = -1
+    kwEvent_Door_Opened_Closed = -1
+    kwEvent_KeyDoor_Open_With_Keys = -1
+    kwEvent_KeyDoor_Closed_Without_Key = -1
+    kwEvent_DoorDidNotOpen = -1
+    kwEvent_DoorClosed = -1
+    kwEvent_SidedoorOpen = -1
+    kwEvent_SidedoorLocked = -1
+    kwEvent_RexOpen = -1
+    kwEvent_EmergencyOpenOff = -1
+    kwEvent_SupervisorOverride = -1
+    kwEvent_SideDoorWithoutKey = -1
+    kwEvent_CommunicationsStarted = -1
+    kwEvent_LockDown_Lifted = -1
+    kwEvent_Supervisor_Lockdown_Cleared = -1
+    kwEvent_Supervisor_Lockdown_Placed = -1
+    kwEvent_CommunicationsTerminated = -1
+    kwEvent_Set_DoorErrorTimeout = -1
+    kwEvent_SetExtLockTimer = -1
+    kwEvent_SetPC_Biometrics = -1
+    kwEvent_SetMoreUsersTimer = -1
+    kwEvent_GroupKeyAccessModeEnable = -1
+    kwEvent_GroupKeyAccessModeDisableGroup_Open = -1
+    kwEvent_GroupKeyAccessModeDisableTZ = -1
+    kwEvent_GroupKeyAccessModeDisableUser = -1
+    kwEvent_KSVOverride_SKR = -1
+    kwEvent_ExtraUserOverride_SKR = -1
+    kwEvent_Bypass_SKR = -1
+    kwEvent_ValidatedRemoval_Group = -1
+    kwEvent_ValidatedRemoval_Key = -1
+    kwEvent_ValidatedRemoval_KeyUser = -1
+    kwEvent_EG_KAM = -1
+    kwEvent_EK_KAM = -1
+    kwEvent_ExitFromIdle = -1
+    kwEvent_OutOfRestriction = -1
+    kwEvent_BypassSkrFromRestriction = -1
+    kwEvent_RestrictionViolation = -1
+    kwEvent_NoneSelected = -1
+    kwEvent_NetworkEthernet = -1
+    kwEvent_NetworkModem = -1
+    kwEvent_NetworkUSB = -1
+    kwEvent_NetworkDirect = -1
+    kwEvent_ModemUpload = -1
+    kwEvent_Modem = -1
+    kwEvent_Ethernet = -1
+    kwEvent_Keypad_Logon_Data_Enable = -1
+    kwEvent_Keypad_Logon_Data_Disable = -1
+    kwEvent_Comm_Timeout = -1
+    kwEvent_ExtendedRemoval_Key = -1
+    kwEvent_ExtendedRemoval_Key_User = -1
+    kwEvent_ExtendedRemoval_Key_Group = -1
+    kwEvent_ExtendedRemoval_Key_KeyUser = -1
+    kwEvent_ExtendedRemoval_Key_KeyGroup = -1
+    kwEvent_ExtendedRemoval_Key_KeyKeyUser = -1
+    kwEvent_Click_Rest = -1
+End Enum
+
 Public Class KWAlarm
 
 
@@ -113,6 +194,34 @@ Public Class KWAlarm
         ALM_RETURN_VIOLATION
         ALM_KEY_RESERVATION
     End Enum
+
+    ''' <summary>
+    ''' The alarm names gf_GetAlmDescriptor tests, in its order, are the AlarmType values 0-21:
+    ''' text 1300 + n describes alarm n (1300 is also the "None" text, 1320 the return violation
+    ''' with its SKR code, and alarm 21 uses the reservation text 3700).
+    ''' </summary>
+    Public Const kwAlarm_LowBatTran As Integer = AlarmType.ALM_NULL
+    Public Const kwAlarm_BiometricsFail As Integer = AlarmType.ALM_ILLEGAL_KEY_REMOVAL
+    Public Const kwAlarm_DoorForced As Integer = AlarmType.ALM_ILLEGAL_KEY_STOLEN
+    Public Const kwAlarm_DoorNotOpen As Integer = AlarmType.ALM_KEY_NOT_TAKEN
+    Public Const kwAlarm_InvalidCard As Integer = AlarmType.ALM_INVALID_KEY
+    Public Const kwAlarm_InvalidKeyCode As Integer = AlarmType.ALM_ILLEGAL_ENTRY
+    Public Const kwAlarm_InvalidNode As Integer = AlarmType.ALM_DOOR_LEFT_OPEN
+    Public Const kwAlarm_InvalidPCCom As Integer = AlarmType.ALM_AC_POWER_LOSS
+    Public Const kwAlarm_InvalidUserCode As Integer = AlarmType.ALM_KEY_OVERDUE
+    Public Const kwAlarm_LowBatCritical As Integer = AlarmType.ALM_RAM_BATTERY
+    Public Const kwAlarm_KeyOpenTooLong As Integer = AlarmType.ALM_PRINTER
+    Public Const kwAlarm_KeyOpenTooLongClear As Integer = AlarmType.ALM_SLAVE_AC_POWER_LOSS
+    Public Const kwAlarm_KeyOutOfHolster As Integer = AlarmType.ALM_KEY_SHORTED
+    Public Const kwAlarm_KeyOutOfHolsterClear As Integer = AlarmType.ALM_ILLEGAL_KEY_RETURN
+    Public Const kwAlarm_KeyReturnedLate As Integer = AlarmType.ALM_SLAVE_BATT_TEST_FAIL
+    Public Const kwAlarm_MolexFail As Integer = AlarmType.ALM_ARCHIVE_WARNING
+    Public Const kwAlarm_RemovalDuringFault As Integer = AlarmType.ALARM_ILLEGAL_ACCESS
+    Public Const kwAlarm_ReservationAttemptFault As Integer = AlarmType.ALM_COLD_BOOT
+    Public Const kwAlarm_ReservationAttemptFailed As Integer = AlarmType.ALM_SLAVE_BATT_LOW
+    Public Const kwAlarm_UserAlreadyInside As Integer = AlarmType.ALM_SLAVE_COMM_LOST
+    Public Const kwAlarm_KeyLocker As Integer = AlarmType.ALM_RETURN_VIOLATION
+    Public Const kwAlarm_ReturnFailLimitExceeded As Integer = AlarmType.ALM_KEY_RESERVATION
 
     Public Enum AlarmCatagory As Integer
         All_Alarms = 0

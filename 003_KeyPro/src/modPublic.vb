@@ -133,6 +133,14 @@ Module modPublic
     End Enum
 
     ''' <summary>
+    ''' Reservations.RStatus of a reservation still waiting to go to the cabinet as new
+    ''' (UpdateReservation stores AddNew or Update; InitSetUpReservation puts every row back to 0).
+    ''' </summary>
+    Public Enum gDBReservationRecordStatus
+        Active = KW_DB_Mgr.DBModType.AddNew
+    End Enum
+
+    ''' <summary>
     ''' These headers and masks are mutable public fields, not constants, so any code in the
     ''' assembly can change them at run time.
     ''' </summary>
@@ -502,15 +510,15 @@ Module modPublic
     Public Function gf_GetSKRDescriptor(ByVal SKRID As Integer) As String
 
         Select Case SKRID
-            Case DB_Key_Record.SKRType.SKR_Enabled_24_7
+            Case DB_Key_Record.SKRType.Deactivated
                 Return gf_Get_GlobalString("1378")
-            Case DB_Key_Record.SKRType.SKR_Enabled_Block_0100
+            Case DB_Key_Record.SKRType.Full_SecureMode
                 Return gf_Get_GlobalString("1379")
-            Case DB_Key_Record.SKRType.SKR_Enabled_Block_0200
+            Case DB_Key_Record.SKRType.Dept_SecureMode
                 Return gf_Get_GlobalString("1380")
-            Case DB_Key_Record.SKRType.SKR_Enabled_Block_0300
+            Case DB_Key_Record.SKRType.Dept_Mode
                 Return gf_Get_GlobalString("1381")
-            Case DB_Key_Record.SKRType.SKR_Enabled_Block_0400
+            Case DB_Key_Record.SKRType.Unsecure_Mode
                 Return gf_Get_GlobalString("1382")
 
         End Select
@@ -523,11 +531,11 @@ Module modPublic
     Public Function gf_GetKeyAccessDescriptor(ByVal KeyAccID As Integer) As String
 
         Select Case KeyAccID
-            Case DB_Key_Record.KeyAccessType.Access_Any_Single_User
+            Case DB_Key_Record.KeyAccessType.SingleUserAccess
                 Return gf_Get_GlobalString("1383")
-            Case DB_Key_Record.KeyAccessType.Access_Single_User_Selected_From_Users
+            Case DB_Key_Record.KeyAccessType.DualUserAccess
                 Return gf_Get_GlobalString("1384")
-            Case DB_Key_Record.KeyAccessType.Access_This_User_x
+            Case DB_Key_Record.KeyAccessType.TripleUserAccess
                 Return gf_Get_GlobalString("1385")
         End Select
 
