@@ -14,7 +14,7 @@ Partial Public Class KW_DB_Mgr
         MainDataChanged = 5
         UnChanged = FromSystem
         Ignore = MainDataChanged
-        Sync = Update
+        Sync = MainDataChanged
     End Enum
     Public Enum KWDBType
         Users = 1
@@ -305,7 +305,7 @@ Partial Public Class KW_DB_Mgr
                 ' becomes 1. On SQL Server an empty value becomes 0. Rows left at 0, including
                 ' keys with no restriction from the LEFT JOIN, are skipped below.
                 If SQLServerFlag = False Then
-                    If rsDBRecord(1) = True Then rsDBRecord(1) = 1 Else rsDBRecord(1) = 0
+                    If Not IsDBNull(rsDBRecord(1)) AndAlso rsDBRecord(1) = True Then rsDBRecord(1) = 1 Else rsDBRecord(1) = 0
                 Else
                     If Val(rsDBRecord(1) & "") = 0 Then
                         rsDBRecord(1) = 0

@@ -578,9 +578,7 @@ Partial Public Class KW_DB_Mgr
                 drNew("SN7") = mrsKeys.oDallas.SN(6)
                 drNew("SlaveID") = mrsKeys.oLearnedKeyInfoBU.SlaveID
                 drNew("SlotID") = mrsKeys.oLearnedKeyInfoBU.SlotID
-                ' Unlike the batch version, a space is appended here, so the stored KeyName2
-                ' always ends with a space. An empty name becomes " ".
-                drNew("KeyName2") = mrsKeys.mKeyName2 & " "
+                drNew("KeyName2") = mrsKeys.mKeyName2 & ""
                 drNew("KeyCRC") = mrsKeys.mCRC
                 drNew("KeyChkSum") = mrsKeys.mChkSum
                 drNew("Reserved3") = mrsKeys.mNoteRequiredFlag

@@ -10,25 +10,26 @@ Partial Public Class KW_DB_Mgr
 
     ''' <summary>
     ''' Each table keys its rows by a different column (UserID, KeyNo, GrpNo, TZNo, UID), so IDNo
-    ''' must be that table's own identifier. Only the one matching row is flagged as Update.
+    ''' must be that table's own identifier. Only the one matching row is flagged as
+    ''' MainDataChanged, which the blends leave out while its _Mod row is pending.
     ''' </summary>
     Private Sub MarkMainAsChanged(ByVal Index As KWDBType, ByVal IDNo As Integer)
         Dim SQL As String
         Select Case Index
             Case KWDBType.Users
-                SQL = "Update Users SET ModType=" & DBModType.Update
+                SQL = "Update Users SET ModType=" & DBModType.MainDataChanged
                 SQL = SQL & " WHERE UserID=" & IDNo
             Case KWDBType.Keys
-                SQL = "Update Keys SET ModType=" & DBModType.Update
+                SQL = "Update Keys SET ModType=" & DBModType.MainDataChanged
                 SQL = SQL & " WHERE KeyNo=" & IDNo
             Case KWDBType.Groups
-                SQL = "Update Groups SET ModType=" & DBModType.Update
+                SQL = "Update Groups SET ModType=" & DBModType.MainDataChanged
                 SQL = SQL & " WHERE GrpNo=" & IDNo
             Case KWDBType.TZs
-                SQL = "Update TimeZones SET ModType=" & DBModType.Update
+                SQL = "Update TimeZones SET ModType=" & DBModType.MainDataChanged
                 SQL = SQL & " WHERE TZNo=" & IDNo
             Case KWDBType.RestNodes
-                SQL = "Update RestNodes SET ModType=" & DBModType.Update
+                SQL = "Update RestNodes SET ModType=" & DBModType.MainDataChanged
                 SQL = SQL & " WHERE UID=" & IDNo
         End Select
 

@@ -67,8 +67,8 @@ Public Class frmKeyNote
         ' The combo keeps its default editable style, so typed text is saved as well, and "None"
         ' is stored as literal text.
         sv.mS1 = NoteCombo.Text
-        sv.mS2 = Coment_rt.Text
-        sv.mS3 = WorkOrdertxt.Text
+        sv.mS3 = Coment_rt.Text
+        sv.mS4 = WorkOrdertxt.Text
         sv.mN5 = mNoteID
         oDBMgr.AddStaticPack(sv)
         ' Raised only after AddStaticPack returns, with the ID just stored, so handlers can link
