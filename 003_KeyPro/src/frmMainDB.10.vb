@@ -27,7 +27,7 @@ Partial Public Class frmMainDB
 		If MsgStyle = MsgBoxResult.Yes Then
 			opConfig.Init()
 			mBackupPath = opConfig.KeyPro_Info.mMainDBBackupPath
-			mBackupFile = mBackupPath & "\" & mActiveKW & ".bak"
+			mBackupFile = mBackupPath & "\" & mActiveKW & ".Bak"
 			mKeywayFile = mDBPath & "\" & mActiveKW & ".mdb"
 			
 			' Dir returns "" when the backup file is absent, so nothing is copied.
@@ -38,7 +38,7 @@ Partial Public Class frmMainDB
 				Exit Sub
 			End If
 			
-			' The live keyway database is overwritten with the single file <keyway>.bak from the
+			' The live keyway database is overwritten with the single file <keyway>.Bak from the
 			' configured backup folder.
 			FileCopy(mBackupFile, mKeywayFile)
 			RefreshDBScreens(mActiveKW)
