@@ -565,19 +565,19 @@ Public Class CFP_Mgr
                 CFinger_Template.SetFPTemplateData(CFP_Template.FPTemplateDataPointers.SecurityThresh_Ptr, FP.security_thresh)
 
                 For TempPntr = 0 To 16
-                    CFinger_Template.SetFPTemplateData(CInt(CFP_Template.FPTemplateDataPointers.noiselvl0_Ptr) + TempPntr, FP.noise_level(TempPntr))
+                    CFinger_Template.SetFPTemplateData(CInt(CFP_Template.FPTemplateDataPointers.NoiseLevel_Ptr) + TempPntr, FP.noise_level(TempPntr))
                 Next
 
                 For TempPntr = 0 To 1
-                    CFinger_Template.SetFPTemplateData(CInt(CFP_Template.FPTemplateDataPointers.corramb0_Ptr) + TempPntr, FP.corramb(TempPntr))
+                    CFinger_Template.SetFPTemplateData(CInt(CFP_Template.FPTemplateDataPointers.CoreStatus_Ptr) + TempPntr, FP.corramb(TempPntr))
                 Next
 
                 For TempPntr = 0 To 1
-                    CFinger_Template.SetFPTemplateData(CInt(CFP_Template.FPTemplateDataPointers.ihcor0_Ptr) + TempPntr, FP.ihcor(TempPntr))
+                    CFinger_Template.SetFPTemplateData(CInt(CFP_Template.FPTemplateDataPointers.IHCore_Ptr) + TempPntr, FP.ihcor(TempPntr))
                 Next
 
                 For TempPntr = 0 To 1
-                    CFinger_Template.SetFPTemplateData(CInt(CFP_Template.FPTemplateDataPointers.ivcore0_Ptr) + TempPntr, CByte(Val(FP.ivcore(TempPntr))))
+                    CFinger_Template.SetFPTemplateData(CInt(CFP_Template.FPTemplateDataPointers.IVCore_Ptr) + TempPntr, CByte(Val(FP.ivcore(TempPntr))))
                 Next
 
                 CFinger_Template.SetFPTemplateData(CFP_Template.FPTemplateDataPointers.XOffset_Ptr, FP.temp_xoffset)
@@ -586,7 +586,7 @@ Public Class CFP_Mgr
 
 
                 For TempPntr = 0 To 283
-                    CFinger_Template.SetFPTemplateData(CInt(CFP_Template.FPTemplateDataPointers.inphase0_Ptr) + TempPntr, FP.inphase(TempPntr))
+                    CFinger_Template.SetFPTemplateData(CInt(CFP_Template.FPTemplateDataPointers.FingerData_Ptr) + TempPntr, FP.inphase(TempPntr))
                 Next
 
                 'store the template into the test collection
@@ -630,25 +630,25 @@ Public Class CFP_Mgr
         BioTemplate.security_thresh = FPT.GetFPTemplateData(CFP_Template.FPTemplateDataPointers.SecurityThresh_Ptr)
         BioTemplate.noise_level = b_nLevels
         For IDXPntr = 0 To 16
-            BioTemplate.noise_level(IDXPntr) = FPT.GetFPTemplateData(CInt(CFP_Template.FPTemplateDataPointers.noiselvl0_Ptr) + IDXPntr)
+            BioTemplate.noise_level(IDXPntr) = FPT.GetFPTemplateData(CInt(CFP_Template.FPTemplateDataPointers.NoiseLevel_Ptr) + IDXPntr)
         Next
 
         BioTemplate.corramb = b_cLen
 
         For IDXPntr = 0 To 1
-            BioTemplate.corramb(IDXPntr) = FPT.GetFPTemplateData(CInt(CFP_Template.FPTemplateDataPointers.corramb0_Ptr) + IDXPntr)
+            BioTemplate.corramb(IDXPntr) = FPT.GetFPTemplateData(CInt(CFP_Template.FPTemplateDataPointers.CoreStatus_Ptr) + IDXPntr)
         Next
 
         BioTemplate.ihcor = b_iLen
 
         For IDXPntr = 0 To 1
-            BioTemplate.ihcor(IDXPntr) = FPT.GetFPTemplateData(CInt(CFP_Template.FPTemplateDataPointers.ihcor0_Ptr) + IDXPntr)
+            BioTemplate.ihcor(IDXPntr) = FPT.GetFPTemplateData(CInt(CFP_Template.FPTemplateDataPointers.IHCore_Ptr) + IDXPntr)
         Next
 
         BioTemplate.ivcore = b_vLen
 
         For IDXPntr = 0 To 1
-            BioTemplate.ivcore(IDXPntr) = FPT.GetFPTemplateData(CInt(CFP_Template.FPTemplateDataPointers.ivcore0_Ptr) + IDXPntr)
+            BioTemplate.ivcore(IDXPntr) = FPT.GetFPTemplateData(CInt(CFP_Template.FPTemplateDataPointers.IVCore_Ptr) + IDXPntr)
         Next
 
         BioTemplate.temp_xoffset = FPT.GetFPTemplateData(CFP_Template.FPTemplateDataPointers.XOffset_Ptr)
@@ -656,7 +656,7 @@ Public Class CFP_Mgr
         BioTemplate.index = FPT.GetFPTemplateData(CFP_Template.FPTemplateDataPointers.Index_Ptr)
         BioTemplate.inphase = b_inphase
         For IDXPntr = 0 To 283
-            BioTemplate.inphase(IDXPntr) = FPT.GetFPTemplateData(CInt(CFP_Template.FPTemplateDataPointers.inphase0_Ptr) + IDXPntr)
+            BioTemplate.inphase(IDXPntr) = FPT.GetFPTemplateData(CInt(CFP_Template.FPTemplateDataPointers.FingerData_Ptr) + IDXPntr)
         Next
 
         ' The record's mUID and mTemplateIndexID take precedence. The index read from the template

@@ -746,7 +746,7 @@ Public Class frmConfigureKW
             ' MessageBox.Show returns a DialogResult. Comparing it with MsgBoxResult.Yes works
             ' because both enums give Yes the value 6.
             If mReply = MsgBoxResult.Yes Then
-                Kill(Path:=filespec)
+                Kill(PathName:=filespec)
                 Return True
             Else
                 Return False

@@ -1,7 +1,7 @@
 Option Strict Off
 Option Explicit On
 
-Imports KeyControlDB.KW_DB_Mgr
+Imports KeyPro.KW_DB_Mgr
 Imports KeyProBioMgr
 
 Partial Public Class frmDBUserInt
@@ -63,7 +63,7 @@ Partial Public Class frmDBUserInt
         Dim sFilter As String = "ModType<>" & CStr(DBModType.Delete)
 
         If KeyFlag Then
-            oRS = oUserDBMgr.LoadTable(KeyControlDB.KW_DB_Mgr.KWDBType.Keys, "")
+            oRS = oUserDBMgr.LoadTable(KW_DB_Mgr.KWDBType.Keys, "")
         Else
             ' Groups marked Delete are left out. Keys are loaded without a filter.
             oRS = oUserDBMgr.LoadTable(KWDBType.GroupsBlend, sFilter)

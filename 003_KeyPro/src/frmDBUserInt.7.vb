@@ -504,6 +504,9 @@ Partial Public Class frmDBUserInt
 
     End Sub
 
+	' Sort direction toggles of lvwRest and LvwGrpKey: 1 ascending, 2 descending.
+	Dim t, u As Integer
+
 	Private Sub lvwRest_ColumnClick(ByVal sender As Object, ByVal e As System.Windows.Forms.ColumnClickEventArgs) Handles lvwRest.ColumnClick
 		Dim AcendingSort As Boolean
 

@@ -313,13 +313,13 @@ Partial Public Class frmMainDB
 
         ' The optional tabs follow the four fixed tabs (0 to 3). The note tab, when present, is
         ' always index 4.
-        If KP3Config.KeyPro_Info.mNote_Feature() Then
+        If KP3Config.KeyPro_Info.mNote_Feature Then
             i = 4
         End If
 
         ' The reservation tab comes after the note tab: index 5 with notes enabled, 4 without. If
         ' the tab order in the designer changes, these indexes must change with it.
-        If KP3Config.KeyPro_Info.mReservation_Feature() Then
+        If KP3Config.KeyPro_Info.mReservation_Feature Then
             If KP3Config.KeyPro_Info.mNote_Feature Then
                 j = 5
             Else
@@ -330,7 +330,7 @@ Partial Public Class frmMainDB
 
         ' i and j stay 0 when their feature is off, so each tab title is only set under the same
         ' feature check that set its index.
-        If KP3Config.KeyPro_Info.mReservation_Feature() Then
+        If KP3Config.KeyPro_Info.mReservation_Feature Then
             DBMainTab.TabPages.Item(j).Text = rm.GetString("3700", System.Globalization.CultureInfo.CurrentCulture)
             lbreservation7.Text = rm.GetString("3700", System.Globalization.CultureInfo.CurrentCulture)
             ButRNew.Text = rm.GetString("3715", System.Globalization.CultureInfo.CurrentCulture)
@@ -384,7 +384,7 @@ Partial Public Class frmMainDB
 
         End If
 
-        If KP3Config.KeyPro_Info.mNote_Feature() Then
+        If KP3Config.KeyPro_Info.mNote_Feature Then
             DBMainTab.TabPages.Item(i).Text = rm.GetString("2750", System.Globalization.CultureInfo.CurrentCulture)
         End If
 

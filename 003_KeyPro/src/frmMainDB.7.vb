@@ -565,15 +565,15 @@ Partial Public Class frmMainDB
     ''' </summary>
     Function GetSKRDescriptor(ByVal SKRID As Integer) As String
         Select Case SKRID
-            Case DB_Key_Record.SKRType.SKR
+            Case DB_Key_Record.SKRType.Deactivated
                 Return Me.SKRstring1
-            Case DB_Key_Record.SKRType.RSKR
+            Case DB_Key_Record.SKRType.Full_SecureMode
                 Return Me.SKRstring2
-            Case DB_Key_Record.SKRType.SKRS
+            Case DB_Key_Record.SKRType.Dept_SecureMode
                 Return Me.SKRstring3
-            Case DB_Key_Record.SKRType.EMKey
+            Case DB_Key_Record.SKRType.Dept_Mode
                 Return Me.SKRstring4
-            Case DB_Key_Record.SKRType.EProg
+            Case DB_Key_Record.SKRType.Unsecure_Mode
                 Return Me.SKRstring5
         End Select
 
@@ -584,11 +584,11 @@ Partial Public Class frmMainDB
     ''' </summary>
     Function GetKeyAccessDescriptor(ByVal KeyAccID As Integer) As String
         Select Case KeyAccID
-            Case DB_Key_Record.KeyAccessType.GrandMaster
+            Case DB_Key_Record.KeyAccessType.SingleUserAccess
                 Return Me.KeySingle
-            Case DB_Key_Record.KeyAccessType.Master
+            Case DB_Key_Record.KeyAccessType.DualUserAccess
                 Return Me.KeyDuel
-            Case DB_Key_Record.KeyAccessType.UnderMaster
+            Case DB_Key_Record.KeyAccessType.TripleUserAccess
                 Return Me.KeyTriple
         End Select
 

@@ -662,6 +662,120 @@ Partial Public Class frmMainDB
 
 #End Region
 
+#Region "Key Access, Authorizations and Reasons"
+
+    ''' <summary>
+    ''' Single_rad, Dual_rad and Trip_rad stand for KeyAccessType 0, 1 and 2.
+    ''' </summary>
+    Private Sub Set_KeyAccess(ByVal KeyAccess As DB_Key_Record.KeyAccessType)
+        Select Case KeyAccess
+            Case DB_Key_Record.KeyAccessType.DualUserAccess
+                Dual_rad.Checked = True
+            Case DB_Key_Record.KeyAccessType.TripleUserAccess
+                Trip_rad.Checked = True
+            Case Else
+                Single_rad.Checked = True
+        End Select
+    End Sub
+
+    Private Function Get_KeyAccess() As DB_Key_Record.KeyAccessType
+        If Dual_rad.Checked Then Return DB_Key_Record.KeyAccessType.DualUserAccess
+        If Trip_rad.Checked Then Return DB_Key_Record.KeyAccessType.TripleUserAccess
+        Return DB_Key_Record.KeyAccessType.SingleUserAccess
+    End Function
+
+    ''' <summary>
+    ''' SKR_Combo lists the five SKR modes in SKRType order (strings 1378-1382).
+    ''' </summary>
+    Private Sub Load_SKR_Combo()
+        SKR_Combo.Items.Clear()
+        SKR_Combo.Items.Add(SKRstring1)
+        SKR_Combo.Items.Add(SKRstring2)
+        SKR_Combo.Items.Add(SKRstring3)
+        SKR_Combo.Items.Add(SKRstring4)
+        SKR_Combo.Items.Add(SKRstring5)
+        SKR_Combo.SelectedIndex = 0
+    End Sub
+
+    ''' <summary>
+    ''' A mode other than Deactivated ticks SKR_Cb (which shows SKR_Gb) and selects the mode.
+    ''' </summary>
+    Private Sub Set_SKR_GUI(ByVal SKR_Mode As DB_Key_Record.SKRType)
+        If SKR_Mode > DB_Key_Record.SKRType.Deactivated And SKR_Mode < SKR_Combo.Items.Count Then
+            SKR_Combo.SelectedIndex = CInt(SKR_Mode)
+            SKR_Cb.Checked = True
+        Else
+            SKR_Combo.SelectedIndex = 0
+            SKR_Cb.Checked = False
+        End If
+    End Sub
+
+    Private Function Get_SKR_GUI() As DB_Key_Record.SKRType
+        If SKR_Cb.Checked And SKR_Combo.SelectedIndex > 0 Then
+            Return CType(SKR_Combo.SelectedIndex, DB_Key_Record.SKRType)
+        End If
+        Return DB_Key_Record.SKRType.Deactivated
+    End Function
+
+    Private Sub clearKeyAuthorizations()
+        LvwAuthrization.Items.Clear()
+        txtKeyAuthFName.Text = ""
+        txtKeyAuthLName.Text = ""
+        txtKeyAuthPhone.Text = ""
+        LbID.Text = ""
+    End Sub
+
+    ''' <summary>
+    ''' Lists the key's authorized persons (KeyAuthorizations: ID, FName, LName, Phone, KeyID).
+    ''' </summary>
+    Private Sub LoadAuthorzatinInfo(ByVal KeyNo As String)
+        Dim oTable As DataTable
+        Dim ListItm As System.Windows.Forms.ListViewItem
+        clearKeyAuthorizations()
+        If Val(KeyNo) = 0 Then Exit Sub
+        oTable = oDBMgrPtr.LoadTable(KW_DB_Mgr.KWDBType.KeyAuthorization, "KeyID=" & CStr(CInt(Val(KeyNo))))
+        If oTable Is Nothing Then Exit Sub
+        For Each dr As DataRow In oTable.Rows
+            ListItm = New System.Windows.Forms.ListViewItem(mTrim(CStr(dr(1))))
+            ListItm.SubItems.Add(mTrim(CStr(dr(2))))
+            ListItm.SubItems.Add(mTrim(CStr(dr(3))))
+            ListItm.SubItems.Add(CStr(dr(0)))
+            LvwAuthrization.Items.Add(ListItm)
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Lists the removal/return reasons (KW_Static rows with StaticVarID 2: N5 the number, S1 the
+    ''' text) and leaves the reason editor without a selection.
+    ''' </summary>
+    Private Sub LoadReasonListView()
+        Dim ListItm As System.Windows.Forms.ListViewItem
+        LvwReason.Items.Clear()
+        ReasonTable = oDBMgrPtr.LoadTable(KW_DB_Mgr.KWDBType.StaticDB, "StaticVarID=2 AND N5<100")
+        If Not ReasonTable Is Nothing Then
+            For Each dr As DataRow In ReasonTable.Rows
+                ListItm = New System.Windows.Forms.ListViewItem(Format(dr("N5"), "00"))
+                ListItm.SubItems.Add(mTrim(CStr(dr("S1") & "")))
+                LvwReason.Items.Add(ListItm)
+            Next
+        End If
+        ReasonInterfaceSetting(False)
+    End Sub
+
+    ''' <summary>
+    ''' True while a reason is selected: its number and text can be changed or deleted.
+    ''' </summary>
+    Private Sub ReasonInterfaceSetting(ByVal EditFlag As Boolean)
+        ButReasonUpdate.Enabled = EditFlag
+        ButReasonDelete.Enabled = EditFlag
+        If Not EditFlag Then
+            CmbReasonNo.Items.Clear()
+            txtreason.Text = ""
+        End If
+    End Sub
+
+#End Region
+
 #Region "Secure Key Release"
 
     Private Sub SKR_Cb_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SKR_Cb.CheckedChanged

@@ -106,6 +106,20 @@ Partial Public Class frmMainDB
         eventArgs.Cancel = Cancel
     End Sub
     'Load Group Release Type
+    ''' <summary>
+    ''' Lists every key of the cabinet as available for the group being edited.
+    ''' </summary>
+    Private Sub LoadMainKeyList()
+        Dim ListItm As System.Windows.Forms.ListViewItem
+        lvwAvKeys.Items.Clear()
+        If KeyTable Is Nothing Then Exit Sub
+        For Each dr As DataRow In KeyTable.Rows
+            ListItm = New System.Windows.Forms.ListViewItem(Format(dr(0), "0000"))
+            ListItm.SubItems.Add(mTrim(CStr(dr(1))))
+            lvwAvKeys.Items.Add(ListItm)
+        Next
+    End Sub
+
     Private Sub Load_GRT_Combo()
         Dim strReleaseType As String
         strReleaseType = gf_Get_GlobalString("3100")
@@ -420,6 +434,8 @@ Partial Public Class frmMainDB
         cmdTZSave.Visible = False
         CmdCancel.Visible = False
     End Sub
+    ' Sort direction toggles of lvwTDs and lvwTZs: 1 ascending, 2 descending.
+    Dim lbTDs, lbTZs As Integer
     'lvwTDs_ColumnClick function
     Private Sub lvwTDs_ColumnClick(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.ColumnClickEventArgs) Handles lvwTDs.ColumnClick
         Dim iAscen As Boolean

@@ -51,7 +51,7 @@ Partial Public Class frmReportMain
         Dim TmpMonthI As Integer
         ' -Deactive Date
         If rptPackPtr.RDBDeactiveEquel <> "" Then
-            TmpDayI = Day(rptPackPtr.RDBDeactiveDate)
+            TmpDayI = DateAndTime.Day(rptPackPtr.RDBDeactiveDate)
             TmpMonthI = Month((rptPackPtr.RDBDeactiveDate & "#"))
             ' The date is built as month/day/year with no zero padding.
             DeactiveQueryS = CStr(TmpMonthI) & "/" & CStr(TmpDayI) & "/" & CStr(Year(rptPackPtr.RDBDeactiveDate))
@@ -366,7 +366,7 @@ Partial Public Class frmReportMain
         If rptPackPtr.RDBDeactiveEquel <> "" Then
             Dim TmpDayI As Integer
             Dim TmpMonthI As Integer
-            TmpDayI = Day(rptPackPtr.RDBDeactiveDate)
+            TmpDayI = DateAndTime.Day(rptPackPtr.RDBDeactiveDate)
             TmpMonthI = Month((rptPackPtr.RDBDeactiveDate & "#"))
             DeactiveQueryS = CStr(TmpMonthI) & "/" & CStr(TmpDayI) & "/" & CStr(Year(rptPackPtr.RDBDeactiveDate))
             If SQLServerFlag = False Then

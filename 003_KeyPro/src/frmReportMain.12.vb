@@ -361,13 +361,13 @@ Partial Public Class frmReportMain
         Dim iDay As Integer
         Dim iMonth As Integer
 
-        iDay = Day(Me.dtpRStartDate.Value)
+        iDay = DateAndTime.Day(Me.dtpRStartDate.Value)
         iMonth = Month(Me.dtpRStartDate.Value)
         ' Dates are written month/day/year whatever the current culture, e.g. 7 March 2024 becomes
         ' 3/7/2024.
         sStartDate = iMonth & "/" & iDay & "/" & Year(Me.dtpRStartDate.Value)
 
-        iDay = Day(Me.dtpREndDate.Value)
+        iDay = DateAndTime.Day(Me.dtpREndDate.Value)
         iMonth = Month(Me.dtpREndDate.Value)
         sEndDate = iMonth & "/" & iDay & "/" & Year(Me.dtpREndDate.Value)
 
@@ -601,11 +601,11 @@ Partial Public Class frmReportMain
         Dim sDOWSQL As String
 
 
-        iDay = Day(Me.dtpRStartDate.Value)
+        iDay = DateAndTime.Day(Me.dtpRStartDate.Value)
         iMonth = Month(Me.dtpRStartDate.Value)
         sStartDate = iMonth & "/" & iDay & "/" & Year(Me.dtpRStartDate.Value)
 
-        iDay = Day(Me.dtpREndDate.Value)
+        iDay = DateAndTime.Day(Me.dtpREndDate.Value)
         iMonth = Month(Me.dtpREndDate.Value)
         sEndDate = iMonth & "/" & iDay & "/" & Year(Me.dtpREndDate.Value)
 

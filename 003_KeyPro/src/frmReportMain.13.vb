@@ -23,7 +23,7 @@ Partial Public Class frmReportMain
         Dim WeekDaySQL As String
 
         '*** Start Date ***
-        Dim RDay As Integer = Day(dtpRStartDate.Value)
+        Dim RDay As Integer = DateAndTime.Day(dtpRStartDate.Value)
         Dim RMonth As Integer = Month(dtpRStartDate.Value)
         Dim RYear As Integer = Year(dtpRStartDate.Value)
 
@@ -32,7 +32,7 @@ Partial Public Class frmReportMain
         ' settings.
         startDate = RMonth & "/" & RDay & "/" & RYear
         '--- End Date ---
-        RDay = Day(dtpREndDate.Value)
+        RDay = DateAndTime.Day(dtpREndDate.Value)
         RMonth = Month(dtpREndDate.Value)
         RYear = Year(dtpREndDate.Value)
 

@@ -610,6 +610,8 @@ ByVal e As System.EventArgs) Handles CombTransDB.SelectedIndexChanged
             CkRGrps.Checked = False
         End If
     End Sub
+    ' Sort direction toggles of the report lists: 1 ascending, 2 descending.
+    Dim sOrder, OrderQuser, OrderQkey, OrderNkey, OrderNuser, OrderDBUser, OrderDBKey, OrderDBGrp As Integer
     Private Sub LvwRptUsersUser_ColumnClick(ByVal sender As Object, ByVal e As System.Windows.Forms.ColumnClickEventArgs) Handles LvwRptUsersUser.ColumnClick
         Dim QC As Boolean
         ' One toggle is kept per list, not per column. Clicking a different column reverses the

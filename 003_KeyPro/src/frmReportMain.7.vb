@@ -54,7 +54,7 @@ Partial Public Class frmReportMain
         End Select
 
         ' Automatic mode is switched on only for the AB flavor.
-        If KWFlavor = KW_Flavor.AB Then
+        If KWFlavor = KeyProParams.KW_Flavor.AB Then
             rptPackPtr.AutoFlag = True
         Else
             rptPackPtr.AutoFlag = False

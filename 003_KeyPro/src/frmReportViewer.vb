@@ -8,6 +8,7 @@ Imports System.Resources
 Imports System.Math
 Imports System.Reflection
 Imports System.Globalization
+Imports Outlook = Microsoft.Office.Interop.Outlook
 Public Class frmReportViewer
     Inherits System.Windows.Forms.Form
 
