@@ -320,12 +320,7 @@ Public Class KeyPro_ConfigMgr
 
         KeyPro_Info.mMainConfigPath = oKP_INI_Mgr.GetKeyValue("Key-Pro", "MainConfigPath", "")
 
-        If KeyPro_Info.mMainConfigPath = "" Then
-
-            Return False
-
-        End If
-
+        ' With no configuration yet the rest is still read, so the first save writes the defaults.
         KeyPro_Info.mMainDBBackupPath = oKP_INI_Mgr.GetKeyValue("Key-Pro", "DBBackupPath", "")
         KeyPro_Info.mMainDBArchivePath = oKP_INI_Mgr.GetKeyValue("Key-Pro", "DBArchivePath", "")
         KeyPro_Info.mKWType = Val(oKP_INI_Mgr.GetKeyValue("Key-Pro", "KP_Mode", 0))
@@ -342,7 +337,7 @@ Public Class KeyPro_ConfigMgr
             KeyPro_Info.mSQLRoot_PW = SimpleCrypt(KeyPro_Info.mSQLRoot_PW, False)
         End If
 
-        If KeyPro_Info.mPCID = 0 Then
+        If KeyPro_Info.mPCID = 0 And KeyPro_Info.mMainConfigPath <> "" Then
             ' if this is the first time run, need to generate PCID that
             ' will be used when enrolling a KW.
             ' check against membership validation PCID
@@ -460,7 +455,7 @@ Public Class KeyPro_ConfigMgr
         KeyPro_Info.oTransFilter.F10.mFrameData = Val(oKP_INI_Mgr.GetKeyValue("TransFilterConfig", "F10", "65535"))
         KeyPro_Info.oTransFilter.BuildFilterList()
 
-        Return True
+        Return KeyPro_Info.mMainConfigPath <> ""
     End Function
 
     Public Sub SaveKeyPro_Params(ByVal KeyProInfo As KeyProParams)
@@ -714,7 +709,7 @@ Public Class KeyPro_ConfigMgr
         FileNames = System.IO.Directory.GetFiles(KeyPro_Info.mMainConfigPath, "*.kpi")
         For KW_Index = 0 To FileNames.Length - 1
             ' add any *.kpi files to existing kw name list
-            CharIndex = FileNames(KW_Index).LastIndexOf("\")
+            CharIndex = FileNames(KW_Index).LastIndexOfAny(New Char() {"\"c, "/"c})
 
             TempKW = FileNames(KW_Index).Remove(0, CharIndex + 1)
             CharIndex = TempKW.LastIndexOf(".")
@@ -762,7 +757,7 @@ Public Class KeyPro_ConfigMgr
         If System.IO.Directory.Exists(KeyPro_Info.mMainConfigPath) Then
             FileNames = System.IO.Directory.GetFiles(KeyPro_Info.mMainConfigPath, "*.kpi")
             For KW_Index = 0 To FileNames.Length - 1
-                DefaultIndex = FileNames(KW_Index).LastIndexOf("\")
+                DefaultIndex = FileNames(KW_Index).LastIndexOfAny(New Char() {"\"c, "/"c})
 
                 TempKW = FileNames(KW_Index).Remove(0, DefaultIndex + 1)
                 DefaultIndex = TempKW.LastIndexOf(".")
@@ -865,6 +860,8 @@ Public Class KeyPro_ConfigMgr
 
         KW_Info = New KWParams
         KeyPro_Info = New KeyProParams
+        ' Key-Pro.ini is found beside the program also by callers that load it without Init.
+        SetAppPath()
 
     End Sub
 

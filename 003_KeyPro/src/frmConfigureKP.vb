@@ -301,6 +301,9 @@ Public Class frmConfigureKP
 
             oKPSelection.mPageBreak = oKPConfigMgr.KeyPro_Info.mPageBreak
             oKPSelection.mModemPort = oKPConfigMgr.KeyPro_Info.mModemPort
+            oKPSelection.mModemDialCmd = oKPConfigMgr.KeyPro_Info.mModemDialCmd
+            oKPSelection.mModemInit = oKPConfigMgr.KeyPro_Info.mModemInit
+            oKPSelection.mModemInitTimeOut = oKPConfigMgr.KeyPro_Info.mModemInitTimeOut
             oKPSelection.mPollingCt = oKPConfigMgr.KeyPro_Info.mPollingCt
             oKPSelection.mBaudRate = oKPConfigMgr.KeyPro_Info.mBaudRate
             oKPSelection.mDebug = oKPConfigMgr.KeyPro_Info.mDebug
@@ -430,7 +433,7 @@ Public Class frmConfigureKP
         If DBBUPathTxt.Text = "" Then
             smsg = modPublic.gf_Get_GlobalString("0684")
             Call MsgBox(smsg, MsgBoxStyle.Information)
-            TabControl1.SelectedIndex = 1
+            TabControl1.SelectedIndex = 0
             Call TabControl1.SelectedTab.Show()
             DBBUPathTxt.SelectAll()
             Exit Function
@@ -441,7 +444,7 @@ Public Class frmConfigureKP
         If DBArcPathTxt.Text = "" Then
             smsg = modPublic.gf_Get_GlobalString("0685")
             Call MsgBox(smsg, MsgBoxStyle.Information)
-            TabControl1.SelectedIndex = 1
+            TabControl1.SelectedIndex = 0
             Call TabControl1.SelectedTab.Show()
             DBArcPathTxt.SelectAll()
             Exit Function

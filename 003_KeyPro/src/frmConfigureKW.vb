@@ -265,7 +265,7 @@ Public Class frmConfigureKW
 
 
 	Private Function ValidateIPAddress() As Boolean
-		Dim bValidIPAddress As Boolean
+		Dim bValidIPAddress As Boolean = True
 		Dim ErrMsg As String
 
 
@@ -304,7 +304,6 @@ Public Class frmConfigureKW
 			bValidIPAddress = False
 		End If
 
-		bValidIPAddress = True
 		If Not (bValidIPAddress) Then
 			ErrMsg = gf_Get_GlobalString("0752")
 			MessageBox.Show(ErrMsg, gsAPPLICATION_NAME, MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -335,6 +334,15 @@ Public Class frmConfigureKW
         iKWConfig.mIPRemotePort = oKWConfigMgr.KW_Info.mIPRemotePort
         iKWConfig.mPollingLock = oKWConfigMgr.KW_Info.mPollingLock
 
+		Dim bSaveOK As Boolean
+		bSaveOK = Me.SaveChanges(iKWConfig)
+
+		If Not bSaveOK Then
+			' Validation failed, and SaveChanges has already shown the reason and selected the
+			' tab.
+			Exit Sub
+		End If
+
         If chkEnableTransactionScheduler.Checked Then
             ' SetPollingPCID is keyed by KW_Info.mKWName, so a new cabinet needs its name there
             ' before claiming polling.
@@ -347,15 +355,6 @@ Public Class frmConfigureKW
                 oKWConfigMgr.SetPollingPCID(oKWConfigMgr.KW_Info.mKWName, oKWConfigMgr.KeyPro_Info.mPCID)
             End If
         End If
-
-		Dim bSaveOK As Boolean
-		bSaveOK = Me.SaveChanges(iKWConfig)
-
-		If Not bSaveOK Then
-			' Validation failed, and SaveChanges has already shown the reason and selected the
-			' tab.
-			Exit Sub
-		End If
 
 		If bSaveOK And mNewKWFlag Then
 			' The database is created only after the settings were saved, and is named after the
@@ -383,6 +382,7 @@ Public Class frmConfigureKW
 
 			RaiseEvent Done(True)
 			Me.Close()
+			Exit Sub
 		End If
 
         ' KPIII KW mdb file needed to be removed and rename if KW name changes
@@ -647,7 +647,6 @@ Public Class frmConfigureKW
         oSCM_DBMgrPtr = DBMgrPtr
         InitializeDropdowns()
         StartKWConfigEdit()
-        Me.ShowDialog()
 
         If Not (SQLServerFlag) Then
             ImportCmd.Visible = True
@@ -658,6 +657,7 @@ Public Class frmConfigureKW
             ImportCmd.Enabled = False
             txtName.MaxLength = 20
         End If
+        Me.ShowDialog()
 
     End Function
 
@@ -678,6 +678,7 @@ Public Class frmConfigureKW
             iFullPath = oKWConfigMgr.KeyPro_Info.mMainConfigPath & "/" & oKWConfigMgr.KW_Info.mKWName & ".kpi"
             Kill(iFullPath)
             oKWConfigMgr.Init()
+            mUserCloseFlag = True
             Me.Close()
             RaiseEvent Done(True)
         End If
@@ -805,6 +806,7 @@ Public Class frmConfigureKW
         sDay = gf_Get_GlobalString("0740")
 
         With ddwnPeriod
+            .Items.Clear()
             .Items.Add("3 " & sHours)
             .Items.Add("5 " & sHours)
             .Items.Add("10 " & sHours)
@@ -818,6 +820,7 @@ Public Class frmConfigureKW
             .SelectedIndex = 0
         End With
         With ddwnDayofWeek
+            .Items.Clear()
             sTime = gf_Get_GlobalString("2562")
             .Items.Add(sTime)		' Sun
             sTime = gf_Get_GlobalString("2563")
@@ -839,6 +842,7 @@ Public Class frmConfigureKW
         With ddwnDayOfMonth
             Dim lDay As Long
             ' Day n is added at index n - 1.
+            .Items.Clear()
             For lDay = 1 To 31
                 .Items.Add(lDay)
             Next
@@ -1135,7 +1139,6 @@ Public Class frmConfigureKW
         ' With no cabinet configured, cancelling exits the application.
         If oKWConfigMgr.mTotalKWCount > 0 Then
             Close()
-            RaiseEvent Done(False)
         Else
             Me.Close()
             Application.Exit()

@@ -102,6 +102,9 @@ Public Class frm_EMail_Config
         Dim KeyNo As KeyList_KW = New KeyList_KW
         Dim UserNo As UserList_KW = New UserList_KW
         Dim SelectAllFlg As Boolean = False
+        ' The "all" boxes show only this alarm's stored choice.
+        AllKey_CB.Checked = False
+        AllUser_CB.Checked = False
         Select Case EMAType
             Case DB_StaticVar.StaticVarTypes.EMA_Alarm_KeyOverDue
                 myList = oDBMgr.GetKeyNoNameCollection
