@@ -57,8 +57,8 @@ Public Class frm_KP_Logon
 
     Private Sub ButCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButCancel.Click
 
+        ' Closing reports the cancel.
         Me.Close()
-        RaiseEvent Done(Nothing, True, "")
 
     End Sub
 
