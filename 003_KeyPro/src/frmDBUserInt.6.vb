@@ -63,7 +63,7 @@ Partial Public Class frmDBUserInt
         Dim sFilter As String = "ModType<>" & CStr(DBModType.Delete)
 
         If KeyFlag Then
-            oRS = oUserDBMgr.LoadTable(KW_DB_Mgr.KWDBType.Keys, "")
+            oRS = oUserDBMgr.LoadTable(KeyPro.KW_DB_Mgr.KWDBType.Keys, "")
         Else
             ' Groups marked Delete are left out. Keys are loaded without a filter.
             oRS = oUserDBMgr.LoadTable(KWDBType.GroupsBlend, sFilter)
