@@ -6,16 +6,6 @@ Partial Public Class frmMainDB
 #Region " Windows Form Designer generated code "
 #End Region
 
-    ''' <summary>
-    ''' Reservations.RStatus: 0 once the cabinet holds the row, 1 for a reservation added on the PC
-    ''' and not yet sent, 3 for a sent one changed on the PC (KW_DB_Mgr.UpdateReservation).
-    ''' </summary>
-    Private Enum gDBReservationRecordStatus
-        Sent = 0
-        Active = KW_DB_Mgr.DBModType.AddNew
-        Changed = KW_DB_Mgr.DBModType.Update
-    End Enum
-
     Private Sub ButRCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButRCancel.Click
         ' ChangeFlag stays False while every control is reset and is set back to True at the end.
         ChangeFlag = False
