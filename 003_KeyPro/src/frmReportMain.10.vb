@@ -202,7 +202,7 @@ Partial Public Class frmReportMain
 
     ''' <summary>
     ''' KeySortI values 0 and 1 both give ascending key number. 2 gives descending number, 11 sorts
-    ''' by name and 12 by name descending.
+    ''' by name and 12 by name descending, 21 and 22 by the third column, the stock number.
     ''' </summary>
     Private Function GetKeyOrderSQLString() As String
         Dim sTmp As String
@@ -218,6 +218,10 @@ Partial Public Class frmReportMain
                 sTmp = " ORDER BY Keys.KeyName"
             Case 12
                 sTmp = " ORDER BY Keys.KeyName DESC"
+            Case 21
+                sTmp = " ORDER BY Keys.KeyName2"
+            Case 22
+                sTmp = " ORDER BY Keys.KeyName2 DESC"
         End Select
         Return sTmp
     End Function

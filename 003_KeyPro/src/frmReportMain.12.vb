@@ -340,8 +340,8 @@ Partial Public Class frmReportMain
         sSubString = " AND (Transactions.WorkOrderNum='" & Replace(iKeyNo, "'", "''") & "'"
         For i = 1 To 100
             iKeyNo = rptPackPtr.RParaWorkOrders(i)
-            ' The list ends at the first entry whose numeric value is 0.
-            If CDbl(iKeyNo) = 0 Then Exit For
+            ' The list ends at the first empty entry.
+            If iKeyNo = "" Then Exit For
             sSubString = sSubString & " OR Transactions.WorkOrderNum='" & Replace(iKeyNo, "'", "''") & "'"
 
         Next
@@ -566,7 +566,7 @@ Partial Public Class frmReportMain
                                 bGetRecord = True
                             End If
                         ElseIf iDate = rptPackPtr.REndDate Then
-                            If iTime <= rptPackPtr.REndFilterTime Then
+                            If iTime <= rptPackPtr.REndTime Then
                                 bGetRecord = True
                             End If
 

@@ -355,6 +355,10 @@ Public Class frmReportViewer
         GetReportDetailCol()
         PrintDetails()
         If CancelFlag = True Then
+            ' The build is over, so the Closing handler lets the cancelled viewer go; the next run
+            ' opens a new one.
+            ProcessFlag = False
+            CancelFlag = False
             Me.Close()
         Else
             printEndHeader()

@@ -186,9 +186,9 @@ Public Class rptTransDetailPackect
         End If
 
         If User3ID <> 0 Or User3FName <> "" Or User3LName <> "" Then
-            StrArray(2) = ReportPublicFunc.GetFormattedString("", 69, ReportPublicFunc.StringPosition.StrLeft)
+            StrArray(Count + 1) = ReportPublicFunc.GetFormattedString("", 69, ReportPublicFunc.StringPosition.StrLeft)
             StrLine = ReportPublicFunc.GetFormattedName(User3FName, User3LName)
-            StrArray(2) &= ReportPublicFunc.GetFormattedString(StrLine, 17, ReportPublicFunc.StringPosition.StrLeft) & vbCrLf
+            StrArray(Count + 1) &= ReportPublicFunc.GetFormattedString(StrLine, 17, ReportPublicFunc.StringPosition.StrLeft) & vbCrLf
             Count += 1
         End If
 
