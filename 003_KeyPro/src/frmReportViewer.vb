@@ -750,8 +750,9 @@ Public Class frmReportViewer
         Else                                'End of report
             PrintEndReportLine(ev)
             ev.HasMorePages = False
-            ' Lets a later print start again from the first entry.
+            ' Lets a later print start again from the first entry, on page 1.
             i = 0
+            PageCount = 1
             LiveKeyHeaderFlag = True
         End If
     End Sub

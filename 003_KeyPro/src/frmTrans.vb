@@ -607,9 +607,7 @@ Public Class frmTrans
             Dim ActiveFormWidth As Integer
             Dim Xfactor As Double
             Try    ' first the active form width
-                ' ActiveForm is Nothing when no form of this application is active; the empty
-                ' Catch then leaves the widths as they are.
-                ActiveFormWidth = Form.ActiveForm.Width
+                ActiveFormWidth = Me.Width
                 ' Column widths scale against a base form width of 848, e.g. a form 1060 wide
                 ' gives 1.25 and the first column becomes 150.
                 Xfactor = ((ActiveFormWidth - 848) / 848) + 1
@@ -628,7 +626,7 @@ Public Class frmTrans
     End Sub
 
     Private Sub SaveFormSize()
-        oTranKWConf.SetTrans_Size(Form.ActiveForm.Width, Form.ActiveForm.Height)
+        oTranKWConf.SetTrans_Size(Me.Width, Me.Height)
     End Sub
 
     Private Sub SetFormSize()

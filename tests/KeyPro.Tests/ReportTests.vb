@@ -1,0 +1,400 @@
+Imports KeyPro
+
+''' <summary>
+''' Skips a test when no printer is set up (CUPS not running).
+''' </summary>
+Public Class PrinterFactAttribute
+    Inherits FactAttribute
+    Public Sub New()
+        If Drawing.Printing.PrinterSettings.InstalledPrinters.Count = 0 Then Skip = "no printer (CUPS with cups-pdf not running)"
+    End Sub
+End Class
+
+''' <summary>
+''' Reports, the report viewer, the transaction monitor and e-mail alarms, each through its window
+''' as frmMain opens it, on a cabinet database (a copy of TemplateDB.mdb) with known rows.
+''' </summary>
+Public Class ReportTests
+    Implements IDisposable
+
+    Private Shared ReadOnly mDay As Date = #3/4/2025#
+    Private mFolder As String
+    Private ReadOnly mMessages As New List(Of String)
+    Private ReadOnly mAnswers As New Queue(Of Action(Of Form))
+    Private WithEvents mDialogTimer As New Timer With {.Interval = 50}
+
+    Public Sub New()
+        mDialogTimer.Start()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        mDialogTimer.Stop()
+        For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray()
+            f.Dispose()
+        Next
+        Try
+            IO.Directory.Delete(mFolder, True)
+        Catch
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Answers each modal window the program opens: with the next queued answer, else (a message
+    ''' box) with its default button, noting the message text.
+    ''' </summary>
+    Private Sub mDialogTimer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles mDialogTimer.Tick
+        For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray()
+            If f.Modal AndAlso f.Visible Then
+                If f.GetType().Name = "MessageBoxForm" Then
+                    mMessages.Add(CStr(f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f)))
+                    f.Close()
+                ElseIf mAnswers.Count > 0 Then
+                    mAnswers.Dequeue()(f)
+                Else
+                    f.DialogResult = DialogResult.Cancel
+                End If
+            End If
+        Next
+    End Sub
+
+#Region "A cabinet with known rows"
+    ''' <summary>
+    ''' Key-Pro.ini beside the program points at a new folder holding KW1.kpi and KW1.mdb.
+    ''' </summary>
+    Private Function NewCabinet() As KW_DB_Mgr
+        mFolder = IO.Path.Combine(IO.Path.GetTempPath(), "kprpt" & Guid.NewGuid.ToString("N").Substring(0, 8))
+        IO.Directory.CreateDirectory(IO.Path.Combine(mFolder, "Archive"))
+        Dim sIni As String = IO.Path.Combine(Application.StartupPath, "Key-Pro.ini")
+        IO.File.Delete(sIni)
+        Dim oIni As New IniMgr(sIni)
+        oIni.SetKeyValue("Key-Pro", "MainConfigPath", mFolder)
+        oIni.SetKeyValue("Key-Pro", "DBArchivePath", IO.Path.Combine(mFolder, "Archive"))
+        oIni.SetKeyValue("Key-Pro", "PCID", "77")
+        oIni.SetKeyValue("Features", "Reservations", "TRUE")
+        oIni = New IniMgr(IO.Path.Combine(mFolder, "KW1.kpi"))
+        oIni.SetKeyValue("KW_Info", "KW_Name", "KW1")
+        oIni.SetKeyValue("KW_Info", "KW_SN", "4321")
+        IO.File.Copy(IO.Path.Combine(Application.StartupPath, "TemplateDB.mdb"), IO.Path.Combine(mFolder, "KW1.mdb"))
+        Dim oDB As New KW_DB_Mgr
+        oDB.init(mFolder)
+        Assert.True(oDB.DBini("KW1"))
+        Return oDB
+    End Function
+
+    ''' <summary>Runs Jet SQL on the cabinet database through the program's OleDb (the Jet stand-in).</summary>
+    Private Sub Sql(ByVal sSQL As String, ParamArray aValues() As Object)
+        Dim oAsm As Reflection.Assembly = GetType(KW_DB_Mgr).Assembly
+        Dim cnn As Object = Activator.CreateInstance(oAsm.GetType("System.Data.OleDb.OleDbConnection"))
+        cnn.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & IO.Path.Combine(mFolder, "KW1.mdb")
+        cnn.Open()
+        Dim cmd As Object = Activator.CreateInstance(oAsm.GetType("System.Data.OleDb.OleDbCommand"), sSQL, cnn)
+        For Each v As Object In aValues
+            cmd.Parameters.AddWithValue("?", v)
+        Next
+        cmd.ExecuteNonQuery()
+        cnn.Close()
+    End Sub
+
+    Private Shared Sub AddUser(ByVal oDB As KW_DB_Mgr, ByVal iID As Integer, ByVal sFN As String, ByVal sLN As String, ByVal dEnd As Date)
+        Dim oUser As New DB_User_Record
+        oUser.mUserID = iID : oUser.mUserFName = sFN : oUser.mUserLName = sLN
+        oUser.mUserPIN = 1000 + iID : oUser.mUserAccessLevel = 1
+        oUser.mUserStartDate = #1/1/2020# : oUser.mUserEndDate = dEnd
+        oDB.StoreUser(oUser, True)
+    End Sub
+
+    Private Shared Sub AddKey(ByVal oDB As KW_DB_Mgr, ByVal iNo As Integer, ByVal sName As String, ByVal sStock As String)
+        Dim oKey As New DB_Key_Record
+        oKey.mKeyNo = iNo : oKey.mKeyName = sName : oKey.mKeyName2 = sStock
+        oDB.StoreKey(oKey, True)
+    End Sub
+
+    Private Shared ReadOnly mNames As New Dictionary(Of Integer, String()) From {{1, {"Ann", "Lee"}}, {2, {"Bob", "Ray"}}, {3, {"Cid", "Fox"}}}
+
+    Private Shared Function Trans(ByVal iNo As Integer, ByVal iEvent As Integer, ByVal dWhen As Date, ByVal iUser As Integer, ByVal iKey As Integer, ByVal sKey As String) As DB_Transaction
+        Dim T As New DB_Transaction
+        T.mKWTransactionID = iNo : T.mEventCode = iEvent
+        T.mDate = dWhen.ToString("M/d/yyyy") : T.mTime = dWhen.ToString("h:mm:ss tt", Globalization.CultureInfo.InvariantCulture)
+        T.mUser_1_ID = iUser : T.mUser_1_FN = mNames(iUser)(0) : T.mUser_1_LN = mNames(iUser)(1)
+        T.mUser_2_FN = "" : T.mUser_2_LN = "" : T.mUser_3_FN = "" : T.mUser_3_LN = ""
+        T.mKeyNo = iKey : T.mKeyName = sKey : T.mKeyName2 = ""
+        Return T
+    End Function
+
+    ''' <summary>
+    ''' Three users (Bob leaves on 6/30/2030), keys 5, 7, 9, group 1 of keys 5 and 7, a time zone,
+    ''' restrictions (Bob on key 9 in zone 1, Cid on group 1), a key reason, a key ring, a
+    ''' reservation and six transactions over 3/4 and 3/5/2025, two with notes.
+    ''' </summary>
+    Private Function FillCabinet() As KW_DB_Mgr
+        Dim oDB As KW_DB_Mgr = NewCabinet()
+        AddUser(oDB, 1, "Ann", "Lee", #1/1/1900#)
+        AddUser(oDB, 2, "Bob", "Ray", #6/30/2030#)
+        AddUser(oDB, 3, "Cid", "Fox", #1/1/1900#)
+        AddKey(oDB, 5, "Front door", "S-30")
+        AddKey(oDB, 7, "Van", "S-10")
+        AddKey(oDB, 9, "Safe", "S-20")
+        Sql("INSERT INTO Groups (GrpNo, GrpName, GrpCRC, GrpChkSum, ModType) VALUES (1, 'Doors', 0, 0, 0)")
+        Sql("INSERT INTO GroupKeyLists (KeyNo, GrpNo, GrpKeyPosition, ModType) VALUES (5, 1, 0, 0)")
+        Sql("INSERT INTO GroupKeyLists (KeyNo, GrpNo, GrpKeyPosition, ModType) VALUES (7, 1, 1, 0)")
+        Sql("INSERT INTO TimeZones (TZNo, TZName, StartHr, EndHr, StartMin, EndMin, TypeTimeDuration, TZCRC, TZChkSum, ModType) VALUES (1, 'Day shift', 8, 17, 0, 0, 0, 0, 0, 0)")
+        Sql("INSERT INTO Restrictions (KeyGrpNo, RestUID, b1, b2, KeyFlag, EnabledFlag, TZNo, DOW, RestPosition, ModType) VALUES (9, 2, 0, 0, -1, -1, 1, 127, 0, 0)")
+        Sql("INSERT INTO Restrictions (KeyGrpNo, RestUID, b1, b2, KeyFlag, EnabledFlag, TZNo, DOW, RestPosition, ModType) VALUES (1, 3, 0, 0, 0, -1, 0, 127, 1, 0)")
+        Sql("INSERT INTO KW_Static (StaticVarID, S1, S2, S3, S4, N1, N2, N3, N4, N5, B1, B2) VALUES (2, 'Repair', '', '', '', 0, 0, 0, 0, 1, 0, 0)")
+        Sql("INSERT INTO KeyRingKeys (KeyNo, KRKeyName, KeyRingName) VALUES (5, 'Lobby', 'Ring A')")
+        Sql("INSERT INTO KeyRingKeys (KeyNo, KRKeyName, KeyRingName) VALUES (7, 'Garage', 'Ring B')")
+        Sql("INSERT INTO Reservations VALUES (1, 9, 1, ?, 9, 30, ?, 17, 0, 0, '')", Today.AddDays(2), Today.AddDays(2))
+        Dim aT(6) As DB_Transaction
+        aT(0) = Trans(1, 18, mDay.AddHours(9), 1, 5, "Front door")
+        aT(1) = Trans(2, 17, mDay.AddHours(10), 2, 5, "Front door")
+        aT(2) = Trans(3, 58, mDay.AddHours(11), 3, 0, "")
+        aT(3) = Trans(4, 32, mDay.AddHours(12), 1, 7, "Van")
+        aT(3).mUser_2_ID = 2 : aT(3).mUser_2_FN = "Bob" : aT(3).mUser_2_LN = "Ray"
+        aT(3).mNoteEnabled = True : aT(3).mNote1 = "Tyres" : aT(3).mWorkOrderNum = "WO-12"
+        aT(4) = Trans(5, 17, mDay.AddDays(1).AddHours(8), 1, 7, "Van")
+        aT(4).mUser_3_ID = 3 : aT(4).mUser_3_FN = "Cid" : aT(4).mUser_3_LN = "Fox"
+        aT(4).mNoteEnabled = True : aT(4).mNote1 = "Fuel" : aT(4).mWorkOrderNum = "WO-7" : aT(4).mComment = "Full tank"
+        aT(5) = Trans(6, 1, mDay.AddDays(1).AddHours(18), 2, 0, "")
+        oDB.StoreTransactions(aT)
+        oDB.cnnClose()
+        Return oDB
+    End Function
+#End Region
+
+#Region "The report window"
+    Private Shared Function Ctl(Of T As Control)(ByVal oForm As Form, ByVal sName As String) As T
+        Return CType(oForm.Controls.Find(sName, True)(0), T)
+    End Function
+
+    ''' <summary>The report window as frmMain opens it, dates set to the two days of transactions.</summary>
+    Private Function OpenReports() As frmReportMain
+        Dim frm As New frmReportMain
+        frm.Init("KW1", "tester")
+        Ctl(Of DateTimePicker)(frm, "dtpRStartDate").Value = mDay
+        Ctl(Of DateTimePicker)(frm, "dtpREndDate").Value = mDay.AddDays(1)
+        Return frm
+    End Function
+
+    Private Shared Function Viewer() As frmReportViewer
+        Return Application.OpenForms.OfType(Of frmReportViewer)().FirstOrDefault()
+    End Function
+
+    ''' <summary>Picks the tab and radio buttons, presses Run and returns the viewer's text.</summary>
+    Private Function Run(ByVal frm As frmReportMain, ByVal iTab As Integer, ParamArray aRadios() As String) As String
+        Ctl(Of TabControl)(frm, "TabReport").SelectedIndex = iTab
+        For Each s As String In aRadios
+            Ctl(Of RadioButton)(frm, s).Checked = True
+        Next
+        mMessages.Clear()
+        Ctl(Of Button)(frm, "ButRptRun").PerformClick()
+        Return Ctl(Of RichTextBox)(Viewer(), "rtfReport").Text
+    End Function
+
+    ''' <summary>Ticks the items of a picker list whose text is one of the given.</summary>
+    Private Shared Sub Tick(ByVal frm As Form, ByVal sList As String, ParamArray aTexts() As String)
+        For Each oItem As ListViewItem In Ctl(Of ListView)(frm, sList).Items
+            oItem.Checked = aTexts.Contains(oItem.Text)
+        Next
+    End Sub
+
+    ''' <summary>The transaction lines of a report: those starting with their date and time.</summary>
+    Private Shared Function Rows(ByVal sText As String) As Integer
+        Return Text.RegularExpressions.Regex.Matches(sText, "^\d\d/\d\d/\d{4} \d\d:\d\d\|", Text.RegularExpressions.RegexOptions.Multiline).Count
+    End Function
+
+#End Region
+
+    <Fact>
+    Public Sub TransactionReports_ListAlarmsByUserByKeyInconsistent()
+        FillCabinet()
+        Dim frm As frmReportMain = OpenReports()
+
+        Dim s As String = Run(frm, 2)
+        Assert.Equal(6, Rows(s))
+        Assert.Contains("03/05/2025 18:00", s)
+
+        s = Run(frm, 3)
+        Assert.Contains("03/04/2025 11:00", s)
+        Assert.Equal(1, Rows(s))
+
+        Tick(frm, "LvwRptUsersUser", "0002")
+        s = Run(frm, 0)
+        Assert.Contains("Ray, Bob", s)
+        Assert.DoesNotContain("Fox, Cid", s)
+        Assert.Equal(3, Rows(s))
+
+        ' Key 5: out by Ann at 9, in by Bob at 10; key 7: out and back by Ann.
+        s = Run(frm, 1, "RadRKey")
+        Assert.Matches("03/04/2025 09:00 +Lee, Ann +03/04/2025 10:00 +Ray, Bob", s)
+        Assert.Matches("03/04/2025 12:00 +Lee, Ann +03/05/2025 08:00 +Lee, Ann", s)
+
+        s = Run(frm, 1, "RadRInconKey")
+        Assert.Contains("Front door", s)
+        Assert.DoesNotContain("Van", s)
+        Assert.Empty(mMessages)
+    End Sub
+
+    <Fact>
+    Public Sub NoteReports_ByKeyUserNoteAndWorkOrders()
+        Dim oDB As KW_DB_Mgr = FillCabinet()
+        Dim frm As frmReportMain = OpenReports()
+
+        ' Transaction 5 has a third user and no second: its note and comment lines still show.
+        Dim s As String = Run(frm, 5, "RadRNoteKey")
+        Assert.Contains("Fox, Cid", s)
+        Assert.Contains("Fuel", s)
+        Assert.Contains("Full tank", s)
+        Assert.Contains("Tyres", s)
+
+        Tick(frm, "LvwNoteUser", "0002")
+        s = Run(frm, 5, "RadRNoteUser")
+        Assert.Contains("Tyres", s)
+        Assert.DoesNotContain("Fuel", s)
+
+        Tick(frm, "lvwRNote", "Fuel")
+        s = Run(frm, 5, "RadBtnRNote")
+        Assert.Contains("Fuel", s)
+        Assert.DoesNotContain("Tyres", s)
+
+        ' Two work orders picked (not all), neither a number.
+        Dim T As DB_Transaction = Trans(7, 18, mDay.AddHours(7), 3, 9, "Safe")
+        T.mNoteEnabled = True : T.mNote1 = "Oil" : T.mWorkOrderNum = "WO-99"
+        oDB.StoreTransactions({T, Nothing})
+        oDB.cnnClose()
+        frm.Close()
+        frm = OpenReports()
+        Tick(frm, "lvwRWorkOrder", "WO-12", "WO-7")
+        s = Run(frm, 5, "RadBtnRWork")
+        Assert.Contains("Tyres", s)
+        Assert.Contains("Fuel", s)
+        Assert.DoesNotContain("Oil", s)
+        Assert.Empty(mMessages)
+    End Sub
+
+    <Fact>
+    Public Sub DatabaseReports_EachKind()
+        FillCabinet()
+        Dim frm As frmReportMain = OpenReports()
+
+        ' Users whose deactivation date is after 1/1/2030: only Bob.
+        Ctl(Of ComboBox)(frm, "CombRDeactiveEquel").Text = ">"
+        Ctl(Of DateTimePicker)(frm, "dtRDeactive").Value = #1/1/2030#
+        Dim s As String = Run(frm, 4, "RadBtnDBUser")
+        Assert.Contains("Ray, Bob", s)
+        Assert.DoesNotContain("Lee, Ann", s)
+        s = Run(frm, 4, "RadBtnDBUserDetail")
+        Assert.Contains("Ray, Bob", s)
+        Assert.Contains("Safe", s)
+        Assert.DoesNotContain("Fox, Cid", s)
+        Ctl(Of ComboBox)(frm, "CombRDeactiveEquel").Text = ""
+
+        ' Keys sorted by the third column, the stock number: Van S-10, Safe S-20, Front door S-30.
+        Dim lvKeys As ListView = Ctl(Of ListView)(frm, "LvwRptDBKey")
+        GetType(ListView).GetMethod("OnColumnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(lvKeys, {New ColumnClickEventArgs(2)})
+        s = Run(frm, 4, "RadBtnDBKey")
+        Assert.Matches("(?s)Van.*Safe.*Front door", s)
+        Ctl(Of CheckBox)(frm, "CkRestriction").Checked = True
+        s = Run(frm, 4, "RadBtnDBKeyDetail")
+        Assert.Matches("(?s)Van.*Fox, Cid.*Safe.*Ray, Bob.*Front door", s)
+
+        s = Run(frm, 4, "RadBtnDBGrp")
+        Assert.Contains("0005---Front door", s)
+        s = Run(frm, 4, "RadBtnDBGrpUser")
+        Assert.Contains("0003---Fox, Cid", s)
+        s = Run(frm, 4, "RadBtnDBTZs")
+        Assert.Matches("Day shift +08:00 +17:00", s)
+        s = Run(frm, 4, "RadButDBKeyReason")
+        Assert.Contains("Repair", s)
+        Tick(frm, "lvwIndKey", "0007")
+        s = Run(frm, 4, "RadBtnDBIndKey", "RadIndKey")
+        Assert.Contains("Ring B", s)
+        Assert.DoesNotContain("Ring A", s)
+        s = Run(frm, 4, "RadBtnDBIndKey", "RadIndKeyRing")
+        Assert.Matches("Lobby +0005 Front door +Ring A", s)
+        s = Run(frm, 4, "RadBtnDBKeyReserv")
+        Assert.Matches("Safe.*Lee", s)
+        Assert.Empty(mMessages)
+    End Sub
+
+    <Fact>
+    Public Sub ArchiveReport_ReadsTheChosenRptFile()
+        FillCabinet()
+        IO.Directory.CreateDirectory(IO.Path.Combine(mFolder, "Archive", "KW1"))
+        IO.File.Copy(IO.Path.Combine(mFolder, "KW1.mdb"), IO.Path.Combine(mFolder, "Archive", "KW1", "03062501.rpt"))
+        Sql("DELETE FROM Transactions")
+        Dim frm As frmReportMain = OpenReports()
+        Ctl(Of CheckBox)(frm, "CkArchiveRpt").Checked = True
+        Dim cb As ComboBox = Ctl(Of ComboBox)(frm, "CombArchDB")
+        Assert.Equal({"03062501"}, cb.Items.Cast(Of Object).Select(Function(o) CStr(o)).ToArray())
+        cb.SelectedIndex = 0
+        Dim s As String = Run(frm, 2)
+        Assert.Contains("KW1(03062501)", s)
+        Assert.Equal(6, Rows(s))
+    End Sub
+
+    <Fact>
+    Public Sub LiveKeyReport_ShowsWhatTheCabinetSends()
+        FillCabinet()
+        Dim frm As frmReportMain = OpenReports()
+        Dim iAsked As ReportPackect.ReportType
+        ' As frmMain does: the cabinet function runs, and its data comes back through
+        ' LoadLiveKeyReportDetail before the request returns.
+        AddHandler frm.LiveKeyRequest, Sub(sKW As String, iType As ReportPackect.ReportType)
+                                           iAsked = iType
+                                           Dim col As New Collection
+                                           col.Add(New LiveKeyInfo With {.mKeyNo = 7, .mBoxNo = 1, .mSlotNo = 3, .mMonth = 3, .mDay = 4, .mYr = 25, .mHr = 9, .mUserID_1 = 1, .mUserID_2 = 4092, .mUserID_3 = 4092})
+                                           frm.LoadLiveKeyReportDetail(col)
+                                       End Sub
+        Dim s As String = Run(frm, 1, "RadRLiveKey", "RadButInUse")
+        Assert.Equal(ReportPackect.ReportType.LiveKeyInUse, iAsked)
+        Assert.Contains("Van", s)
+        Assert.Contains("Lee, Ann", s)
+    End Sub
+
+    <Fact>
+    Public Sub DateTimeAndEventFilters()
+        FillCabinet()
+        Dim frm As frmReportMain = OpenReports()
+        ' From 3/4 11:30 to 3/5 12:00: transactions 4 and 5, not 6 at 18:00 on the last day.
+        Ctl(Of DateTimePicker)(frm, "dtpRStartTime").Value = #1/1/2004 11:30:00 AM#
+        Ctl(Of DateTimePicker)(frm, "dtpREndTime").Value = #1/1/2004 12:00:00 PM#
+        Dim s As String = Run(frm, 2)
+        Assert.Contains("03/04/2025 12:00", s)
+        Assert.Contains("03/05/2025 08:00", s)
+        Assert.Equal(2, Rows(s))
+        ' The same with a daily window of 7:00 to 19:00 kept the 18:00 row on the last day.
+        Ctl(Of DateTimePicker)(frm, "dtpRDailyStartTime").Value = #1/1/2004 7:00:00 AM#
+        Ctl(Of DateTimePicker)(frm, "dtpRDailyEndTime").Value = #1/1/2004 7:00:00 PM#
+        s = Run(frm, 2)
+        Assert.Equal(2, Rows(s))
+        ' A daily window alone over both days: 9:30 to 11:30 gives transactions 2 and 3.
+        Ctl(Of DateTimePicker)(frm, "dtpRStartTime").Value = #1/1/2004#
+        Ctl(Of DateTimePicker)(frm, "dtpREndTime").Value = #1/1/2004 11:59:59 PM#
+        Ctl(Of DateTimePicker)(frm, "dtpRDailyStartTime").Value = #1/1/2004 9:30:00 AM#
+        Ctl(Of DateTimePicker)(frm, "dtpRDailyEndTime").Value = #1/1/2004 11:30:00 AM#
+        s = Run(frm, 2)
+        Assert.Equal(2, Rows(s))
+        Assert.Contains("03/04/2025 10:00", s)
+        ' Weekdays: Wednesday only (3/5/2025) leaves transactions 5 and 6.
+        Ctl(Of DateTimePicker)(frm, "dtpRDailyStartTime").Value = #1/1/2004#
+        Ctl(Of DateTimePicker)(frm, "dtpRDailyEndTime").Value = #1/1/2004 11:59:59 PM#
+        For i As Integer = 0 To 6
+            Ctl(Of CheckBox)(frm, {"CkDow0", "CkDOW1", "CkDOW2", "CkDow3", "CkDOW4", "CkDOW5", "ckDOW6"}(i)).Checked = (i = 3)
+        Next
+        s = Run(frm, 2)
+        Assert.Equal(2, Rows(s))
+        Assert.DoesNotContain("03/04/2025", s.Substring(s.IndexOf("|")))
+        For Each sBox As String In {"CkDow0", "CkDOW1", "CkDOW2", "CkDow3", "CkDOW4", "CkDOW5", "ckDOW6"}
+            Ctl(Of CheckBox)(frm, sBox).Checked = True
+        Next
+        ' Event picked in the list: key removals (18) only.
+        Ctl(Of CheckBox)(frm, "CkRTrans").Checked = False
+        For Each oItem As ListViewItem In Ctl(Of ListView)(frm, "LvwRTrans").Items
+            oItem.Checked = (oItem.SubItems(1).Text = "18")
+        Next
+        s = Run(frm, 2)
+        Assert.Contains("03/04/2025 09:00", s)
+        Assert.DoesNotContain("03/04/2025 11:00", s)
+        Assert.Empty(mMessages)
+    End Sub
+End Class
