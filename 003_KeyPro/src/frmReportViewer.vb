@@ -750,9 +750,11 @@ Public Class frmReportViewer
         Else                                'End of report
             PrintEndReportLine(ev)
             ev.HasMorePages = False
-            ' Lets a later print start again from the first entry, on page 1.
+            ' Lets a later print start again from the first entry, on page 1, laid out as the
+            ' first print was.
             i = 0
             PageCount = 1
+            FirstRecordFlag = False
             LiveKeyHeaderFlag = True
         End If
     End Sub

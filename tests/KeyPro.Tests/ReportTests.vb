@@ -397,4 +397,106 @@ Public Class ReportTests
         Assert.DoesNotContain("03/04/2025 11:00", s)
         Assert.Empty(mMessages)
     End Sub
+
+#Region "The report viewer"
+    ''' <summary>Presses a button of the viewer's toolbar: 0 save, 1 e-mail, 2 print.</summary>
+    Private Shared Sub Toolbar(ByVal iButton As Integer)
+        Dim tb As ToolBar = Ctl(Of ToolBar)(Viewer(), "RptViewerToolBar")
+        GetType(ToolBar).GetMethod("OnButtonClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(tb, {New ToolBarButtonClickEventArgs(tb.Buttons(iButton))})
+    End Sub
+
+    ''' <summary>An answer for the save dialog: the file type, the file name, then Save.</summary>
+    Private Shared Function SaveAs(ByVal sPath As String, ByVal iType As Integer) As Action(Of Form)
+        Return Sub(f As Form)
+                   Dim aCombos() As ComboBox = f.Controls.OfType(Of ComboBox)().Where(Function(c) c.GetType() Is GetType(ComboBox)).ToArray()
+                   Dim cbType As ComboBox = aCombos.First(Function(c) c.Items.Count = 3)
+                   cbType.SelectedIndex = iType
+                   aCombos.First(Function(c) c IsNot cbType).Text = sPath
+                   f.Controls.OfType(Of Button)().First(Function(b) b.Text = "Save").PerformClick()
+               End Sub
+    End Function
+
+    <Fact>
+    Public Sub Viewer_SavesTextAndRtf()
+        FillCabinet()
+        Dim frm As frmReportMain = OpenReports()
+        Run(frm, 2)
+        Dim sTxt As String = IO.Path.Combine(mFolder, "report.txt")
+        Dim sRtf As String = IO.Path.Combine(mFolder, "report.rtf")
+        mAnswers.Enqueue(SaveAs(sTxt, 0))
+        Toolbar(0)
+        mAnswers.Enqueue(SaveAs(sRtf, 1))
+        Toolbar(0)
+        Assert.Contains("03/05/2025 18:00", IO.File.ReadAllText(sTxt))
+        Assert.False(IO.File.ReadAllText(sTxt).StartsWith("{\rtf"))
+        Assert.StartsWith("{\rtf", IO.File.ReadAllText(sRtf))
+        Assert.Contains("03/05/2025 18:00", IO.File.ReadAllText(sRtf))
+    End Sub
+
+    <Fact>
+    Public Sub Viewer_EmailsTheReportAsAnOutlookDraft()
+        FillCabinet()
+        Dim frm As frmReportMain = OpenReports()
+        Run(frm, 3)
+        Toolbar(1)
+        Dim fDraft As Form = Application.OpenForms.Cast(Of Form).First(Function(f) f.Text = "Message")
+        Dim aBoxes() As String = fDraft.Controls.OfType(Of TextBox)().Select(Function(t) t.Text).ToArray()
+        Assert.Contains(aBoxes, Function(t) t.Contains("03/04/2025 11:00") And t.Contains("Fox, Cid"))
+    End Sub
+
+    <Fact>
+    Public Sub Viewer_CancelClosesTheViewerAndTheNextRunIsWhole()
+        FillCabinet()
+        Dim frm As frmReportMain = OpenReports()
+        Run(frm, 2)
+        Viewer().CancelFlag = True
+        Ctl(Of Button)(frm, "ButRptRun").PerformClick()
+        Application.DoEvents()
+        Assert.Null(Viewer())
+        Assert.Equal(6, Rows(Run(frm, 2)))
+    End Sub
+
+    ''' <summary>The PDF files cups-pdf wrote so far.</summary>
+    Private Shared Function Pdfs() As String()
+        Dim sDir As String = IO.Path.Combine(Environment.GetEnvironmentVariable("HOME"), "PDF")
+        If Not IO.Directory.Exists(sDir) Then Return {}
+        Return IO.Directory.GetFiles(sDir, "*.pdf")
+    End Function
+
+    ''' <summary>Waits for the next PDF and returns its text.</summary>
+    Private Shared Function PdfText(ByVal aBefore() As String) As String
+        Dim sNew As String = Nothing
+        For i As Integer = 1 To 300
+            sNew = Pdfs().Except(aBefore).FirstOrDefault()
+            If sNew IsNot Nothing AndAlso New IO.FileInfo(sNew).Length > 0 Then Exit For
+            Threading.Thread.Sleep(100)
+        Next
+        Assert.NotNull(sNew)
+        Threading.Thread.Sleep(300)
+        Dim p As Process = Process.Start(New ProcessStartInfo("pdftotext", "-layout """ & sNew & """ -") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+        Dim sText As String = p.StandardOutput.ReadToEnd()
+        p.WaitForExit()
+        Return sText
+    End Function
+
+    <PrinterFact>
+    Public Sub Viewer_PrintsOnThePrinter_PagesFromOneEachTime()
+        FillCabinet()
+        ' Short pages, so the report takes two.
+        Call New IniMgr(IO.Path.Combine(Application.StartupPath, "Key-Pro.ini")).SetKeyValue("KeyPro_Config", "RPT_PageBreak", "30")
+        Dim frm As frmReportMain = OpenReports()
+        Run(frm, 0)
+        Dim aTexts As New List(Of String)
+        For i As Integer = 1 To 2
+            Dim aBefore() As String = Pdfs()
+            mAnswers.Enqueue(Sub(f As Form) f.DialogResult = DialogResult.OK)
+            Toolbar(2)
+            aTexts.Add(PdfText(aBefore))
+        Next
+        Assert.Contains("Lee, Ann", aTexts(0))
+        Assert.Contains("03/05/2025 18:00", aTexts(0))
+        Assert.Contains(vbFormFeed, aTexts(0))
+        Assert.Equal(aTexts(0), aTexts(1))
+    End Sub
+#End Region
 End Class
