@@ -610,6 +610,40 @@ Public Class DatabaseTests
         Assert.Equal(7, CInt(oPCRead(1).mDigitID))
     End Sub
 
+    <Fact>
+    Public Sub BioTemplates_QueuedForAnotherCabinet_ReplaceItsCopyBySyncOrReload()
+        oDBMgr.StoreUser(New DB_User_Record() {NewUser(2, "Bob", 3)})
+        Dim oOld As Object = NewTemplate(2, 0, 0)
+        oOld.mUserFPTemplate(0) = CByte(10)
+        oDBMgr.StoreUserBioTemplate(2, New Object() {oOld}, False)
+
+        ' frmDBUserInt saves an enrolment made on the active cabinet into this (secondary) one.
+        Dim oNew As Object = NewTemplate(2, 0, 0)
+        oNew.mUserFPTemplate(0) = CByte(20)
+        oDBMgr.StoreUserBioTemplateMOD(2, New Object() {oNew, Nothing}, False)
+        Dim oSent As List(Of Object) = Leading(oDBMgr.BuildSyncList(KW_DB_Mgr.KWDBType.BioKWUsersMod, True))
+        Assert.Single(oSent)
+        Assert.Equal(20, CInt(oSent(0).mUserFPTemplate(0)))
+
+        ' Sync bot: the cabinet accepts it; it replaces the old copy.
+        Dim oReplies As New Collection
+        oReplies.Add(New SyncReply With {.DB_Index = 2, .DB_TemplateID = 0})
+        oDBMgr.ProccessSyncResults(KW_DB_Mgr.KWDBType.BioKWUsersMod, oReplies)
+        Assert.Equal(0, RowCount(KW_DB_Mgr.KWDBType.BioKWUsersMod, ""))
+        Dim oRead As Object = oDBMgr.GetUserBioTemplate(2, KW_DB_Mgr.KWDBType.BioKWUsers)
+        Assert.Equal(2, CType(oRead, Array).Length)
+        Assert.Equal(20, CInt(oRead(0).mUserFPTemplate(0)))
+
+        ' Reload bot: queued templates replace the stored ones and the full set is sent.
+        oOld.mUserFPTemplate(0) = CByte(30)
+        oDBMgr.StoreUserBioTemplateMOD(2, New Object() {oOld}, False)
+        Dim oAll As Collection = oDBMgr.GetUserKWBioTemplatesResetBioMOD()
+        Assert.Equal(1, oAll.Count)
+        Assert.Equal(30, CInt(oAll(1).mUserFPTemplate(0)))
+        Assert.Equal(0, RowCount(KW_DB_Mgr.KWDBType.BioKWUsersMod, ""))
+        Assert.Equal(30, CInt(oDBMgr.GetUserBioTemplate(2, KW_DB_Mgr.KWDBType.BioKWUsers)(0).mUserFPTemplate(0)))
+    End Sub
+
 #End Region
 
 #Region "Backup, archive, compact"
