@@ -389,6 +389,14 @@ Public Class DatabaseTests
         oDBMgr.ProccessSyncResults(KW_DB_Mgr.KWDBType.RestNodes_Mod, Replies(2, 0))
         Assert.Equal(0, RowCount(KW_DB_Mgr.KWDBType.Restrictions_Mod, ""))
         Assert.Equal(New String() {"3"}, UserKeys("2"))
+
+        ' frmDBUserInt: the list emptied; the node goes to the cabinet as a deletion.
+        oDBMgr.RestMarkasDelete(2)
+        oSent = Leading(oDBMgr.BuildSyncList(KW_DB_Mgr.KWDBType.RestNodes_Mod, True))
+        Assert.Equal(KW_DB_Mgr.DBModType.Delete, CType(oSent(0), DB_RestNode_Record).mModType)
+        oDBMgr.ProccessSyncResults(KW_DB_Mgr.KWDBType.RestNodes_Mod, Replies(2, 0))
+        Assert.Empty(UserKeys("2"))
+        Assert.Equal(0, RowCount(KW_DB_Mgr.KWDBType.RestNodesBlend, ""))
     End Sub
 
     ''' <summary>
