@@ -663,3 +663,13 @@ Public Class frmRemoveReturnKeyMain
     End Sub
 
 End Class
+
+''' <summary>
+''' The cabinet's return-violation codes for a key (AUX_GET_SKR23_STATUS_REPLY); MelvaRen shows 9 to
+''' 11 as the return-violation warning.
+''' </summary>
+Public Enum KeyStatus
+    vbaDueOutCheckedIn = 9
+    vbaDueOutOverDue = 10
+    vbaReturnedPastDue = 11
+End Enum
