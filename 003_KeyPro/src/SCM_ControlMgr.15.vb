@@ -501,6 +501,44 @@ Partial Public Class SCM_ControlMgr
             BotStateControler()
         End Sub
 
+        ''' <summary>
+        ''' Writes the options back: AUX_GETSET_SETUP_OPTIONS with byte 0 = 1 (set) and the options at
+        ''' the offsets frmSetup.SetupInfo reads them from (flags as 1 or 0, the two display lines as 16
+        ''' characters each).
+        ''' </summary>
+        Private Sub frm_Setup_UpdateSettings(ByVal KWOptions As KWSetupOptions) Handles frm_Setup.UpdateSettings
+            Dim i As Integer
+            ComPacket.Reset()
+            ComPacket.mCommand = KWMsg.Cmds.AUX_GETSET_SETUP_OPTIONS
+            ComPacket(0) = 1
+            ComPacket(1) = gf_GetLowByte(KWOptions.mDateFormat)
+            ComPacket(2) = IIf(KWOptions.mAccEnable, 1, 0)
+            ComPacket(3) = gf_GetLowByte(KWOptions.mReturnMethod)
+            ComPacket(4) = IIf(KWOptions.mGrpRel, 1, 0)
+            ComPacket(5) = IIf(KWOptions.mRemoveByKeyName, 1, 0)
+            ComPacket(6) = gf_GetLowByte(KWOptions.mAlmSound)
+            ComPacket(7) = IIf(KWOptions.mKWRelayInputOp, 1, 0)
+            ComPacket(8) = IIf(KWOptions.mKWCardReaderOp, 1, 0)
+            ComPacket(9) = IIf(KWOptions.mKWArchiveWarning, 1, 0)
+            ComPacket(10) = IIf(KWOptions.mKWAlmRelayLatch, 1, 0)
+            ComPacket(11) = IIf(KWOptions.mSKREnable, 1, 0)
+            ComPacket(12) = IIf(KWOptions.mKeyNotTakenAlm, 1, 0)
+            ComPacket(13) = IIf(KWOptions.mKWBioEnable, 1, 0)
+            ComPacket(14) = IIf(KWOptions.mDeptAccess, 1, 0)
+            For i = 0 To 15
+                ComPacket(15 + i) = gf_GetChar(i + 1, KWOptions.mKWLine1 & Space(16))
+                ComPacket(31 + i) = gf_GetChar(i + 1, KWOptions.mKWLine2 & Space(16))
+            Next i
+            ComPacket(49) = IIf(KWOptions.mCardLoginPINEnable, 1, 0)
+            ComPacket(50) = gf_GetLowByte(KWOptions.mRemoveKeyNoteConfig)
+            ComPacket(51) = gf_GetLowByte(KWOptions.mReturnKeyNoteConfig)
+            ComPacket.mMsgSize = 52
+            oSCMptr.Send_KW_Msg(ComPacket, True)
+            WaitOnMsg(KWMsg.Cmds.AUX_GETSET_SETUP_OPTIONS_REPLY, FuncSt.WaitAndHold, _
+                    FuncSt.CommError, OptProc.ParseUpdateResponce)
+            BotStateControler()
+        End Sub
+
     End Class
 
     Partial Private Class SCM_Release_LocationBot

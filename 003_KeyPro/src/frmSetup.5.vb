@@ -538,6 +538,8 @@ Partial Public Class frmSetup
 
 		'BIO Enable is set in KeyPro when entering kiosk configuratoin mode
 		KWOptions.mKWBioEnable = mKWOptions.mKWBioEnable
+		' Nor for the date format: it is set with the date, so the last reported one goes back.
+		KWOptions.mDateFormat = mKWOptions.mDateFormat
 		' There is no control for relay input on this form, so the value from the last SetupInfo
 		' is sent back unchanged.
 		KWOptions.mKWRelayInputOp = mKWOptions.mKWRelayInputOp
