@@ -223,9 +223,9 @@ Public Class KPImportMain
         If ConfirmAll_CB.Checked Then
             ' When every card has already been confirmed or skipped, ImportLineCount is past the
             ' end and this only finishes.
-            If colCardInfoP.Count >= ImportLineCount Then
-                'update and go to the end
-                For i = 1 To colCardInfoP.Count
+            If colCardInfoP.Count >= ImportLineCount And colCardInfoP.Count > 0 Then
+                'update from the card shown and go to the end
+                For i = ImportLineCount To colCardInfoP.Count
                     oCardInfoP = New CardInfo
                     oCardInfoP = colCardInfoP.Item(i)
                     LoadCardInfoScreen(oCardInfoP)
@@ -263,7 +263,7 @@ Public Class KPImportMain
     End Sub
     ''' <summary>
     ''' Builds the full user record from the row loaded at Continue, so every field but the card
-    ''' data keeps its stored value. Columns are read by fixed position (0 to 13, 23 to 28 and 31),
+    ''' data keeps its stored value. Columns are read by fixed position (0 to 13, 23 to 29 and 31),
     ''' so a change in the Users table layout must be mirrored here. If no row matches, a blank
     ''' record is returned.
     ''' </summary>
@@ -285,7 +285,7 @@ Public Class KPImportMain
                         ' Card access is always switched on for an imported card, whatever column
                         ' 7 holds.
                         .mCardAccessFlag = True
-                        .mBiometricModFlag = oRow.Item(8)
+                        .mBiometricAccessFlag = oRow.Item(8)
                         .mEmerRelFlag = oRow.Item(9)
                         .mOneTimeAccFlag = oRow.Item(10)
                         .mInstantKeyRel = oRow.Item(11)
@@ -309,6 +309,7 @@ Public Class KPImportMain
                         .mCRC = oRow.Item(26)
                         .mChkSum = oRow.Item(27)
                         .mModType = CType(oRow.Item(28), KW_DB_Mgr.DBModType)
+                        .mBiometric_PC_AccessFlag = oRow.Item(29)
                         ' DBNull.ToString gives "", which Val turns into 0. UnpackLongData must
                         ' run after mPackedData is set.
                         .mPackedData = Val(oRow.Item(31).ToString)

@@ -177,7 +177,7 @@ Partial Public Class frmMainDB
                 Return False
 
             End If
-            If LbRStartDate.Text > LbREndDate.Text Then
+            If CDate(LbRStartDate.Text) > CDate(LbREndDate.Text) Then
                 Dim mString As String = gf_Get_GlobalString("3733") 'Date information is wrong
                 MsgBox(mString)
                 Return False
@@ -286,6 +286,8 @@ Partial Public Class frmMainDB
                 ' ends in the Catch.
                 If .mKeyNo = CDbl(LbRKey.Text) Then
                     If .ReservationRecords.Count > 0 Then ' there is a reservation in key record already 
+                        ' The new booking's return time plus the 30-minute buffer.
+                        mTimeIn = mTimeIn.AddMinutes(30)
                         For j = 1 To .ReservationRecords.Count
 
                             Dim ResvRecord As DB_Resv_Record = .ReservationRecords(j)
@@ -319,12 +321,10 @@ Partial Public Class frmMainDB
                                 ' new booking may not start before 12:30.
                                 CheckOut = CheckOut.AddMinutes(30)
 
-                                mTimeIn = mTimeIn.AddMinutes(30)
-
                                 ' This branch is taken when the existing out time is earlier than
-                                ' its in time. For the first booking compared against an existing
-                                ' 08:00–12:00 booking, a new 12:15–14:00 is rejected, 12:45–14:00
-                                ' passes, and 06:00–07:15 passes because 07:45 is before 08:00.
+                                ' its in time. Against an existing 08:00–12:00 booking, a new
+                                ' 12:15–14:00 is rejected, 12:45–14:00 passes, and 06:00–07:15
+                                ' passes because 07:45 is before 08:00.
                                 If temp = False Then 'over night
                                     If mTimeIn < CheckIn Then
                                         Continue For

@@ -32,15 +32,15 @@ Partial Public Class frmMainDB
 
     End Sub
     ''' <summary>
-    ''' Returns the lowest free user ID. This relies on UserTable rows being in ascending ID order
-    ''' starting at 0. For example, IDs 0,1,3 give 2, IDs 0,1,2 give 3, and an empty table gives 0.
+    ''' Returns the lowest free user ID, walking UserTable's rows in ascending ID order from 0. For
+    ''' example, IDs 0,1,3 give 2, IDs 0,1,2 give 3, and an empty table gives 0.
     ''' </summary>
     Public Function GetNewUserID() As Integer
         Dim i As Integer
         Dim ID As Integer
 
         i = 0
-        For Each oRecord As DataRow In UserTable.Rows
+        For Each oRecord As DataRow In UserTable.Select("", "UserID")
             ID = CInt(oRecord.Item(0)) 'user ID is the 1st field
             If ID <> i Then Return i 'missing ID num, return
             i = i + 1
@@ -356,7 +356,7 @@ Partial Public Class frmMainDB
                 .mKeyName = Trim(txtKeyName.Text)
                 .mKeyAccess = Get_KeyAccess()
                 .mSKR_Mode = Get_SKR_GUI()
-                .mSKR_Enable = SKR_Cb.Enabled
+                .mSKR_Enable = SKR_Cb.Checked
                 .mKeyName2 = Trim(txtStockNo.Text)
                 ' Update makes the refreshed row paint yellow.
                 .mModType = KW_DB_Mgr.DBModType.Update
@@ -760,6 +760,76 @@ Partial Public Class frmMainDB
             Next
         End If
         ReasonInterfaceSetting(False)
+    End Sub
+
+    Private Sub LvwAuthrization_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles LvwAuthrization.SelectedIndexChanged
+        If LvwAuthrization.SelectedItems.Count = 0 Then Exit Sub
+        With LvwAuthrization.SelectedItems(0)
+            txtKeyAuthFName.Text = .Text
+            txtKeyAuthLName.Text = .SubItems(1).Text
+            txtKeyAuthPhone.Text = .SubItems(2).Text
+            LbID.Text = .SubItems(3).Text
+        End With
+    End Sub
+
+    ''' <summary>
+    ''' New empties the boxes (and LbID) for a new entry. Save writes the entry shown; a new one
+    ''' takes the next free ID. Delete removes the entry shown.
+    ''' </summary>
+    Private Sub ButKeyAuthNew_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButKeyAuthNew.Click, ButKeyAuthSave.Click, ButKeyAuthDelete.Click
+        Dim iDr(4) As Object
+        If sender Is ButKeyAuthSave Then
+            If LbID.Text = "" Then LbID.Text = CStr(Val(oDBMgrPtr.ExcuteScalar("SELECT Max(ID) FROM KeyAuthorizations")) + 1)
+            iDr(0) = CInt(LbID.Text)
+            iDr(1) = Trim(txtKeyAuthFName.Text)
+            iDr(2) = Trim(txtKeyAuthLName.Text)
+            iDr(3) = Trim(txtKeyAuthPhone.Text)
+            iDr(4) = CInt(Val(txtKeyNo.Text))
+            oDBMgrPtr.UpdateKeyAuthorization(iDr)
+        ElseIf sender Is ButKeyAuthDelete And LbID.Text <> "" Then
+            oDBMgrPtr.DeleteTableData(KW_DB_Mgr.KWDBType.KeyAuthorization, "ID=" & CInt(LbID.Text))
+        End If
+        LoadAuthorzatinInfo(mTrim(txtKeyNo.Text))
+    End Sub
+
+    Private Sub LvwReason_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles LvwReason.SelectedIndexChanged
+        If LvwReason.SelectedItems.Count = 0 Then Exit Sub
+        CmbReasonNo.Items.Clear()
+        CmbReasonNo.Items.Add(LvwReason.SelectedItems(0).Text)
+        CmbReasonNo.SelectedIndex = 0
+        txtreason.Text = LvwReason.SelectedItems(0).SubItems(1).Text
+        ReasonInterfaceSetting(True)
+    End Sub
+
+    Private Sub LvwReason_ColumnClick(ByVal sender As Object, ByVal e As System.Windows.Forms.ColumnClickEventArgs) Handles LvwReason.ColumnClick
+        ' Each header click flips between ascending and descending, as in the key list.
+        Static iLastOrderCol As Integer
+        iLastOrderCol = If(iLastOrderCol = 1, 2, 1)
+        LvwReason.ListViewItemSorter = New ListViewItemComparer(e.Column, iLastOrderCol = 1)
+        LvwReason.Sort()
+        LvwReason.ListViewItemSorter = Nothing
+    End Sub
+
+    ''' <summary>
+    ''' Add stores the text as a new reason with the next number; Update rewrites the selected
+    ''' reason's text; Delete removes the selected reason.
+    ''' </summary>
+    Private Sub ButReasonAdd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButReasonAdd.Click, ButReasonUpdate.Click, ButReasonDelete.Click
+        Dim oReason As New DB_StaticVar
+        oReason.mStaticVarID = DB_StaticVar.StaticVarTypes.UserDefinedNotes
+        oReason.mS1 = Trim(txtreason.Text)
+        If sender Is ButReasonDelete Then
+            oDBMgrPtr.DeleteTableData(KW_DB_Mgr.KWDBType.StaticDB, "StaticVarID=" & CInt(oReason.mStaticVarID) & " AND N5=" & CInt(CmbReasonNo.Text))
+        ElseIf oReason.mS1 = "" Then
+            Exit Sub
+        ElseIf sender Is ButReasonAdd Then
+            oReason.mN5 = oDBMgrPtr.GetStaticNextReasonID()
+            oDBMgrPtr.AddStaticPack(oReason)
+        Else
+            oReason.mN5 = CInt(CmbReasonNo.Text)
+            oDBMgrPtr.UpdateStaticPack(oReason)
+        End If
+        LoadReasonListView()
     End Sub
 
     ''' <summary>

@@ -73,6 +73,107 @@ Partial Public Class frmMainDB
         GrpBoxGrp.Visible = False
         BtnGrpCancel.Visible = False
     End Sub
+    ''' <summary>
+    ''' Opens the clicked group for editing, the counterpart of cmdGrpNew_Click: its keys (from
+    ''' GroupKeyLists_Mod while a change is pending, else GroupKeyLists) go to the group's list, the
+    ''' other keys stay available.
+    ''' </summary>
+    Private Sub lvwGroups_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles lvwGroups.Click
+        Dim oTable As DataTable
+        If lvwGroups.SelectedItems.Count = 0 Then Exit Sub
+        GrpPack = New DB_Group_Record
+        With lvwGroups.SelectedItems(0)
+            GrpPack.mGrpNo = CInt(.Text)
+            GrpPack.mGrpName = .SubItems(1).Text
+            GrpPack.mGrpRelType = CInt(Val(.SubItems(3).Text))
+            If Val(.SubItems(2).Text) > 0 Then
+                oTable = oDBMgrPtr.LoadTable(KW_DB_Mgr.KWDBType.GrpKeyLists_Mod, "GrpNo=" & GrpPack.mGrpNo)
+            Else
+                oTable = oDBMgrPtr.LoadTable(KW_DB_Mgr.KWDBType.GrpKeyLists, "GrpNo=" & GrpPack.mGrpNo)
+            End If
+        End With
+        ' The number list offers only free numbers, so it holds just this group's number here.
+        txtGrpNo.Items.Clear()
+        txtGrpNo.Items.Add(GrpPack.mGrpNo)
+        txtGrpNo.SelectedIndex = 0
+        txtGrpNo.Enabled = False
+        txtGrpName.Text = GrpPack.mGrpName
+        Call Set_GRT_GUI(GrpPack.mGrpRelType)
+        Call LoadMainKeyList()
+        lvwKeyList.Items.Clear()
+        For Each dr As DataRow In oTable.Rows
+            For Each ListItm As System.Windows.Forms.ListViewItem In lvwAvKeys.Items
+                If CInt(ListItm.Text) = CInt(dr(0)) Then
+                    ListItm.Remove()
+                    lvwKeyList.Items.Add(ListItm)
+                    Exit For
+                End If
+            Next
+        Next
+        NewGrpFlag = False
+        CmdGrpSave.Visible = True
+        cmdGrpDelete.Visible = True
+        BtnGrpCancel.Visible = True
+        GrpBoxGrp.Visible = True
+        CmdGrpSave.Text = gf_Get_GlobalString("1182")
+    End Sub
+    Private Sub lvwGroups_ColumnClick(ByVal sender As Object, ByVal e As System.Windows.Forms.ColumnClickEventArgs) Handles lvwGroups.ColumnClick
+        ' Each header click flips between ascending and descending, as in the key list.
+        Static iLastOrderCol As Integer
+        iLastOrderCol = If(iLastOrderCol = 1, 2, 1)
+        lvwGroups.ListViewItemSorter = New ListViewItemComparer(e.Column, iLastOrderCol = 1)
+        lvwGroups.Sort()
+        lvwGroups.ListViewItemSorter = Nothing
+    End Sub
+    ''' <summary>
+    ''' "&lt;" moves the checked available keys (right list) into the group (left list), "&gt;" moves
+    ''' the checked keys of the group back.
+    ''' </summary>
+    Private Sub CmdLeft_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdLeft.Click, cmdRight.Click
+        Dim oFrom As System.Windows.Forms.ListView = If(sender Is CmdLeft, lvwAvKeys, lvwKeyList)
+        Dim oTo As System.Windows.Forms.ListView = If(sender Is CmdLeft, lvwKeyList, lvwAvKeys)
+        Dim ListItm As System.Windows.Forms.ListViewItem
+        Do While oFrom.CheckedItems.Count > 0
+            ListItm = oFrom.CheckedItems(0)
+            ListItm.Remove()
+            ListItm.Checked = False
+            oTo.Items.Add(ListItm)
+        Loop
+    End Sub
+    ''' <summary>
+    ''' Saves the group with up to DB_Group_Record.MAX_GRP_SZ keys, as a new group or as a change.
+    ''' </summary>
+    Private Sub CmdGrpSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdGrpSave.Click
+        Dim i As Integer
+        If txtGrpNo.Text = "" Or Trim(txtGrpName.Text) = "" Then
+            MessageBox.Show(gf_Get_GlobalString("1128"), gsAPPLICATION_NAME, MessageBoxButtons.OK, MessageBoxIcon.Warning)
+            Exit Sub
+        End If
+        If lvwKeyList.Items.Count > DB_Group_Record.MAX_GRP_SZ Then
+            MessageBox.Show(gf_Get_GlobalString("1129") & "->" & DB_Group_Record.MAX_GRP_SZ, gsAPPLICATION_NAME, MessageBoxButtons.OK, MessageBoxIcon.Warning)
+            Exit Sub
+        End If
+        GrpPack.mGrpNo = CInt(txtGrpNo.Text)
+        GrpPack.mGrpName = Trim(txtGrpName.Text)
+        GrpPack.mGrpRelType = Get_GRT_GUI()
+        For i = 0 To lvwKeyList.Items.Count - 1
+            GrpPack.mGrpKeyList(i) = CInt(lvwKeyList.Items(i).Text)
+        Next
+        If NewGrpFlag Then
+            oDBMgrPtr.GroupModifyRecord(GrpPack, KW_DB_Mgr.DBModType.AddNew)
+        Else
+            oDBMgrPtr.GroupModifyRecord(GrpPack, KW_DB_Mgr.DBModType.Update)
+        End If
+        Call RefreshGroups()
+        Call LoadGrpComb()
+        Call BtnGrpCancel_Click(sender, e)
+    End Sub
+    Private Sub cmdGrpDelete_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdGrpDelete.Click
+        oDBMgrPtr.GroupModifyRecord(GrpPack, KW_DB_Mgr.DBModType.Delete)
+        Call RefreshGroups()
+        Call LoadGrpComb()
+        Call BtnGrpCancel_Click(sender, e)
+    End Sub
     'Add new group only allow enter digit no
     Private Sub txtGrpNo_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles txtGrpNo.KeyPress
         ' Control characters pass so Backspace still works.
@@ -134,7 +235,7 @@ Partial Public Class frmMainDB
     Private Sub Set_GRT_GUI(ByVal GrpRelease_Type As DB_Group_Record.GrpReleaseType)
         ' The release type enum value is used directly as the combo index, so the item order in
         ' Load_GRT_Combo must match the enum order.
-        If GrpRelease_Type <= CombGrpReleaseType.Items.Count Then
+        If GrpRelease_Type < CombGrpReleaseType.Items.Count Then
             CombGrpReleaseType.SelectedIndex = CType(GrpRelease_Type, Integer)
         End If
     End Sub
