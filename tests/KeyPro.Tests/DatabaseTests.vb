@@ -4,23 +4,27 @@ Imports System.Linq
 ''' <summary>
 ''' KW_DB_Mgr.NewDatabase copies TemplateDB.mdb from Application.StartupPath, which under the xunit
 ''' console is the runner's folder, not the test bin where the build puts the template. This puts the
-''' built template there for the tests and takes it away afterwards.
+''' built template there (unless the same file is there already) and leaves it, so that test runs at
+''' the same time never find it missing (NewDatabase would then wait on a message box).
 ''' </summary>
 Public Class TemplateAtStartupPath
-    Implements IDisposable
-    Private mPlaced As String = ""
-
     Public Sub New()
         Dim sBuilt As String = IO.Path.Combine(IO.Path.GetDirectoryName(GetType(TemplateAtStartupPath).Assembly.Location), "TemplateDB.mdb")
         Dim sWanted As String = IO.Path.Combine(Application.StartupPath, "TemplateDB.mdb")
-        If IO.Path.GetFullPath(sBuilt) <> IO.Path.GetFullPath(sWanted) Then
-            IO.File.Copy(sBuilt, sWanted, True)
-            mPlaced = sWanted
-        End If
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        If mPlaced <> "" Then IO.File.Delete(mPlaced)
+        If IO.File.Exists(sWanted) AndAlso IO.File.ReadAllBytes(sWanted).SequenceEqual(IO.File.ReadAllBytes(sBuilt)) Then Exit Sub
+        ' Copied beside it first, then renamed into place in one step.
+        Dim sCopy As String = sWanted & "." & Guid.NewGuid().ToString("N")
+        IO.File.Copy(sBuilt, sCopy)
+        Try
+            If IO.File.Exists(sWanted) Then
+                IO.File.Replace(sCopy, sWanted, Nothing)
+            Else
+                IO.File.Move(sCopy, sWanted)
+            End If
+        Catch ex As IO.IOException
+            ' Another run put it there meanwhile.
+            IO.File.Delete(sCopy)
+        End Try
     End Sub
 End Class
 
@@ -404,7 +408,7 @@ Public Class DatabaseTests
     ''' restriction's KeyGrpNo to Keys.KeyNo with an INNER JOIN, so a group restriction is only
     ''' found when some key has the group's number. Out until mended.
     ''' </summary>
-    <Fact(Skip:="Fault in LoadUserKeyCol (KW_DB_Mgr.15.vb:363-366), reported to the lead")>
+    <Fact(Skip:="Fault in LoadUserKeyCol (KW_DB_Mgr.15.vb:366-368), reported to the lead")>
     Public Sub Restrictions_GroupNumberedAboveAllKeys_ItsKeysListed()
         oDBMgr.StoreUser(New DB_User_Record() {NewUser(2, "Bob", 3)})
         oDBMgr.StoreKey(New DB_Key_Record() {NewKey(1, "K1", ""), NewKey(2, "K2", "")})
