@@ -663,7 +663,12 @@ Public Class DatabaseTests
     <Fact>
     Public Sub Archive_CopyOpensAsReport_LogsDumped_DatabaseCompacted()
         oDBMgr.StoreUser(New DB_User_Record() {NewUser(1, "Ann", 1)})
-        oDBMgr.StoreTransactions(New DB_Transaction() {NewTransaction(1, #3/1/2024 8:05:00 AM#, 1), NewTransaction(2, #3/1/2024 9:00:00 AM#, 1)})
+        Dim oTrans(59) As DB_Transaction
+        For i As Integer = 0 To 59
+            oTrans(i) = NewTransaction(i + 1, #3/1/2024 8:05:00 AM#, 1)
+            oTrans(i).mComment = New String("c"c, 200)
+        Next
+        oDBMgr.StoreTransactions(oTrans)
         Dim sDB As String = IO.Path.Combine(mFolder, KW_NAME & ".mdb")
 
         ' frmMainDB archive: a byte copy named MMddyyNN.rpt in the cabinet's archive folder, then
@@ -672,7 +677,9 @@ Public Class DatabaseTests
         IO.Directory.CreateDirectory(sArchive)
         FileCopy(sDB, IO.Path.Combine(sArchive, "03012401.rpt"))
         oDBMgr.DeleteTableData(KW_DB_Mgr.KWDBType.Transactions, "")
+        Dim iSize As Long = New IO.FileInfo(sDB).Length
         oDBMgr.CompactDB(KW_NAME)
+        Assert.True(New IO.FileInfo(sDB).Length < iSize)
         Assert.False(IO.File.Exists(IO.Path.Combine(mFolder, KW_NAME & "x.mdb")))
         Assert.Equal(0, oDBMgr.GetLastKWTransactionID())
         Assert.Equal("Ann", Trim(oDBMgr.GetUserRecord(1).mUserFName))
@@ -681,7 +688,7 @@ Public Class DatabaseTests
         Dim oReport As New KW_DB_Mgr
         oReport.init(sArchive)
         Assert.True(oReport.DBini("03012401", True))
-        Assert.Equal(2, oReport.LoadTable(KW_DB_Mgr.KWDBType.Transactions, "").Rows.Count)
+        Assert.Equal(60, oReport.LoadTable(KW_DB_Mgr.KWDBType.Transactions, "").Rows.Count)
 
         ' Backup and restore are byte copies as well (<KW>.Bak).
         FileCopy(sDB, IO.Path.Combine(mFolder, KW_NAME & ".Bak"))
