@@ -207,9 +207,15 @@ Public Class SCM
 
     Private Sub OpenPort(ByVal Name As String)
         oPort = New SerialPort(Name, mBaudRate, Parity.None, 8, StopBits.One)
-        oPort.Handshake = Handshake.None
-        oPort.Open()
-        oLink = oPort.BaseStream
+        Try
+            oPort.Open()
+            oLink = oPort.BaseStream
+        Catch ex As IOException When File.Exists(Name)
+            ' Mono cannot set the modem lines of a pseudo terminal (a line made by socat): it is read
+            ' and written as a file.
+            oPort = Nothing
+            oLink = New FileStream(Name, FileMode.Open, FileAccess.ReadWrite, FileShare.ReadWrite, 1)
+        End Try
     End Sub
 
     ''' <summary>Sends an AT command to the modem and waits up to TimeOutSec for the expected answer.</summary>
