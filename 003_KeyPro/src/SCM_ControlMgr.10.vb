@@ -452,10 +452,12 @@ Partial Public Class SCM_ControlMgr
                       FuncSt.PollingForStatus, _
                       FuncSt.CommError, _
                       OptProc.ParsePollingStatus)
-            ' Only a completed removal leaves the timer path. It re-enters the state machine at
-            ' LogOff_FD, which ends the front-door session and finishes with BotExit.
+            ' A completed removal re-enters the state machine at LogOff_FD, which ends the
+            ' front-door session and finishes with BotExit; a failed poll ends the bot.
             If oBotStateControl.mActiveState = FuncSt.KeyRemoveActionComplete Then
                 oBotStateControl.mActiveState = FuncSt.LogOff_FD
+                BotStateControler()
+            ElseIf oBotStateControl.mActiveState = FuncSt.CommError Or oBotStateControl.mActiveState = FuncSt.Msg_TimeOut Then
                 BotStateControler()
             Else
                 oPollingTimer.Interval = 333

@@ -355,7 +355,7 @@ Partial Public Class SCM_ControlMgr
             End If
             If Not frm_Setup Is Nothing Then
                 frm_Setup.Visible = False
-                frm_KWLogin.mParentShutdownRequest = True
+                frm_Setup.mParentShutdownRequest = True
                 frm_Setup.Close()
             End If
         End Sub
@@ -416,10 +416,11 @@ Partial Public Class SCM_ControlMgr
                 oSCMptr.Send_KW_Msg(ComPacket, True)
                 WaitOnMsg(KWMsg.Cmds.AUX_GET_SM_STATUS_SLASH_CONT_REPLY, FuncSt.PollingForStatus, _
                           FuncSt.CommError, OptProc.ParsePollingStatus)
-                ' Only RefreshDoorStatus and CommError re-enter the state machine. Any other
-                ' resulting state keeps polling every 333 ms.
+                ' Only RefreshDoorStatus, CommError and Msg_TimeOut re-enter the state machine. Any
+                ' other resulting state keeps polling every 333 ms.
                 If oBotStateControl.mActiveState = FuncSt.RefreshDoorStatus Or _
-                   oBotStateControl.mActiveState = FuncSt.CommError Then
+                   oBotStateControl.mActiveState = FuncSt.CommError Or _
+                   oBotStateControl.mActiveState = FuncSt.Msg_TimeOut Then
                     BotStateControler()
                 Else
                     oPollingTimer.Interval = 333

@@ -332,7 +332,7 @@ Partial Public Class SCM_ControlMgr
     Private Sub oSCM_MsgResponseTimeOut() Handles oSCM.MsgResponseTimeOut
         Select Case mActiveFuntionID
 
-            Case KW_FunctionType.RETURN_KEY
+            Case KW_FunctionType.RETURN_KEY, KW_FunctionType.RETURN_KEY_W_NOTES
                 oSCM_ReturnKeyBot.BotMsgTimeout()
 
             Case KW_FunctionType.DOWNLOAD_DB

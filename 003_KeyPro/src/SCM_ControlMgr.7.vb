@@ -104,10 +104,9 @@ Partial Public Class SCM_ControlMgr
                             ElseIf oSCMptr.mRx_Msg(0) = KWMsg.MsgStatus.SSN_Invalid Then
                                 oBotStateControl.mActiveState = FuncSt.BadSN
                             Else
-                                ' On a failed logon, byte 1 is compared against the backdoor logon
-                                ' reply command. A match is treated as a bot switcher error rather
-                                ' than a plain access refusal.
-                                If oSCMptr.mRx_Msg(1) = KWMsg.Cmds.AUX_BD_LOGON_REPLY Then
+                                ' On a failed logon, byte 1 = &H52 ("R", as Sync and Upload read it) is
+                                ' treated as a bot switcher error rather than a plain access refusal.
+                                If oSCMptr.mRx_Msg(1) = &H52 Then
                                     oBotStateControl.mActiveState = FuncSt.AB_SwitchError
                                 Else
                                     oBotStateControl.mActiveState = FuncSt.NoAccess

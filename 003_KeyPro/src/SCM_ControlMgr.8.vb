@@ -456,7 +456,7 @@ Partial Public Class SCM_ControlMgr
                                     ComPacket.Data(0) = gf_GetLowByte(oSyncActionReq.DB_Index)
                                     ComPacket.mMsgSize = 1
                                     oSCMptr.Send_KW_Msg(ComPacket, True)
-                                    WaitOnMsg(KWMsg.Cmds.AUX_GET_TZ_DB_RECORD_REPLY, FuncSt.DoKeyDB_SyncUp, FuncSt.CommError, OptProc.RehydrateTZ)
+                                    WaitOnMsg(KWMsg.Cmds.AUX_GET_TZ_DB_RECORD_REPLY, FuncSt.DoTZDB_SyncUp, FuncSt.CommError, OptProc.RehydrateTZ)
                                 Case Else
                                     'No ACtion
                             End Select

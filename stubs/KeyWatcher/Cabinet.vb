@@ -166,7 +166,7 @@ Public Module Cabinet
         Dim R As New List(Of Byte) From {0}
         Dim i, K As Integer
         Select Case Cmd
-            Case C.LOGON, C.BD_LOGON, C.FRONTDOOR_PING_NO_REPLY, C.BACKDOOR_PING_NORESPONCE
+            Case C.LOGON, C.LOGOFF, C.BD_LOGON, C.BD_LOGOFF, C.FRONTDOOR_PING_NO_REPLY, C.BACKDOOR_PING_NORESPONCE
             Case Else
                 ' Back-door commands (4096 and up) need the back door open, the others a user logged on.
                 If If(Cmd >= 4096, Not mBackDoor, mUser < 0) Then RCmd = C.ERR : Return {2}
