@@ -580,7 +580,9 @@ Partial Public Class frmMainDB
             RootNode = Nothing 'clears the root key
             txtKeyRing.Text = ""
         End If
-        trwKeyRing.Nodes.Remove(trwKeyRing.SelectedNode)
+        ' The node removes itself: a key node sits under the root, not in the tree's top-level
+        ' collection, which under Mono removes only its own members.
+        trwKeyRing.SelectedNode.Remove()
     End Sub
 
     Private Sub BtnUpdateKR_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnUpdateKR.Click

@@ -301,6 +301,79 @@ Public Class DatabaseWindowTests
     End Sub
 
     <Fact>
+    Public Sub Users_CardData_StoredForTheChosenCardType()
+        Using w As New DbWindow(oFix, Sub(oDB) SeedUser(oDB, 8, "Card"))
+            w.Pick("lvwUser", "0008")
+            Dim u As frmDBUserInt = DbWindow.Open(Of frmDBUserInt)()
+            DbWindow.Ctl(Of TabControl)(u, "UserTab").SelectedTab = DbWindow.Ctl(Of TabPage)(u, "tbCardInfo")
+            DbWindow.Ctl(Of ComboBox)(u, "CardTypeCombo").SelectedIndex = CardInfo.UserCardType.Standard_26BitWeigand
+            Assert.True(DbWindow.Ctl(Of GroupBox)(u, "CardImport_GB").Visible)
+            DbWindow.Txt(u, "FC_txt").Text = "12"
+            DbWindow.Txt(u, "CardID_txt").Text = "345"
+            DbWindow.ClickOn(u, "CardInfoUpdate_cmd")
+            Dim oRow As DataRow = w.Rows("SELECT * FROM Users_Mod WHERE UserID=8")(0)
+            Assert.True(CBool(oRow("CardAccessFlag")))
+            Assert.Equal(26, CInt(oRow("UserCardData9")))
+            ' The 26-bit frame: a parity bit, facility code 12 and card number 345, a parity bit.
+            Dim lFrame As Long = CLng(oRow("UserCardData5")) << 24 Or CLng(oRow("UserCardData6")) << 16 Or CLng(oRow("UserCardData7")) << 8 Or CLng(oRow("UserCardData8"))
+            Assert.Equal(12L * 65536 + 345, (lFrame >> 1) And &HFFFFFFL)
+            Assert.Equal("Card", oRow("UserFName"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Users_SavedAndDeletedOnSeveralCabinets()
+        Using w As New DbWindow(oFix)
+            ' The cabinet selector: every cabinet ticked, then OK.
+            w.Dialogs.OnDialog = Sub(oDialog)
+                                     Dim oList As ListView = DbWindow.Ctl(Of ListView)(oDialog, "lvwDatabaseName")
+                                     Assert.Equal({"KW1", "KW2"}, oList.Items.Cast(Of ListViewItem).Select(Function(i) i.Text).OrderBy(Function(t) t).ToArray())
+                                     For Each oItem As ListViewItem In oList.Items
+                                         oItem.Checked = True
+                                     Next
+                                     DbWindow.ClickOn(oDialog, "OK_Cmd")
+                                 End Sub
+            w.Click("CmdAdd")
+            Dim u As frmDBUserInt = DbWindow.Open(Of frmDBUserInt)()
+            DbWindow.Txt(u, "txtFName").Text = "Both"
+            DbWindow.Txt(u, "txtPIN").Text = "1111"
+            DbWindow.Ctl(Of ComboBox)(u, "CmbUserLevel").SelectedItem = "2"
+            DbWindow.Ctl(Of CheckBox)(u, "MultipleKW_UpdateCb").Checked = True
+            DbWindow.ClickOn(u, "CmdUpdate")
+            For Each sKW As String In {"KW1", "KW2"}
+                Assert.Equal("Both", w.Rows("SELECT UserFName FROM Users_Mod WHERE UserID=0", sKW)(0)(0))
+            Next
+
+            w.Pick("lvwUser", "0000")
+            DbWindow.Ctl(Of CheckBox)(u, "MultipleKW_UpdateCb").Checked = True
+            DbWindow.ClickOn(u, "BtnDel")
+            For Each sKW As String In {"KW1", "KW2"}
+                Assert.Equal(CInt(KW_DB_Mgr.DBModType.Delete), CInt(w.Rows("SELECT ModType FROM Users_Mod WHERE UserID=0", sKW)(0)(0)))
+            Next
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Users_ExistingOrMissingID_Refused()
+        Using w As New DbWindow(oFix, Sub(oDB) SeedUser(oDB, 1, "One"))
+            w.Click("CmdAdd")
+            Dim u As frmDBUserInt = DbWindow.Open(Of frmDBUserInt)()
+            Assert.Equal("0", DbWindow.Txt(u, "txtUserID").Text)
+            DbWindow.Txt(u, "txtUserID").Text = "1"
+            Dim e As New System.ComponentModel.CancelEventArgs
+            DbWindow.Raise(DbWindow.Txt(u, "txtUserID"), "OnValidating", e)
+            Assert.True(e.Cancel)
+            Assert.Equal("", DbWindow.Txt(u, "txtUserID").Text)
+            DbWindow.Txt(u, "txtFName").Text = "Dup"
+            DbWindow.Txt(u, "txtPIN").Text = "1111"
+            DbWindow.Ctl(Of ComboBox)(u, "CmbUserLevel").SelectedItem = "2"
+            DbWindow.ClickOn(u, "CmdUpdate")
+            Assert.Equal(2, w.Dialogs.Messages.Count)
+            Assert.Equal(0, w.Rows("SELECT * FROM Users_Mod").Count)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub Keys_EditNameAccessSkrAndNote_LeavesTheChangeForTheCabinet()
         Using w As New DbWindow(oFix, Sub(oDB) SeedKeys(oDB, 3))
             w.Tab("tbgKeys")
@@ -468,6 +541,142 @@ Public Class DatabaseWindowTests
             Assert.Equal({"01"}, w.Texts("LvwReason"))
         End Using
     End Sub
+
+    <Fact>
+    Public Sub TimeZonesAndDurations_NewEditDelete()
+        Using w As New DbWindow(oFix)
+            w.Tab("tbgTZs")
+            w.Click("CmdTZNew")
+            w.Ctl(Of ComboBox)("cobTZNo").SelectedIndex = 0
+            w.Ctl(Of TextBox)("txtTZName").Text = "Day"
+            w.Ctl(Of DateTimePicker)("DTStart").Value = Today.AddHours(8)
+            w.Ctl(Of DateTimePicker)("DTEnd").Value = Today.AddHours(17.5)
+            w.Click("cmdTZSave")
+            w.Ctl(Of CheckBox)("ckTD").Checked = True
+            w.Ctl(Of ComboBox)("cobTZNo").SelectedIndex = 0
+            w.Ctl(Of TextBox)("txtTZName").Text = "Short"
+            w.Ctl(Of NumericUpDown)("UpDwHour").Value = 2
+            w.Ctl(Of NumericUpDown)("UpDwMin").Value = 15
+            w.Click("cmdTZSave")
+            Dim oRow As DataRow = w.Rows("SELECT * FROM TimeZones_Mod WHERE TZNo=1")(0)
+            Assert.Equal({8, 0, 17, 30}, {CInt(oRow("StartHr")), CInt(oRow("StartMin")), CInt(oRow("EndHr")), CInt(oRow("EndMin"))})
+            Assert.False(CBool(oRow("TypeTimeDuration")))
+            oRow = w.Rows("SELECT * FROM TimeZones_Mod WHERE TZNo=2")(0)
+            Assert.True(CBool(oRow("TypeTimeDuration")))
+            Assert.Equal({2, 15}, {CInt(oRow("EndHr")), CInt(oRow("EndMin"))})
+            Assert.Equal({"01"}, w.Texts("lvwTZs"))
+            Assert.Equal({"02"}, w.Texts("lvwTDs"))
+
+            w.Pick("lvwTZs", "01")
+            Assert.Equal("17:30", w.Ctl(Of DateTimePicker)("DTEnd").Text)
+            w.Ctl(Of TextBox)("txtTZName").Text = "Day shift"
+            w.Click("cmdTZSave")
+            Assert.Equal("Day shift", w.Rows("SELECT TZName FROM TimeZones_Mod WHERE TZNo=1")(0)(0))
+            w.Pick("lvwTDs", "02")
+            w.Click("CmdTZDel")
+            Assert.Equal(CInt(KW_DB_Mgr.DBModType.Delete), CInt(w.Rows("SELECT ModType FROM TimeZones_Mod WHERE TZNo=2")(0)(0)))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub KeyRing_NamedWithKeys_SavedAndShownAgain()
+        Using w As New DbWindow(oFix, Sub(oDB) SeedKeys(oDB, 2))
+            w.Tab("tbgKeys")
+            w.Pick("LvwKeys", "0001")
+            w.Tab("TabPage2", "KeyInfo_TabCtrl")
+            w.Ctl(Of TextBox)("txtKeyRing").Text = "Ring A"
+            w.Click("BtnUpdateKR")
+            For Each sName As String In {"Gate", "Shed"}
+                w.Ctl(Of TextBox)("txtKRKeyName").Text = sName
+                w.Click("BtnAddKRKey")
+            Next
+            w.Click("BtnKRSave")
+            Dim oRows As DataRowCollection = w.Rows("SELECT KeyRingName, KRKeyName FROM KeyRingKeys WHERE KeyNo=1 ORDER BY KRKeyName")
+            Assert.Equal(2, oRows.Count)
+            Assert.Equal({"Ring A", "Gate", "Ring A", "Shed"}, {oRows(0)(0), oRows(0)(1), oRows(1)(0), oRows(1)(1)})
+
+            w.Pick("LvwKeys", "0002")
+            w.Pick("LvwKeys", "0001")
+            Dim oTree As TreeView = w.Ctl(Of TreeView)("trwKeyRing")
+            Assert.Equal("Ring A", oTree.Nodes(0).Text)
+            Assert.Equal(2, oTree.Nodes(0).Nodes.Count)
+            oTree.SelectedNode = oTree.Nodes(0).Nodes(0)
+            w.Click("BtnRemoveKRKey")
+            w.Click("BtnKRSave")
+            Assert.Equal("Shed", w.Rows("SELECT KRKeyName FROM KeyRingKeys WHERE KeyNo=1")(0)(0))
+        End Using
+    End Sub
+
+    Private Shared Sub SeedReservation(ByVal oDB As KW_DB_Mgr, ByVal dDay As Date, ByVal iHrOut As Integer, ByVal iHrIn As Integer)
+        oDB.UpdateReservation(New DB_Resv_Record With {.mResvKeyNo = 1, .mResvUserNo = 7, .mResvDateOut = dDay, .mResvDateIn = dDay,
+            .mResvHrOut = iHrOut, .mResvHrIn = iHrIn}, True)
+    End Sub
+
+    ''' <summary>Fills the reservation screen (user first, then key) and saves.</summary>
+    Private Shared Sub Reserve(ByVal w As DbWindow, ByVal dOut As Date, ByVal dIn As Date)
+        Dim oUsers As ComboBox = w.Ctl(Of ComboBox)("CombRUser1")
+        oUsers.SelectedIndex = oUsers.Items.Cast(Of Object).ToList().FindIndex(Function(o) CStr(o).StartsWith("0007"))
+        Dim oKeys As ComboBox = w.Ctl(Of ComboBox)("CombRKey1")
+        oKeys.SelectedIndex = oKeys.Items.Cast(Of Object).ToList().FindIndex(Function(o) CStr(o).StartsWith("0001"))
+        w.Ctl(Of DateTimePicker)("dtReservStart").Value = dOut.Date
+        w.Ctl(Of DateTimePicker)("dtReservEnd").Value = dIn.Date
+        w.Ctl(Of DateTimePicker)("TimeOutPicker").Value = dOut
+        w.Ctl(Of DateTimePicker)("TimeInPicker").Value = dIn
+        w.Click("ButRSave")
+    End Sub
+
+    <Fact>
+    Public Sub Reservations_NewEditDelete()
+        Using w As New DbWindow(oFix, Sub(oDB)
+                                          SeedKeys(oDB, 2)
+                                          SeedUser(oDB, 7, "Res")
+                                      End Sub)
+            w.Tab("tbgReservation")
+            ' Over the turn of the year: 30 December to 2 January.
+            Dim dStart As Date = New Date(Today.AddDays(1).Year, 12, 30)
+            Reserve(w, dStart.AddHours(9), dStart.AddDays(3).AddHours(11))
+            Dim oRow As DataRow = w.Rows("SELECT * FROM Reservations")(0)
+            Assert.Equal({1, 7, 9, 11}, {CInt(oRow("RKeyNo")), CInt(oRow("RUserNo")), CInt(oRow("RHrOut")), CInt(oRow("RHrIn"))})
+            Assert.Equal(dStart.AddDays(3), CDate(oRow("RDateIn")).Date)
+            Assert.Equal(1, CInt(oRow("RStatus")))
+            Assert.Single(w.Ctl(Of ListView)("LvwReservations").Items)
+
+            w.Pick("LvwReservations", CStr(oRow("ReservationNo")))
+            w.Ctl(Of DateTimePicker)("TimeInPicker").Value = dStart.AddHours(12)
+            w.Click("ButRSave")
+            oRow = w.Rows("SELECT * FROM Reservations")(0)
+            Assert.Equal(12, CInt(oRow("RHrIn")))
+
+            w.Pick("LvwReservations", CStr(oRow("ReservationNo")))
+            w.Click("ButRDel")
+            Assert.Equal(0, w.Rows("SELECT * FROM Reservations").Count)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Reservations_OverlappingTheSameKey_Refused()
+        Dim dDay As Date = Today.AddDays(2)
+        Using w As New DbWindow(oFix, Sub(oDB)
+                                          SeedKeys(oDB, 2)
+                                          SeedUser(oDB, 7, "Res")
+                                          SeedReservation(oDB, dDay, 8, 9)
+                                          SeedReservation(oDB, dDay, 15, 16)
+                                      End Sub)
+            w.Tab("tbgReservation")
+            ' Between the two, with the 30-minute buffer after each return.
+            Reserve(w, dDay.AddHours(10), dDay.AddHours(14))
+            Assert.Equal(3, w.Rows("SELECT * FROM Reservations").Count)
+            ' Returned 14:50, less than 30 minutes before the next booking goes out.
+            Reserve(w, dDay.AddHours(11), dDay.AddHours(14).AddMinutes(50))
+            Assert.Equal(3, w.Rows("SELECT * FROM Reservations").Count)
+            Assert.Equal(ModPublicString("3734"), w.Dialogs.Messages.Last())
+        End Using
+    End Sub
+
+    ''' <summary>A user text from the program's string table, as gf_Get_GlobalString gives it.</summary>
+    Private Shared Function ModPublicString(ByVal sTag As String) As String
+        Return New Resources.ResourceManager("KeyPro.KeyPro", GetType(frmMainDB).Assembly).GetString(sTag).TrimEnd()
+    End Function
 
     <Fact>
     Public Sub OpenWindow_ListsTheCabinet_AndSwitchesToAnother()
