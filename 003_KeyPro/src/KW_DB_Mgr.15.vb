@@ -363,10 +363,10 @@ Partial Public Class KW_DB_Mgr
         Dim iKeyID As Integer
         Dim iKeyRecord As DB_Key_Record
         Try
-            SQL = "SELECT DISTINCT Users.UserID, Keys.KeyNo, Keys.KeyName, Restrictions.KeyFlag "
+            SQL = "SELECT DISTINCT Users.UserID, Restrictions.KeyGrpNo, Keys.KeyName, Restrictions.KeyFlag "
             SQL = SQL & " FROM (Users INNER JOIN Restrictions ON Users.UserID = Restrictions.RestUID) "
-            SQL = SQL & " INNER JOIN Keys ON Restrictions.KeyGrpNo = Keys.KeyNo"
-            SQL = SQL & " WHERE Users.UserID=" & Val(iUserID)
+            SQL = SQL & " LEFT JOIN Keys ON Restrictions.KeyGrpNo = Keys.KeyNo"
+            SQL = SQL & " WHERE Users.UserID=" & Val(iUserID) & " AND (Keys.KeyNo Is Not Null OR Restrictions.KeyFlag = 0)"
 
             DBDataTable = GetReportData(SQL)
             If DBDataTable.Rows.Count > 0 Then

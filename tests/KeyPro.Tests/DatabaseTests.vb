@@ -392,11 +392,9 @@ Public Class DatabaseTests
     End Sub
 
     ''' <summary>
-    ''' Fault in KW_DB_Mgr.LoadUserKeyCol (KW_DB_Mgr.15.vb): its first query joins every
-    ''' restriction's KeyGrpNo to Keys.KeyNo with an INNER JOIN, so a group restriction is only
-    ''' found when some key has the group's number. Out until mended.
+    ''' A group restriction lists the group's keys even when no key has the group's number.
     ''' </summary>
-    <Fact(Skip:="Fault in LoadUserKeyCol (KW_DB_Mgr.15.vb:363-366), reported to the lead")>
+    <Fact>
     Public Sub Restrictions_GroupNumberedAboveAllKeys_ItsKeysListed()
         oDBMgr.StoreUser(New DB_User_Record() {NewUser(2, "Bob", 3)})
         oDBMgr.StoreKey(New DB_Key_Record() {NewKey(1, "K1", ""), NewKey(2, "K2", "")})
