@@ -52,7 +52,7 @@ Partial Public Class frmReportMain
         ' -Deactive Date
         If rptPackPtr.RDBDeactiveEquel <> "" Then
             TmpDayI = DateAndTime.Day(rptPackPtr.RDBDeactiveDate)
-            TmpMonthI = Month((rptPackPtr.RDBDeactiveDate & "#"))
+            TmpMonthI = Month(rptPackPtr.RDBDeactiveDate)
             ' The date is built as month/day/year with no zero padding.
             DeactiveQueryS = CStr(TmpMonthI) & "/" & CStr(TmpDayI) & "/" & CStr(Year(rptPackPtr.RDBDeactiveDate))
             ' Access needs #-delimited date literals, while SQL Server takes the date as a quoted
@@ -367,7 +367,7 @@ Partial Public Class frmReportMain
             Dim TmpDayI As Integer
             Dim TmpMonthI As Integer
             TmpDayI = DateAndTime.Day(rptPackPtr.RDBDeactiveDate)
-            TmpMonthI = Month((rptPackPtr.RDBDeactiveDate & "#"))
+            TmpMonthI = Month(rptPackPtr.RDBDeactiveDate)
             DeactiveQueryS = CStr(TmpMonthI) & "/" & CStr(TmpDayI) & "/" & CStr(Year(rptPackPtr.RDBDeactiveDate))
             If SQLServerFlag = False Then
                 ' -Access Database
