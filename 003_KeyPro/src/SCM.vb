@@ -111,8 +111,8 @@ Public Class SCM
         Dim Frame() As Byte
         Dim i As Integer
 
-        If mBackDoorFlag Then Msg.mComMode = KWMsg.ComModeType.BackDoor
-        If Msg.mComMode = KWMsg.ComModeType.BackDoor Then
+        ' Between BackDoor_LogOn and BackDoor_LogOff every message goes through the back door.
+        If mBackDoorFlag Or Msg.mComMode = KWMsg.ComModeType.BackDoor Then
             Msg.mHeader = CInt(SCM_Glbl.glHEADER_BACKDOOR)
         Else
             Msg.mHeader = CInt(SCM_Glbl.glHEADER_FRONTDOOR)

@@ -47,7 +47,8 @@ Public Class CabinetCommTests
 
     ''' <summary>Waits as a bot's WaitOnMsg does and returns the reply, or Nothing on MsgResponseTimeOut.</summary>
     Private Function Reply(ByVal oSCM As SCM) As KWMsg
-        Do Until oSCM.mValidMsgFlag Or mTimeOuts > 0
+        Dim Until As Date = Now.AddSeconds(10)
+        Do Until oSCM.mValidMsgFlag Or mTimeOuts > 0 Or Now > Until
             Thread.Sleep(5)
         Loop
         If Not oSCM.mValidMsgFlag Then Return Nothing
