@@ -4,23 +4,27 @@ Imports System.Linq
 ''' <summary>
 ''' KW_DB_Mgr.NewDatabase copies TemplateDB.mdb from Application.StartupPath, which under the xunit
 ''' console is the runner's folder, not the test bin where the build puts the template. This puts the
-''' built template there for the tests and takes it away afterwards.
+''' built template there (unless the same file is there already) and leaves it, so that test runs at
+''' the same time never find it missing (NewDatabase would then wait on a message box).
 ''' </summary>
 Public Class TemplateAtStartupPath
-    Implements IDisposable
-    Private mPlaced As String = ""
-
     Public Sub New()
         Dim sBuilt As String = IO.Path.Combine(IO.Path.GetDirectoryName(GetType(TemplateAtStartupPath).Assembly.Location), "TemplateDB.mdb")
         Dim sWanted As String = IO.Path.Combine(Application.StartupPath, "TemplateDB.mdb")
-        If IO.Path.GetFullPath(sBuilt) <> IO.Path.GetFullPath(sWanted) Then
-            IO.File.Copy(sBuilt, sWanted, True)
-            mPlaced = sWanted
-        End If
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        If mPlaced <> "" Then IO.File.Delete(mPlaced)
+        If IO.File.Exists(sWanted) AndAlso IO.File.ReadAllBytes(sWanted).SequenceEqual(IO.File.ReadAllBytes(sBuilt)) Then Exit Sub
+        ' Copied beside it first, then renamed into place in one step.
+        Dim sCopy As String = sWanted & "." & Guid.NewGuid().ToString("N")
+        IO.File.Copy(sBuilt, sCopy)
+        Try
+            If IO.File.Exists(sWanted) Then
+                IO.File.Replace(sCopy, sWanted, Nothing)
+            Else
+                IO.File.Move(sCopy, sWanted)
+            End If
+        Catch ex As IO.IOException
+            ' Another run put it there meanwhile.
+            IO.File.Delete(sCopy)
+        End Try
     End Sub
 End Class
 
@@ -389,14 +393,20 @@ Public Class DatabaseTests
         oDBMgr.ProccessSyncResults(KW_DB_Mgr.KWDBType.RestNodes_Mod, Replies(2, 0))
         Assert.Equal(0, RowCount(KW_DB_Mgr.KWDBType.Restrictions_Mod, ""))
         Assert.Equal(New String() {"3"}, UserKeys("2"))
+
+        ' frmDBUserInt: the list emptied; the node goes to the cabinet as a deletion.
+        oDBMgr.RestMarkasDelete(2)
+        oSent = Leading(oDBMgr.BuildSyncList(KW_DB_Mgr.KWDBType.RestNodes_Mod, True))
+        Assert.Equal(KW_DB_Mgr.DBModType.Delete, CType(oSent(0), DB_RestNode_Record).mModType)
+        oDBMgr.ProccessSyncResults(KW_DB_Mgr.KWDBType.RestNodes_Mod, Replies(2, 0))
+        Assert.Empty(UserKeys("2"))
+        Assert.Equal(0, RowCount(KW_DB_Mgr.KWDBType.RestNodesBlend, ""))
     End Sub
 
     ''' <summary>
-    ''' Fault in KW_DB_Mgr.LoadUserKeyCol (KW_DB_Mgr.15.vb): its first query joins every
-    ''' restriction's KeyGrpNo to Keys.KeyNo with an INNER JOIN, so a group restriction is only
-    ''' found when some key has the group's number. Out until mended.
+    ''' A group restriction lists the group's keys even when no key has the group's number.
     ''' </summary>
-    <Fact(Skip:="Fault in LoadUserKeyCol (KW_DB_Mgr.15.vb:363-366), reported to the lead")>
+    <Fact>
     Public Sub Restrictions_GroupNumberedAboveAllKeys_ItsKeysListed()
         oDBMgr.StoreUser(New DB_User_Record() {NewUser(2, "Bob", 3)})
         oDBMgr.StoreKey(New DB_Key_Record() {NewKey(1, "K1", ""), NewKey(2, "K2", "")})
@@ -651,7 +661,12 @@ Public Class DatabaseTests
     <Fact>
     Public Sub Archive_CopyOpensAsReport_LogsDumped_DatabaseCompacted()
         oDBMgr.StoreUser(New DB_User_Record() {NewUser(1, "Ann", 1)})
-        oDBMgr.StoreTransactions(New DB_Transaction() {NewTransaction(1, #3/1/2024 8:05:00 AM#, 1), NewTransaction(2, #3/1/2024 9:00:00 AM#, 1)})
+        Dim oTrans(59) As DB_Transaction
+        For i As Integer = 0 To 59
+            oTrans(i) = NewTransaction(i + 1, #3/1/2024 8:05:00 AM#, 1)
+            oTrans(i).mComment = New String("c"c, 200)
+        Next
+        oDBMgr.StoreTransactions(oTrans)
         Dim sDB As String = IO.Path.Combine(mFolder, KW_NAME & ".mdb")
 
         ' frmMainDB archive: a byte copy named MMddyyNN.rpt in the cabinet's archive folder, then
@@ -660,7 +675,9 @@ Public Class DatabaseTests
         IO.Directory.CreateDirectory(sArchive)
         FileCopy(sDB, IO.Path.Combine(sArchive, "03012401.rpt"))
         oDBMgr.DeleteTableData(KW_DB_Mgr.KWDBType.Transactions, "")
+        Dim iSize As Long = New IO.FileInfo(sDB).Length
         oDBMgr.CompactDB(KW_NAME)
+        Assert.True(New IO.FileInfo(sDB).Length < iSize)
         Assert.False(IO.File.Exists(IO.Path.Combine(mFolder, KW_NAME & "x.mdb")))
         Assert.Equal(0, oDBMgr.GetLastKWTransactionID())
         Assert.Equal("Ann", Trim(oDBMgr.GetUserRecord(1).mUserFName))
@@ -669,7 +686,7 @@ Public Class DatabaseTests
         Dim oReport As New KW_DB_Mgr
         oReport.init(sArchive)
         Assert.True(oReport.DBini("03012401", True))
-        Assert.Equal(2, oReport.LoadTable(KW_DB_Mgr.KWDBType.Transactions, "").Rows.Count)
+        Assert.Equal(60, oReport.LoadTable(KW_DB_Mgr.KWDBType.Transactions, "").Rows.Count)
 
         ' Backup and restore are byte copies as well (<KW>.Bak).
         FileCopy(sDB, IO.Path.Combine(mFolder, KW_NAME & ".Bak"))
