@@ -499,4 +499,150 @@ Public Class ReportTests
         Assert.Equal(aTexts(0), aTexts(1))
     End Sub
 #End Region
+
+#Region "The transaction monitor and e-mail alarms"
+    ''' <summary>New rows stored by a collection, with the .kpi's last index moved on as SCM's bot does.</summary>
+    Private Shared Sub Collected(ByVal oDB As KW_DB_Mgr, ByVal ParamArray aT() As DB_Transaction)
+        oDB.StoreTransactions(aT.Concat({Nothing}).ToArray())
+        oDB.cnnClose()
+        Dim oCfg As New KeyPro_ConfigMgr
+        oCfg.Init()
+        oCfg.SetLastKWTransactionID("KW1", aT.Max(Function(T) T.mKWTransactionID))
+    End Sub
+
+    <Fact>
+    Public Sub TransactionMonitor_NewRowsByTheSavedFilter_AlertAcknowledgeCollectClear()
+        Dim oDB As KW_DB_Mgr = FillCabinet()
+        ' Removals of key 5 are an alert for this cabinet.
+        Sql("INSERT INTO KW_Static (StaticVarID, S1, S2, S3, S4, N1, N2, N3, N4, N5, B1, B2) VALUES (10, '', '', '', '', 5, 0, 0, 0, 0, 0, 0)")
+        Dim frm As New frmTrans
+        Dim sAsked As String = ""
+        AddHandler frm.ReqKWFunctStart, Sub(iType As frmTrans.frmTrans_FunctionsReq, sKW As String) sAsked = iType.ToString() & " " & sKW
+        frm.Init("KW1")
+        Dim lv As ListView = Ctl(Of ListView)(frm, "lvwTransactions")
+        Assert.Equal(0, lv.Items.Count)
+
+        ' The filter window drops the door alarms (frame 3, second box).
+        Ctl(Of Button)(frm, "Trans_Filter").PerformClick()
+        Dim fFilter As TransactionConfig = Application.OpenForms.OfType(Of TransactionConfig)().First()
+        Assert.True(Ctl(Of CheckBox)(fFilter, "F3CB_b").Checked)
+        Ctl(Of CheckBox)(fFilter, "F3CB_b").Checked = False
+        Ctl(Of Button)(fFilter, "Button1").PerformClick()
+
+        Collected(oDB, Trans(8, 18, Now, 1, 5, "Front door"), Trans(9, 58, Now, 3, 0, ""), Trans(10, 17, Now, 2, 7, "Van"))
+        frm.RefreshTrans(False)
+        Assert.Equal({"Front door|9", "Van|0"}, lv.Items.Cast(Of ListViewItem).Select(Function(i) i.SubItems(6).Text & "|" & i.SubItems(8).Text).ToArray())
+
+        ' The next poll sounds the alert and offers to acknowledge it.
+        Dim cmdAck As Button = Ctl(Of Button)(frm, "CancelSound_Cmd")
+        cmdAck.Enabled = False
+        GetType(frmTrans).GetMethod("TransTimer_Tick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(frm, {Nothing, EventArgs.Empty})
+        Assert.True(cmdAck.Enabled)
+        cmdAck.PerformClick()
+        Assert.False(cmdAck.Enabled)
+        GetType(frmTrans).GetMethod("TransTimer_Tick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(frm, {Nothing, EventArgs.Empty})
+        Assert.False(cmdAck.Enabled)
+
+        Ctl(Of Button)(frm, "Button1").PerformClick()
+        Assert.Equal("DOWNLOAD_TRANSACTIONS KW1", sAsked)
+        Ctl(Of Button)(frm, "Clear_Cmd").PerformClick()
+        Assert.Equal(0, lv.Items.Count)
+        Collected(oDB, Trans(11, 18, Now, 2, 9, "Safe"))
+        frm.RefreshTrans(False)
+        Assert.Equal({"Safe|0"}, lv.Items.Cast(Of ListViewItem).Select(Function(i) i.SubItems(6).Text & "|" & i.SubItems(8).Text).ToArray())
+        frm.Close()
+    End Sub
+
+    ''' <summary>
+    ''' A small SMTP server on port 25 (the port System.Web.Mail uses) of a loopback address of
+    ''' its own; it keeps each message with its envelope.
+    ''' </summary>
+    Private Shared Function SmtpSink(ByVal sHost As String, ByVal aMail As List(Of String)) As Net.Sockets.TcpListener
+        Dim oListener As New Net.Sockets.TcpListener(Net.IPAddress.Parse(sHost), 25)
+        oListener.Start()
+        Dim t As New Threading.Thread(Sub()
+                                          Try
+                                              Do
+                                                  Using c As Net.Sockets.TcpClient = oListener.AcceptTcpClient()
+                                                      Dim r As New IO.StreamReader(c.GetStream())
+                                                      Dim w As New IO.StreamWriter(c.GetStream()) With {.AutoFlush = True, .NewLine = vbCrLf}
+                                                      Dim sb As New Text.StringBuilder
+                                                      w.WriteLine("220 sink")
+                                                      Do
+                                                          Dim sLine As String = r.ReadLine()
+                                                          If sLine Is Nothing Then Exit Do
+                                                          sb.AppendLine(sLine)
+                                                          If sLine.ToUpper().StartsWith("DATA") Then
+                                                              w.WriteLine("354 go on")
+                                                              Do
+                                                                  sLine = r.ReadLine()
+                                                                  If sLine Is Nothing OrElse sLine = "." Then Exit Do
+                                                                  sb.AppendLine(sLine)
+                                                              Loop
+                                                              SyncLock aMail
+                                                                  aMail.Add(sb.ToString())
+                                                              End SyncLock
+                                                              w.WriteLine("250 queued")
+                                                          ElseIf sLine.ToUpper().StartsWith("QUIT") Then
+                                                              w.WriteLine("221 bye")
+                                                              Exit Do
+                                                          Else
+                                                              w.WriteLine("250 ok")
+                                                          End If
+                                                      Loop
+                                                  End Using
+                                              Loop
+                                          Catch
+                                          End Try
+                                      End Sub) With {.IsBackground = True}
+        t.Start()
+        Return oListener
+    End Function
+
+    <Fact>
+    Public Sub AlarmMail_AfterACollection_ToTheCabinetsSmtpServer()
+        Dim oDB As KW_DB_Mgr = FillCabinet()
+        Dim oRandom As New Random()
+        Dim sHost As String = "127.0." & oRandom.Next(1, 250) & "." & oRandom.Next(2, 250)
+        Dim aMail As New List(Of String)
+        Dim oSink As Net.Sockets.TcpListener = SmtpSink(sHost, aMail)
+        Try
+            Dim oKpi As New IniMgr(IO.Path.Combine(mFolder, "KW1.kpi"))
+            oKpi.SetKeyValue("AutomatedAlert", "EmailAlert", "TRUE")
+            oKpi.SetKeyValue("AutomatedAlert", "SMTPServer", sHost)
+
+            ' The e-mail window: removals of key 5, a recipient and the sender.
+            Dim fMail As New frm_EMail_Config
+            fMail.Show()
+            fMail.Init(New KW_DB_Mgr, "KW1", mFolder)
+            Ctl(Of CheckBox)(fMail, "RemoveKeyCB").Checked = True
+            Dim clb As CheckedListBox = Ctl(Of CheckedListBox)(fMail, "CheckedListBox1")
+            For i As Integer = 0 To clb.Items.Count - 1
+                clb.SetItemChecked(i, clb.Items(i).ToString().Contains("Front door"))
+            Next
+            Ctl(Of Button)(fMail, "SaveIt_CMD1").PerformClick()
+            Dim tpAddresses As TabPage = Ctl(Of TabPage)(fMail, "TabPage2")
+            CType(tpAddresses.Parent, TabControl).SelectedTab = tpAddresses
+            Ctl(Of TextBox)(fMail, "EM_User1").Text = "guard@site.test"
+            Ctl(Of TextBox)(fMail, "SenderNametxt").Text = "keypro@site.test"
+            Ctl(Of Button)(fMail, "SaveEmailUsers_Cmd").PerformClick()
+            fMail.Close()
+
+            ' What SCM's collection does with the records it brought in.
+            Dim oMgr As New Email_Alm_Mgr
+            oMgr.mInit(oDB, "KW1")
+            For Each T As DB_Transaction In {Trans(8, 18, Now, 1, 5, "Front door"), Trans(9, 18, Now, 1, 7, "Van")}
+                oMgr.Test_For_AlertNotification(T, "KW1", True)
+            Next
+            Assert.Single(aMail)
+            Assert.Matches("(?i)MAIL FROM: ?<keypro@site.test>", aMail(0))
+            Assert.Matches("(?i)RCPT TO: ?<guard@site.test>", aMail(0))
+            Assert.Contains("KW1", aMail(0))
+            Assert.Contains("4321", aMail(0))
+            Assert.Contains("Front door", aMail(0))
+        Finally
+            oSink.Stop()
+        End Try
+    End Sub
+#End Region
 End Class
