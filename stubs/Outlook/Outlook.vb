@@ -80,6 +80,7 @@ Namespace Global.Microsoft.Office.Interop.Outlook
             txtSubject.SetBounds(8, 34, 584, 20)
             txtSubject.Text = Subject.TrimEnd(ControlChars.Cr, ControlChars.Lf)
             txtBody.Multiline = True
+            txtBody.WordWrap = False
             txtBody.ScrollBars = System.Windows.Forms.ScrollBars.Both
             txtBody.Font = New System.Drawing.Font(System.Drawing.FontFamily.GenericMonospace, 9)
             txtBody.SetBounds(8, 60, 584, 340)

@@ -21,6 +21,7 @@ Public Class ReportTests
     Private mFolder As String
     Private ReadOnly mMessages As New List(Of String)
     Private ReadOnly mAnswers As New Queue(Of Action(Of Form))
+    Private ReadOnly mSeen As New Dictionary(Of Form, Date)
     Private WithEvents mDialogTimer As New Timer With {.Interval = 50}
 
     Public Sub New()
@@ -29,6 +30,7 @@ Public Class ReportTests
 
     Public Sub Dispose() Implements IDisposable.Dispose
         mDialogTimer.Stop()
+        Environment.CurrentDirectory = Application.StartupPath
         For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray()
             f.Dispose()
         Next
@@ -48,8 +50,20 @@ Public Class ReportTests
                 If f.GetType().Name = "MessageBoxForm" Then
                     mMessages.Add(CStr(f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f)))
                     f.Close()
+                ElseIf Not mSeen.ContainsKey(f) OrElse (Now - mSeen(f)).TotalMilliseconds < 700 Then
+                    ' A file dialog lists its folder on a thread of its own: each answer waits for it.
+                    If Not mSeen.ContainsKey(f) Then mSeen(f) = Now
                 ElseIf mAnswers.Count > 0 Then
-                    mAnswers.Dequeue()(f)
+                    ' Answered after this tick, so that a message box the answer brings up is answered too.
+                    Dim aAnswer As Action(Of Form) = mAnswers.Dequeue()
+                    mSeen(f) = Now
+                    f.BeginInvoke(New Action(Sub()
+                                                 Try
+                                                     aAnswer(f)
+                                                 Catch ex As Exception
+                                                     Console.WriteLine("ANSWER " & ex.ToString())
+                                                 End Try
+                                             End Sub))
                 Else
                     f.DialogResult = DialogResult.Cancel
                 End If
@@ -207,11 +221,14 @@ Public Class ReportTests
     <Fact>
     Public Sub TransactionReports_ListAlarmsByUserByKeyInconsistent()
         FillCabinet()
+        ' Started from another folder: Key-Pro.ini beside the program still gives the serial.
+        Environment.CurrentDirectory = mFolder
         Dim frm As frmReportMain = OpenReports()
 
         Dim s As String = Run(frm, 2)
         Assert.Equal(6, Rows(s))
         Assert.Contains("03/05/2025 18:00", s)
+        Assert.Contains("KW1(4321)", s)
 
         s = Run(frm, 3)
         Assert.Contains("03/04/2025 11:00", s)
@@ -405,16 +422,23 @@ Public Class ReportTests
         GetType(ToolBar).GetMethod("OnButtonClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(tb, {New ToolBarButtonClickEventArgs(tb.Buttons(iButton))})
     End Sub
 
-    ''' <summary>An answer for the save dialog: the file type, the file name, then Save.</summary>
-    Private Shared Function SaveAs(ByVal sPath As String, ByVal iType As Integer) As Action(Of Form)
-        Return Sub(f As Form)
-                   Dim aCombos() As ComboBox = f.Controls.OfType(Of ComboBox)().Where(Function(c) c.GetType() Is GetType(ComboBox)).ToArray()
-                   Dim cbType As ComboBox = aCombos.First(Function(c) c.Items.Count = 3)
-                   cbType.SelectedIndex = iType
-                   aCombos.First(Function(c) c IsNot cbType).Text = sPath
-                   f.Controls.OfType(Of Button)().First(Function(b) b.Text = "Save").PerformClick()
-               End Sub
-    End Function
+    ''' <summary>
+    ''' Answers for the save dialog: its home folder first (the folder it remembers from an earlier
+    ''' use may be gone), then the file type and full name, then Save.
+    ''' </summary>
+    Private Sub SaveAs(ByVal sPath As String, ByVal iType As Integer)
+        mAnswers.Enqueue(Sub(f As Form)
+                             Dim oHome As Control = f.Controls.Cast(Of Control).SelectMany(Function(c) c.Controls.Cast(Of Control)).First(Function(c) c.Text = "Personal")
+                             oHome.GetType().GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(oHome, {EventArgs.Empty})
+                         End Sub)
+        mAnswers.Enqueue(Sub(f As Form)
+                             Dim aCombos() As ComboBox = f.Controls.OfType(Of ComboBox)().Where(Function(c) c.GetType() Is GetType(ComboBox)).ToArray()
+                             Dim cbType As ComboBox = aCombos.First(Function(c) c.Items.Count > 0 AndAlso CStr(c.Items(0)).StartsWith("TEXT"))
+                             cbType.SelectedIndex = iType
+                             aCombos.First(Function(c) c IsNot cbType).Text = sPath
+                             f.Controls.OfType(Of Button)().First(Function(b) b.Text = "Save").PerformClick()
+                         End Sub)
+    End Sub
 
     <Fact>
     Public Sub Viewer_SavesTextAndRtf()
@@ -423,9 +447,9 @@ Public Class ReportTests
         Run(frm, 2)
         Dim sTxt As String = IO.Path.Combine(mFolder, "report.txt")
         Dim sRtf As String = IO.Path.Combine(mFolder, "report.rtf")
-        mAnswers.Enqueue(SaveAs(sTxt, 0))
+        SaveAs(sTxt, 0)
         Toolbar(0)
-        mAnswers.Enqueue(SaveAs(sRtf, 1))
+        SaveAs(sRtf, 1)
         Toolbar(0)
         Assert.Contains("03/05/2025 18:00", IO.File.ReadAllText(sTxt))
         Assert.False(IO.File.ReadAllText(sTxt).StartsWith("{\rtf"))
@@ -628,7 +652,9 @@ Public Class ReportTests
             Ctl(Of Button)(fMail, "SaveEmailUsers_Cmd").PerformClick()
             fMail.Close()
 
-            ' What SCM's collection does with the records it brought in.
+            ' What SCM's collection does with the records it brought in, KeyPro started from
+            ' another folder.
+            Environment.CurrentDirectory = mFolder
             Dim oMgr As New Email_Alm_Mgr
             oMgr.mInit(oDB, "KW1")
             For Each T As DB_Transaction In {Trans(8, 18, Now, 1, 5, "Front door"), Trans(9, 18, Now, 1, 7, "Van")}
