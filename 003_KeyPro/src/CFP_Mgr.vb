@@ -313,6 +313,7 @@ Public Class CFP_Mgr
         For UIndex = 0 To TemplateCount - 1
             mTempInfo = New BioTemplateInfo
             mTempInfo.mTemplateID = Me.GetUserTemplateIndex(UIndex)
+            mTempInfo.mUserID = Me.mUser.mUserID
 
             UserTemplates.Add(mTempInfo)
         Next
@@ -435,7 +436,7 @@ Public Class CFP_Mgr
             If mAdminList(idxCounter).ID = SN_UID Then
                 mUserTemplateIndexList(TemplateCount) = (mAdminList(idxCounter).Index)
                 TemplateCount += 1
-                If TemplateCount >= MAXBIOMETRICUSER Then
+                If TemplateCount > MAXUSERTEMPLATECOUNT Then
                     Exit For
                 End If
             End If
@@ -445,6 +446,8 @@ Public Class CFP_Mgr
     End Function
 
     Private Sub StartAutoPopDown()
+        ' The timer hides the form on the form's own thread.
+        oTimeOutTimer.SynchronizingObject = mFPStatusfrm
         oTimeOutTimer.Interval = STICK_INTERVAL
         oTimeOutTimer.Enabled = True
     End Sub
@@ -507,7 +510,7 @@ Public Class CFP_Mgr
             If mAdminList(idxCounter).ID = SN_UID Then
                 mUserTemplateIndexCompareList(UserTIndexCount) = (mAdminList(idxCounter).Index)
                 UserTIndexCount = UserTIndexCount + 1
-                If UserTIndexCount >= MAXBIOMETRICUSER Then
+                If UserTIndexCount > MAXUSERTEMPLATECOUNT Then
                     Exit For
                 End If
             End If
@@ -705,6 +708,18 @@ Public Class CFP_Mgr
         Dim TempRet As Boolean
 
         TempRet = Me.m_DeleteUser(KP_UID, TemplateIndex)
+        If TempRet Then
+            ' The PC database keeps the templates the reader keeps, so the next restore does not
+            ' bring the erased one back.
+            Dim BioTemplates As Collection = Me.mDBMgrPtr.GetUserKPBioTemplates(KW_DB_Mgr.KWDBType.BioKWUsers)
+            Dim KeptTemplates As New Collection
+            Dim theTemplate As CFP_Template
+            For Each theTemplate In BioTemplates
+                If theTemplate.mUID <> KP_UID Or theTemplate.mTemplateIndexID <> TemplateIndex Then KeptTemplates.Add(theTemplate)
+            Next
+            Me.mDBMgrPtr.DeleteUserKPBioTemplates()
+            Me.mDBMgrPtr.StoreUserKPBioTemplates(KeptTemplates)
+        End If
 
         Me.RefreshGUI_TemplateInfo(KP_UID)
     End Sub
