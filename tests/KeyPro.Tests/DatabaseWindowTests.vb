@@ -409,6 +409,33 @@ Public Class DatabaseWindowTests
     End Sub
 
     <Fact>
+    Public Sub Keys_ABFlavour_StockNumberMustBeFree()
+        oFix.SetIni("Key-Pro", "KP_Mode", CStr(CInt(KeyProParams.KW_Flavor.AB)))
+        Try
+            Using w As New DbWindow(oFix, Sub(oDB)
+                                              For i As Integer = 1 To 2
+                                                  oDB.StoreKey(New DB_Key_Record With {.mKeyNo = i, .mKeyName = "Key" & i, .mKeyName2 = "S-" & i}, True)
+                                              Next
+                                          End Sub)
+                w.Tab("tbgKeys")
+                Assert.Equal({"S-1", "S-2"}, w.Texts("LvwKeys"))
+                w.Pick("LvwKeys", "S-2")
+                Assert.Equal("S-2", w.Ctl(Of TextBox)("txtStockNo").Text)
+                w.Ctl(Of TextBox)("txtStockNo").Text = "S-1"
+                w.Click("BtnKeyUpdate")
+                Assert.Single(w.Dialogs.Messages)
+                Assert.Equal(0, w.Rows("SELECT * FROM Keys_Mod").Count)
+                w.Ctl(Of TextBox)("txtStockNo").Text = "S-9"
+                w.Click("BtnKeyUpdate")
+                Assert.Equal("S-9", w.Rows("SELECT KeyName2 FROM Keys_Mod WHERE KeyNo=2")(0)(0))
+                Assert.Equal({"S-1", "S-9"}, w.Texts("LvwKeys"))
+            End Using
+        Finally
+            oFix.SetIni("Key-Pro", "KP_Mode", "0")
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub KeyAuthorizations_NewSaveEditDelete_ForTheSelectedKey()
         Using w As New DbWindow(oFix, Sub(oDB)
                                           SeedKeys(oDB, 3)
@@ -677,6 +704,109 @@ Public Class DatabaseWindowTests
     Private Shared Function ModPublicString(ByVal sTag As String) As String
         Return New Resources.ResourceManager("KeyPro.KeyPro", GetType(frmMainDB).Assembly).GetString(sTag).TrimEnd()
     End Function
+
+    ''' <summary>
+    ''' Types the path into the open-file dialog's "File name:" box and presses Open.
+    ''' </summary>
+    Private Shared Sub ChooseFile(ByVal oDialog As Form, ByVal sPath As String)
+        Dim oLabel As Control = oDialog.Controls.Cast(Of Control).Single(Function(c) c.Text = "File name:")
+        Dim oName As ComboBox = oDialog.Controls.OfType(Of ComboBox).OrderBy(Function(c) Math.Abs(c.Top - oLabel.Top)).First()
+        oName.Text = sPath
+        oDialog.Controls.OfType(Of Button).Single(Function(c) c.Text = "Open").PerformClick()
+    End Sub
+
+    <Fact>
+    Public Sub ImportUsers_FromCsv()
+        Dim sFile As String = IO.Path.Combine(oFix.ConfigPath, "users.csv")
+        IO.File.WriteAllLines(sFile, {
+            "ID,First,Last,PIN,Level,Rest,Multi,Card,Bio,Emer,OneTime,Instant,Dept,Info1,Info2",
+            "12,Ian,Import,5555,3,False,1,True,,,,,2,Lab 9,Ext 42",
+            "13,Ivy,Import,,9,,,,,,,,,,",
+            "x,not,a user"})
+        Using w As New DbWindow(oFix, Sub(oDB) SeedUser(oDB, 13, "Old"))
+            w.Dialogs.OnDialog = Sub(oDialog) ChooseFile(oDialog, sFile)
+            w.Ctl(Of MenuItem)("MenuImport").PerformClick()
+            Dim oRow As DataRow = w.Rows("SELECT * FROM Users_Mod WHERE UserID=12")(0)
+            Assert.Equal({"Ian", "Import"}, {oRow("UserFName"), oRow("UserLName")})
+            Assert.Equal({5555, 3, 2}, {CInt(oRow("UserPIN")), CInt(oRow("UserAccessLevel")), CInt(oRow("DeptID"))})
+            Assert.True(CBool(oRow("CardAccessFlag")))
+            Assert.Equal(CInt(KW_DB_Mgr.DBModType.AddNew), CInt(oRow("ModType")))
+            Assert.Equal({"Lab 9", "Ext 42"}, {w.Rows("SELECT Field1 FROM UsersInfo WHERE UID=12")(0)(0), w.Rows("SELECT Field2 FROM UsersInfo WHERE UID=12")(0)(0)})
+            ' An existing user is updated; empty PIN and a level above 5 take their defaults.
+            oRow = w.Rows("SELECT * FROM Users_Mod WHERE UserID=13")(0)
+            Assert.Equal({"Ivy", "9999", "4", "3"}, {oRow("UserFName"), CStr(oRow("UserPIN")), CStr(oRow("UserAccessLevel")), CStr(oRow("ModType"))})
+            Assert.Equal(2, w.Rows("SELECT * FROM Users_Mod").Count)
+            Assert.Contains("0012", w.Texts("lvwUser"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ImportCardData_FromCsv_ConfirmSkipConfirmAll()
+        Dim sFile As String = IO.Path.Combine(oFix.ConfigPath, "cards.csv")
+        IO.File.WriteAllLines(sFile, {"UID,Card,Facility", "20,100,5", "21,101,5", "99,102,5", "22,103,5"})
+        Using w As New DbWindow(oFix, Sub(oDB)
+                                          For i As Integer = 20 To 22
+                                              oDB.StoreUser(New DB_User_Record With {.mUserID = i, .mUserFName = "C" & i, .mUserPIN = 1, .mUserAccessLevel = 2,
+                                                  .mBiometricAccessFlag = True, .mBiometric_PC_AccessFlag = True, .mUserStartDate = #1/1/1900#, .mUserEndDate = #1/1/1900#}, True)
+                                          Next
+                                      End Sub)
+            w.Dialogs.OnDialog = Sub(oDialog) ChooseFile(oDialog, sFile)
+            w.Ctl(Of MenuItem)("MenuItem3").PerformClick()
+            Dim f As KPImportMain = DbWindow.Open(Of KPImportMain)()
+            DbWindow.Ctl(Of ListBox)(f, "KW_Combo").SelectedItem = "KW1"
+            DbWindow.ClickOn(f, "Search_cmd")
+            Assert.Equal(sFile, DbWindow.Txt(f, "SourcePath_txt").Text)
+            DbWindow.Ctl(Of ComboBox)(f, "CardTypeCombo").SelectedIndex = 1
+            DbWindow.ClickOn(f, "Continue_Cmd")
+            ' User 99 is not in the cabinet: told, and left out.
+            Assert.Single(w.Dialogs.Messages)
+            Assert.Equal("20", DbWindow.Txt(f, "UID_txt").Text)
+            DbWindow.ClickOn(f, "Confirm_Cmd")
+            Assert.Equal("21", DbWindow.Txt(f, "UID_txt").Text)
+            DbWindow.ClickOn(f, "Skip_cmd")
+            DbWindow.Ctl(Of CheckBox)(f, "ConfirmAll_CB").Checked = True
+            DbWindow.ClickOn(f, "Confirm_Cmd")
+            Assert.Empty(Application.OpenForms.OfType(Of KPImportMain))
+
+            Assert.Equal({20, 22}, w.Rows("SELECT UserID FROM Users_Mod ORDER BY UserID").Cast(Of DataRow).Select(Function(r) CInt(r(0))).ToArray())
+            For Each oRow As DataRow In w.Rows("SELECT * FROM Users_Mod")
+                Assert.True(CBool(oRow("CardAccessFlag")))
+                Assert.Equal(26, CInt(oRow("UserCardData9")))
+                Assert.True(CBool(oRow("BiometricAccessFlag")))
+                Assert.True(CBool(oRow("BioPCAccessFlag")))
+            Next
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub BackupRestoreArchive_TheCabinetFile()
+        Using w As New DbWindow(oFix, Sub(oDB) Assert.NotNull(oDB.ExcuteScalar("INSERT INTO Transactions (KWTransactionNo, EventCode) VALUES (1, 5)")))
+            Dim sBackup As String = IO.Path.Combine(oFix.BackupPath, "KW1.Bak")
+            IO.File.Delete(sBackup)
+            w.Ctl(Of MenuItem)("MenuDBBackup").PerformClick()
+            Assert.True(IO.File.Exists(sBackup))
+
+            w.Tab("tbgNotes")
+            w.Ctl(Of TextBox)("txtreason").Text = "After the backup"
+            w.Click("ButReasonAdd")
+            Assert.Equal(1, w.Rows("SELECT * FROM KW_Static WHERE StaticVarID=2").Count)
+            w.Ctl(Of MenuItem)("MenuDBRestore").PerformClick()
+            Assert.Equal(0, w.Rows("SELECT * FROM KW_Static WHERE StaticVarID=2").Count)
+            Assert.Empty(w.Texts("LvwReason"))
+
+            ' Archive: a dated copy, then (answered Yes twice) the transactions emptied and the
+            ' file compacted.
+            w.Ctl(Of MenuItem)("MenuDBArchive").PerformClick()
+            Dim sArchive As String = IO.Path.Combine(oFix.ArchivePath, "KW1", String.Format("{0:MMddyy}01.rpt", Now))
+            Assert.True(IO.File.Exists(sArchive), sArchive)
+            Assert.Equal(0, w.Rows("SELECT * FROM Transactions").Count)
+            Assert.False(IO.File.Exists(IO.Path.Combine(oFix.ConfigPath, "KW1x.mdb")))
+            Dim oArchive As New KW_DB_Mgr
+            IO.File.Copy(sArchive, IO.Path.Combine(oFix.ConfigPath, "Arch.mdb"), True)
+            Assert.True(oArchive.DBini(oFix.ConfigPath, "Arch"))
+            Assert.Equal(1, oArchive.GetReportData("SELECT * FROM Transactions", True).Rows.Count)
+        End Using
+    End Sub
 
     <Fact>
     Public Sub OpenWindow_ListsTheCabinet_AndSwitchesToAnother()
