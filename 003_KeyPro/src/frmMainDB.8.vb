@@ -201,7 +201,7 @@ Partial Public Class frmMainDB
                 If iP.mUserEndDate = #1/1/1900# Then .SubItems(12).Text = "-" Else .SubItems(12).Text = iP.mUserEndDate
 
                 .SubItems(13).Text = iP.mDeptID
-                .SubItems(14).Text = iP.mBiometric_PC_AccessFlag
+                .SubItems(14).Text = ConvertBoolean(iP.mBiometric_PC_AccessFlag)
 
             End With
         End If
