@@ -392,7 +392,7 @@ Partial Public Class frmMainDB
 
 	''' <summary>
 	''' Fills the shared yes/no, SKR and single/dual/triple key strings through gf_Get_GlobalString.
-	''' Nothing in this form calls it.
+	''' Init calls it before the lists are filled.
 	''' </summary>
 	Private Sub loadGlobStrings()
         YesString = gf_Get_GlobalString("2502")
