@@ -263,11 +263,11 @@ Public Class KWAlarm
         mAlarmCancelID = CInt(SCMsg.GetInteger(1))
 
         myAlarmData = CInt(SCMsg.GetInteger(3))
-        ' Date word layout: bits 0-4 day, 5-8 month, 9-14 year. For example, &H2A6F gives day 15,
-        ' month 3, year 21. The year is passed on unchanged.
+        ' Date word layout: bits 0-4 day, 5-8 month, 9-14 year since 2000. For example, &H2A6F
+        ' gives day 15, month 3, year 2021.
         myDay = myAlarmData And &H1F             '0 - 4
         myMonth = (myAlarmData And &H1E0) \ 32   '5 - 8
-        myYear = ((myAlarmData And &H7E00) >> 9) 'Don't drop in year offset or won't convert
+        myYear = ((myAlarmData And &H7E00) >> 9) + 2000
 
         myAlarmData = CInt(SCMsg.GetInteger(5))
         ' Time word layout: bits 0-4 second, 5-10 minute, 11-15 hour. The second field holds only

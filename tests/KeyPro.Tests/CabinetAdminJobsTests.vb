@@ -1,0 +1,263 @@
+Imports System.Diagnostics
+Imports System.Linq
+Imports System.Net
+Imports System.Net.Sockets
+Imports System.Reflection
+Imports KeyPro
+
+''' <summary>
+''' The cabinet's administration and data jobs run as the program runs them: SCM_ControlMgr (set up
+''' as frmMain sets it up) starts each job for cabinet KW1, configured for LAN at 127.0.0.1 and the
+''' port of a KeyWatcher stand-in started for each test (stubs/KeyWatcher, its own process, so each
+''' test has a fresh cabinet). The windows the jobs open are answered from a timer as a user would.
+''' </summary>
+Public Class CabinetAdminJobsTests
+    Implements IDisposable
+
+    Private Const SERIAL As String = "654321"
+    Private ReadOnly sConfigPath As String
+    Private ReadOnly sIniFile As String
+    Private ReadOnly yOldIni As Byte()
+    Private oCabinet As Process
+    Private ReadOnly oLog As New Text.StringBuilder
+    Private mPort As Integer
+    Private oMgr As SCM_ControlMgr
+    Private oDB As KW_DB_Mgr
+    Private ReadOnly oDone As New List(Of SCM_ControlMgr.KW_FunctionType)
+    Private oLiveKeyCol As Collection
+    Private ReadOnly oDialogs As New DialogAnswerer
+    Private ReadOnly oSteps As New Queue(Of Tuple(Of Func(Of Boolean), Action))
+    Private ReadOnly oErrors As New List(Of Exception)
+    Private WithEvents oStepTimer As New Timer With {.Interval = 20}
+    Private ReadOnly oInvoker As New Form
+
+    ''' <summary>The cabinet's data (stubs/KeyWatcher data file lines).</summary>
+    Private ReadOnly aCabinet As String() = {
+        "serial " & SERIAL,
+        "user 7 1234 1 Ann Smith",
+        "user 8 5678 2 Bob Jones",
+        "key 1 Van 1 1",
+        "key 2 Truck 1 2 out 8",
+        "key 3 Boat 2 1",
+        "group 1 Fleet 1 2",
+        "tz 1 Day 8 17",
+        "alarm 7 2 1 2",
+        "alarm 3 3 2 1",
+        "alarm 14 0 2 0"}
+
+    Public Sub New()
+        sConfigPath = IO.Path.Combine(IO.Path.GetTempPath(), "kpadm" & Guid.NewGuid().ToString("N"))
+        IO.Directory.CreateDirectory(sConfigPath)
+        sIniFile = IO.Path.Combine(Application.StartupPath, "Key-Pro.ini")
+        If IO.File.Exists(sIniFile) Then
+            yOldIni = IO.File.ReadAllBytes(sIniFile)
+            IO.File.Delete(sIniFile)
+        End If
+        Dim oIni As New IniMgr(sIniFile)
+        oIni.SetKeyValue("Key-Pro", "MainConfigPath", sConfigPath)
+        oIni.SetKeyValue("Key-Pro", "DBBackupPath", sConfigPath)
+        oIni.SetKeyValue("Key-Pro", "DBArchivePath", sConfigPath)
+        oIni.SetKeyValue("Key-Pro", "PCID", "4711")
+        Kpi("KW_Info", "KW_Name", "KW1")
+        Kpi("KW_Info", "KW_SN", SERIAL)
+        Kpi("KW_Info", "ConnectType", CStr(CInt(KWConnectionModeType.LAN)))
+        Kpi("LAN", "IPAdr", "127.0.0.1")
+        IO.File.Copy(IO.Path.Combine(IO.Path.GetDirectoryName(GetType(SCM_ControlMgr).Assembly.Location), "TemplateDB.mdb"),
+                     IO.Path.Combine(sConfigPath, "KW1.mdb"))
+        Dim h As IntPtr = oInvoker.Handle
+        oStepTimer.Start()
+    End Sub
+
+    Private Sub Kpi(ByVal sSection As String, ByVal sKey As String, ByVal sValue As String, Optional ByVal sKW As String = "KW1")
+        Dim oKpi As New IniMgr(IO.Path.Combine(sConfigPath, sKW & ".kpi"))
+        oKpi.SetKeyValue(sSection, sKey, sValue)
+    End Sub
+
+    Private Function KpiValue(ByVal sSection As String, ByVal sKey As String) As String
+        Return New IniMgr(IO.Path.Combine(sConfigPath, "KW1.kpi")).GetKeyValue(sSection, sKey, "")
+    End Function
+
+    ''' <summary>Starts the stand-in with the cabinet's data on a free port and points KW1 at it.</summary>
+    Private Sub StartCabinet(Optional ByVal aData As String() = Nothing)
+        Dim L As New TcpListener(IPAddress.Loopback, 0)
+        L.Start()
+        mPort = CType(L.LocalEndpoint, IPEndPoint).Port
+        L.Stop()
+        Dim sData As String = IO.Path.Combine(sConfigPath, "cabinet.txt")
+        IO.File.WriteAllLines(sData, If(aData, aCabinet))
+        Dim sExe As String = IO.Path.Combine(IO.Path.GetDirectoryName(GetType(CabinetAdminJobsTests).Assembly.Location), "KeyWatcher.exe")
+        oCabinet = New Process
+        oCabinet.StartInfo = New ProcessStartInfo("mono", """" & sExe & """ " & mPort & " """ & sData & """") With {
+            .UseShellExecute = False, .RedirectStandardOutput = True}
+        AddHandler oCabinet.OutputDataReceived, Sub(s, e)
+                                                    SyncLock oLog
+                                                        oLog.AppendLine(e.Data)
+                                                    End SyncLock
+                                                End Sub
+        oCabinet.Start()
+        oCabinet.BeginOutputReadLine()
+        Dim Until As Date = Now.AddSeconds(10)
+        Do Until CabinetLog().Contains("listening")
+            Assert.True(Now < Until, "the stand-in did not start")
+            Threading.Thread.Sleep(20)
+        Loop
+        Kpi("LAN", "RemotePort", CStr(mPort))
+    End Sub
+
+    Private Function CabinetLog() As String
+        SyncLock oLog
+            Return oLog.ToString
+        End SyncLock
+    End Function
+
+    ''' <summary>The controller as frmMain sets it up: the database manager on the cabinet folder, then Init.</summary>
+    Private Sub NewMgr()
+        oDB = New KW_DB_Mgr
+        oDB.init(sConfigPath)
+        oMgr = New SCM_ControlMgr
+        AddHandler oMgr.KWFunctionComplete, Sub(F As SCM_ControlMgr.KW_FunctionType) oDone.Add(F)
+        AddHandler oMgr.LiveKeyData, Sub(C As Collection) oLiveKeyCol = C
+        oMgr.Init(oDB, False, 0)
+    End Sub
+
+#Region "The user's side"
+    ''' <summary>When Cond holds, Act runs from the message loop (so a job it starts runs there, not in the timer).</summary>
+    Private Sub WhenThen(ByVal Cond As Func(Of Boolean), ByVal Act As Action)
+        oSteps.Enqueue(Tuple.Create(Cond, Act))
+    End Sub
+
+    Private Sub oStepTimer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles oStepTimer.Tick
+        Try
+            If oSteps.Count > 0 AndAlso oSteps.Peek.Item1.Invoke() Then
+                Dim Act As Action = oSteps.Dequeue.Item2
+                oInvoker.BeginInvoke(New MethodInvoker(Sub()
+                                                           Try
+                                                               Act()
+                                                           Catch ex As Exception
+                                                               oErrors.Add(ex)
+                                                           End Try
+                                                       End Sub))
+            End If
+        Catch ex As Exception
+            oErrors.Add(ex)
+        End Try
+    End Sub
+
+    Private Shared Function Shown(Of T As Form)() As T
+        Return Application.OpenForms.OfType(Of T).FirstOrDefault(Function(f) f.Visible)
+    End Function
+
+    Private Shared Function Ctl(Of T)(ByVal oOwner As Object, ByVal sName As String) As T
+        Return DbWindow.Ctl(Of T)(oOwner, sName)
+    End Function
+
+    Private Shared Sub Click(ByVal oForm As Form, ByVal sButton As String)
+        Ctl(Of Button)(oForm, sButton).PerformClick()
+    End Sub
+
+    ''' <summary>The cabinet logon window: user ID and PIN typed, OK.</summary>
+    Private Sub LogOn(ByVal UID As Integer, ByVal PIN As Integer)
+        WhenThen(Function() Shown(Of frmLogin)() IsNot Nothing,
+                 Sub()
+                     Dim F As frmLogin = Shown(Of frmLogin)()
+                     Ctl(Of TextBox)(F, "UID_txt").Text = CStr(UID)
+                     Ctl(Of TextBox)(F, "UPIN_txt").Text = CStr(PIN)
+                     Click(F, "OK_Cmd")
+                 End Sub)
+    End Sub
+
+    ''' <summary>Starts the job as its window does and waits until the controller reports it complete.</summary>
+    Private Sub Run(ByVal KWFunction As SCM_ControlMgr.KW_FunctionType, Optional ByVal Seconds As Integer = 30)
+        oDone.Clear()
+        oMgr.SCM_FunctionStart("KW1", KWFunction)
+        WaitDone(Seconds)
+    End Sub
+
+    Private Sub WaitDone(Optional ByVal Seconds As Integer = 30)
+        Dim Until As Date = Now.AddSeconds(Seconds)
+        Do Until oDone.Count > 0 And oSteps.Count = 0
+            Assert.True(Now < Until, "the job did not end; steps left " & oSteps.Count & vbLf & CabinetLog())
+            Application.DoEvents()
+            Threading.Thread.Sleep(5)
+        Loop
+        Assert.Empty(oErrors)
+        Assert.False(oMgr.mActiveFunctionFlag)
+    End Sub
+#End Region
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        oStepTimer.Dispose()
+        oDialogs.Dispose()
+        For Each oForm As Form In Application.OpenForms.Cast(Of Form).ToList()
+            For Each sFlag As String In {"mParentShutdownRequest", "mCloseFlag"}
+                Dim F As FieldInfo = oForm.GetType.GetField(sFlag)
+                If F IsNot Nothing Then F.SetValue(oForm, True)
+            Next
+            oForm.Close()
+            oForm.Dispose()
+        Next
+        oInvoker.Dispose()
+        Application.DoEvents()
+        If oCabinet IsNot Nothing Then
+            If Not oCabinet.HasExited Then oCabinet.Kill()
+            oCabinet.WaitForExit(2000)
+        End If
+        If yOldIni Is Nothing Then IO.File.Delete(sIniFile) Else IO.File.WriteAllBytes(sIniFile, yOldIni)
+        Try
+            IO.Directory.Delete(sConfigPath, True)
+        Catch ex As IO.IOException
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Identify_ShowsSerialAndRevisions_CloseLogsOffTheBackDoor()
+        StartCabinet()
+        NewMgr()
+        Dim aShown As String() = Nothing
+        WhenThen(Function() Shown(Of frmIdentify)() IsNot Nothing,
+                 Sub()
+                     Dim F As frmIdentify = Shown(Of frmIdentify)()
+                     aShown = {"SN_txt", "SoftRevtxt", "CPRevtxt", "LangRevtxt", "LangTypetxt"}.Select(Function(s) Ctl(Of TextBox)(F, s).Text).ToArray
+                     Click(F, "Close_Cmd")
+                 End Sub)
+        Run(SCM_ControlMgr.KW_FunctionType.IDENTIFY)
+        Assert.Equal({SERIAL, "SIM 1.0", "1:0", "01.00", "ENG "}, aShown)
+        Assert.Contains("BD BD_LOGOFF(0)", CabinetLog())
+        Assert.Empty(oDialogs.Messages)
+    End Sub
+
+    Private Shared Function Rows(ByVal oList As ListView) As String()
+        Return oList.Items.Cast(Of ListViewItem).Select(Function(i) String.Join("|", i.SubItems.Cast(Of ListViewItem.ListViewSubItem).Select(Function(x) x.Text))).ToArray
+    End Function
+
+    <Fact>
+    Public Sub Alarms_ListedCancelledListedAgain()
+        StartCabinet()
+        NewMgr()
+        Dim aBefore, aAfter As String() : aBefore = Nothing : aAfter = Nothing
+        LogOn(7, 1234)
+        WhenThen(Function() Shown(Of frmAlarmView)() IsNot Nothing,
+                 Sub()
+                     Dim oList As ListView = Ctl(Of ListView)(Shown(Of frmAlarmView)(), "AlmListView")
+                     aBefore = Rows(oList)
+                     For Each oItem As ListViewItem In oList.Items
+                         oItem.Selected = (oItem.Text <> "2")
+                     Next
+                     Click(Shown(Of frmAlarmView)(), "CancelAlmCmd")
+                 End Sub)
+        WhenThen(Function() Shown(Of frmAlarmView)() IsNot Nothing AndAlso Ctl(Of ListView)(Shown(Of frmAlarmView)(), "AlmListView").Items.Count = 1,
+                 Sub()
+                     aAfter = Rows(Ctl(Of ListView)(Shown(Of frmAlarmView)(), "AlmListView"))
+                     Click(Shown(Of frmAlarmView)(), "CloseCmd")
+                 End Sub)
+        Run(SCM_ControlMgr.KW_FunctionType.ALARM)
+        ' ID, alarm, date and time (this year), box, slot, key; by alarm type.
+        Assert.Equal({"2|Key Not Taken", "1|AC Power Loss", "3|Slave Battery Test Failed"}, aBefore.Select(Function(r) String.Join("|", r.Split("|"c).Take(2))).ToArray)
+        Assert.Equal("1|2|2|", aBefore(1).Split({"|"c}, 4)(3))
+        Assert.All(aBefore, Sub(r) Assert.Equal(Now.Year, CDate(r.Split("|"c)(2)).Year))
+        Assert.Equal({aBefore(0)}, aAfter)
+        Assert.Contains("FD LOGOFF(0)", CabinetLog())
+        Assert.Empty(oDialogs.Messages)
+    End Sub
+
+End Class
