@@ -540,6 +540,7 @@ Public Class frmMain
             KWFunctions_Cmd.Enabled = False
             KWReports_Cmd.Enabled = False
             KWTransactions_Cmd.Enabled = False
+            Scheduler_Cb.Enabled = False
             LogOn_Off_Cmd.Enabled = True
 
             '*** Close opened forms ***
@@ -585,6 +586,7 @@ Public Class frmMain
         KWFunctions_Cmd.Enabled = iSP.GetOptionAvailbility(KP_SecurityMgr.KP_UserSecurityCP.MainTabDefinition.Main_Window, KP_SecurityMgr.KP_UserSecurityCP.TabObjectDefinitions.Main_KWFunction_Cmd)
         KWReports_Cmd.Enabled = iSP.GetOptionAvailbility(KP_SecurityMgr.KP_UserSecurityCP.MainTabDefinition.Main_Window, KP_SecurityMgr.KP_UserSecurityCP.TabObjectDefinitions.Main_KWReports_Cmd)
         KWTransactions_Cmd.Enabled = iSP.GetOptionAvailbility(KP_SecurityMgr.KP_UserSecurityCP.MainTabDefinition.Main_Window, KP_SecurityMgr.KP_UserSecurityCP.TabObjectDefinitions.Main_KWTransactions_Cmd)
+        Scheduler_Cb.Enabled = iSP.GetOptionAvailbility(KP_SecurityMgr.KP_UserSecurityCP.MainTabDefinition.Main_Window, KP_SecurityMgr.KP_UserSecurityCP.TabObjectDefinitions.Main_Sched_Cb)
 
         PWLogin = True
         nText = gf_Get_GlobalString("1009")

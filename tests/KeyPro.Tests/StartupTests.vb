@@ -89,6 +89,27 @@ Public Class StartupTests
     End Sub
 
     <Fact>
+    Public Sub MainWindowButtons_EachOpensItsWindow()
+        FirstRun("Lobby")
+        Dim s As New UiScript
+        Dim sOpened As New List(Of String)
+        For Each p As String() In New String()() {
+                New String() {"KWDB_Cmd", "frmMainDB", ""}, New String() {"KWFunctions_Cmd", "frmKW_Functions", ""},
+                New String() {"KWReports_Cmd", "frmReportMain", ""}, New String() {"KWTransactions_Cmd", "frmTrans", ""},
+                New String() {"KPConfig_Cmd", "frmConfigureKP", "CancelCmd"}, New String() {"KWConfig_Cmd", "frmConfigureKW", "btnCancel"}}
+            Dim sButton As String = p(0), sClose As String = p(2)
+            s.Add("frmMain", Sub(f) Click(f, sButton))
+            s.Add(p(1), Sub(f)
+                            sOpened.Add(f.GetType().Name)
+                            If sClose = "" Then f.Close() Else Click(f, sClose)
+                        End Sub)
+        Next
+        s.Run()
+        Assert.Equal(New String() {"frmMainDB", "frmKW_Functions", "frmReportMain", "frmTrans", "frmConfigureKP", "frmConfigureKW"}, sOpened.ToArray())
+        Assert.Equal("Lobby", s.MainState("KWSelectorCmbo"))
+    End Sub
+
+    <Fact>
     Public Sub FirstRun_Cancelled_EndsTheProgramWithoutConfiguration()
         Dim s As New UiScript
         s.Add("frmConfigureKP", Sub(f) Click(f, "CancelCmd"))
@@ -100,7 +121,7 @@ Public Class StartupTests
     <Fact>
     Public Sub Logon_EnablesTheButtonsOfTheUsersLevel_LogoffDisablesThem()
         FirstRun("Lobby", New String()() {New String() {"Admin", "secret", "1"}, New String() {"Clerk", "pw4", "4"}, New String() {"Keyman", "pw3", "3"}})
-        Dim sButtons As String() = {"KPConfig_Cmd", "KWConfig_Cmd", "KWDB_Cmd", "KWFunctions_Cmd", "KWReports_Cmd", "KWTransactions_Cmd"}
+        Dim sButtons As String() = {"KPConfig_Cmd", "KWConfig_Cmd", "KWDB_Cmd", "KWFunctions_Cmd", "KWReports_Cmd", "KWTransactions_Cmd", "Scheduler_Cb"}
         Dim s As New UiScript
         Dim oLogoff As Dictionary(Of String, Boolean) = Nothing
         Dim oStates As New List(Of Dictionary(Of String, Boolean))
