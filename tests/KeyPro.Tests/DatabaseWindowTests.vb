@@ -502,7 +502,7 @@ Public Class DatabaseWindowTests
             ' Edit: the group opens with its keys; one goes back, another comes in.
             w.Pick("lvwGroups", "007")
             Assert.Equal({"0002", "0004"}, w.Texts("lvwKeyList"))
-            Assert.Equal(DB_Group_Record.GrpReleaseType.GROUP_RELEASE_NEXT_AVAILABLE_KEY, w.Ctl(Of ComboBox)("CombGrpReleaseType").SelectedIndex)
+            Assert.Equal(CInt(DB_Group_Record.GrpReleaseType.GROUP_RELEASE_NEXT_AVAILABLE_KEY), w.Ctl(Of ComboBox)("CombGrpReleaseType").SelectedIndex)
             w.Tick("lvwKeyList", "0004")
             w.Click("cmdRight")
             w.Tick("lvwAvKeys", "0005")
@@ -660,7 +660,7 @@ Public Class DatabaseWindowTests
                                       End Sub)
             w.Tab("tbgReservation")
             ' Over the turn of the year: 30 December to 2 January.
-            Dim dStart As Date = New Date(Today.AddDays(1).Year, 12, 30)
+            Dim dStart As Date = New Date(Today.AddDays(2).Year, 12, 30)
             Reserve(w, dStart.AddHours(9), dStart.AddDays(3).AddHours(11))
             Dim oRow As DataRow = w.Rows("SELECT * FROM Reservations")(0)
             Assert.Equal({1, 7, 9, 11}, {CInt(oRow("RKeyNo")), CInt(oRow("RUserNo")), CInt(oRow("RHrOut")), CInt(oRow("RHrIn"))})
