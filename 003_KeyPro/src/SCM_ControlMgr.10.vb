@@ -233,7 +233,8 @@ Partial Public Class SCM_ControlMgr
 
                     Case FuncSt.PollingForStatus '101
                         ' The first status poll comes 1500 ms after the list is accepted. Later
-                        ' polls use 333 ms.
+                        ' polls use 333 ms, on the window's thread.
+                        oPollingTimer.SynchronizingObject = frm_RemoveKey
                         oPollingTimer.Interval = 1500
                         oPollingTimer.Enabled = True
                         mContinueFlag = False

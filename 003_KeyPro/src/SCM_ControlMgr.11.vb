@@ -193,8 +193,10 @@ Partial Public Class SCM_ControlMgr
 
                     Case FuncSt.StartKeyReturn
                         ' Back-door mode ends here, before the front-door logon. From this
-                        ' point a cancel sends a front-door logoff.
+                        ' point a cancel sends a front-door logoff. The status polls run on the
+                        ' windows' thread.
                         mBD_ModeActive = False
+                        oPollingTimer.SynchronizingObject = frm_KWLogin
 
                         If (mKW_SKR_Flag = True) Then
                             ' OK and Cancel are disabled while the front-door logon and the

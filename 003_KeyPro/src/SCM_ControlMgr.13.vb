@@ -107,7 +107,8 @@ Partial Class SCM_ControlMgr
                     Case FuncSt.PollingForStatus
                         ' The first poll comes 750 ms after the group is accepted. Later polls use
                         ' 333 ms, set in RemoveKeyTmr_OnTimer. The loop exits here, and the timer
-                        ' callbacks drive everything after this point.
+                        ' callbacks drive everything after this point, on the window's thread.
+                        oPollingTimer.SynchronizingObject = frm_RemoveGrp
                         oPollingTimer.Interval = 750
                         oPollingTimer.Enabled = True
                         mContinueFlag = False

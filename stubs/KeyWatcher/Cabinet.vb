@@ -12,11 +12,13 @@
 ' Data file, one item a line (# starts a comment):
 '   serial <number>
 '   user <uid> <pin> <access level> <first name> <last name>
-'   key <key no> <name> <box> <slot> [dual|trip] [out <uid>]
+'   key <key no> <name> <box> <slot> [dual|trip] [out <uid> [due <minutes from now>]]
 '   group <no> <name> <key no> ...
 '   tz <no> <name> <start hour> <end hour>
 '   alarm <alarm type> <key no> <box> <slot>
 '   note <no> <text>
+'   option <setup option byte> <value>    (as frmSetup sets them: 3 return method, 11 SKR ...)
+'   keypad <uid>                          (a user works at the keypad: PC user logons are answered busy)
 Imports System.Linq
 Imports System.Net
 Imports System.Net.Sockets
@@ -61,6 +63,8 @@ Public Module Cabinet
     Dim mTables() As SortedDictionary(Of Integer, Byte()) = Enumerable.Range(0, 5).Select(Function(i) New SortedDictionary(Of Integer, Byte())).ToArray
     Dim mOutBy As New Dictionary(Of Integer, Integer)           ' key no -> user who took it
     Dim mOutSince As New Dictionary(Of Integer, Date)
+    Dim mDueBack As New Dictionary(Of Integer, Date)            ' key no -> when the key out is due back
+    Dim mKeypadBusy As Boolean
     Dim mAlarms As New List(Of Byte())                          ' AUX_GET_ALARM_RECORD_REPLY bytes 1-16
     Dim mNotes As New SortedDictionary(Of Integer, String)
     Dim mReservations As New List(Of Byte())
@@ -176,6 +180,7 @@ Public Module Cabinet
             Case C.FRONTDOOR_PING_NO_REPLY, C.BACKDOOR_PING_NORESPONCE
                 Return Nothing
             Case C.LOGON
+                If mKeypadBusy Then RCmd = C.ERR : Return {3}
                 K = Word(D, 0)
                 If Not mTables(USERS).ContainsKey(K) OrElse Word(mTables(USERS)(K), 2) <> Word(D, 2) OrElse (mTables(USERS)(K)(47) And &H20) <> 0 Then Return {2}
                 mUser = K : mUser2 = -1 : mUser3 = -1 : mBackDoor = False : mEvents.Clear()
@@ -195,6 +200,7 @@ Public Module Cabinet
 
                 ' ----- users 2 and 3, key status
             Case C.CONFIRM_USER_PIN, C.QUERY_MU_LOGIN_4_KEYLIST
+                If mKeypadBusy And Cmd = C.CONFIRM_USER_PIN Then RCmd = C.ERR : Return {3}
                 K = UserByCrc(D, 1)
                 If K < 0 Then Return {2}
                 If Cmd = C.CONFIRM_USER_PIN Then Return {0}
@@ -210,16 +216,17 @@ Public Module Cabinet
                 R.Add(0) : PutWord(R, K)
                 If Not mTables(KEYS).ContainsKey(K) Then
                     R.Add(6)
-                ElseIf mOutBy.ContainsKey(K) = (Cmd = C.GET_USER_KEY_STATUS) Then
-                    R.Add(If(Cmd = C.GET_USER_KEY_STATUS, 5, 1))       ' removing a key that is out, returning one that is in
+                ElseIf Cmd = C.GET_USER_KEY_STATUS Then
+                    R.Add(If(mOutBy.ContainsKey(K), 0, {1, 3, 4}(MultiUser(K))))    ' 0 out (by), 1 in, 3/4 in for 2/3 users
                 Else
-                    R.Add({0, 3, 4}(MultiUser(K)))
+                    R.Add(If(mOutBy.ContainsKey(K), ReturnStatus(K), 1))             ' returning a key that is in: 1
                 End If
                 PutWord(R, If(mOutBy.ContainsKey(K), mOutBy(K), 0))
             Case C.GET_SKR23_STATUS
                 R.Add(0) : R.Add(0)
                 For i = 7 To D.Length - 2 Step 2
-                    PutWord(R, Word(D, i)) : R.Add(0)                  ' no return violation
+                    K = Word(D, i)
+                    PutWord(R, K) : R.Add(If(mOutBy.ContainsKey(K) AndAlso mTables(KEYS).ContainsKey(K), ReturnStatus(K), 0))
                 Next
             Case C.GET_KEY_RETURN_MODE
                 R = New List(Of Byte) From {CByte({2, 1, 3}(mOptions(3) Mod 3)), CByte(MaxBox()), CByte(If(mOptions(11) <> 0, 1, 0))}
@@ -229,20 +236,21 @@ Public Module Cabinet
                 mEvents.Clear()
             Case C.REMOVE_KEY_LIST
                 mUser2 = UserByCrc(D, 0) : mUser3 = UserByCrc(D, 4)
-                Return ReleaseKeys(Enumerable.Range(0, (D.Length - 9) \ 4).Select(Function(n) Word(D, 9 + 4 * n)))
+                Return ReleaseKeys(Enumerable.Range(0, (D.Length - 9) \ 4).ToDictionary(Function(n) Word(D, 9 + 4 * n), Function(n) Word(D, 11 + 4 * n)))
             Case C.REMOVE_GROUP_DATA
                 If Not mTables(GROUPS).ContainsKey(D(0)) Then Return {1}
                 Dim G() As Byte = mTables(GROUPS)(D(0))
-                Return ReleaseKeys(Enumerable.Range(0, 100).Select(Function(n) Word(G, 17 + 2 * n)).Where(Function(n) n > 0))
+                Return ReleaseKeys(Enumerable.Range(0, 100).Select(Function(n) Word(G, 17 + 2 * n)).Where(Function(n) n > 0).ToDictionary(Function(n) n, Function(n) 0))
             Case C.RETURN_KEY_AUTO_KEY_CT, C.RETURN_KEY_MANUAL_BOXNO, C.RETURN_KEY_LIST
-                Dim KeyList As IEnumerable(Of Integer) = Enumerable.Range(0, (D.Length - 1) \ 4).Select(Function(n) Word(D, 1 + 4 * n)).ToList
+                Dim Notes As Dictionary(Of Integer, Integer) = Enumerable.Range(0, (D.Length - 1) \ 4).ToDictionary(Function(n) Word(D, 1 + 4 * n), Function(n) Word(D, 3 + 4 * n))
+                Dim KeyList As IEnumerable(Of Integer) = Notes.Keys.ToList
                 ' Without a list the user puts back his keys: any D(0) of them, or those of box D(0).
                 If Not KeyList.Any And Cmd = C.RETURN_KEY_AUTO_KEY_CT Then KeyList = mOutBy.Keys.OrderBy(Function(n) If(mOutBy(n) = mUser, 0, 1)).Take(D(0)).ToList
                 If Not KeyList.Any And Cmd = C.RETURN_KEY_MANUAL_BOXNO Then KeyList = mOutBy.Keys.Where(Function(n) mOutBy(n) = mUser And mTables(KEYS)(n)(36) = D(0)).ToList
                 For Each K In KeyList
                     If mOutBy.ContainsKey(K) Then
-                        KeyTrans({EV_RETURN, 37, 39}(MultiUser(K)), K, 0)
-                        mOutBy.Remove(K)
+                        KeyTrans({EV_RETURN, 37, 39}(MultiUser(K)), K, If(Notes.ContainsKey(K), Notes(K), 0))
+                        mOutBy.Remove(K) : mDueBack.Remove(K)
                         mEvents.Enqueue(KeyEvent(K))
                     End If
                 Next
@@ -409,15 +417,15 @@ Public Module Cabinet
     End Function
 
     ''' <summary>
-    ''' Opens the slots of the keys the user (with users 2 and 3 for dual and triple keys) may take:
-    ''' each taken key is logged and reported by the next status polls. Byte 1 = 72 with the count
+    ''' Opens the slots of the keys (key no -> note ID) the user (with users 2 and 3 for dual and triple
+    ''' keys) may take: each taken key is logged with its note and reported by the next status polls. Byte 1 = 72 with the count
     ''' when some of the keys could not be given out.
     ''' </summary>
-    Function ReleaseKeys(ByVal KeyList As IEnumerable(Of Integer)) As Byte()
+    Function ReleaseKeys(ByVal KeyList As Dictionary(Of Integer, Integer)) As Byte()
         Dim Refused As Integer
-        For Each K In KeyList.ToList
+        For Each K In KeyList.Keys
             If mTables(KEYS).ContainsKey(K) AndAlso Not mOutBy.ContainsKey(K) AndAlso {True, mUser2 >= 0, mUser3 >= 0}(MultiUser(K)) AndAlso (MultiUser(K) < 2 Or mUser2 >= 0) Then
-                KeyTrans({EV_REMOVE, 32, 34}(MultiUser(K)), K, 0)
+                KeyTrans({EV_REMOVE, 32, 34}(MultiUser(K)), K, KeyList(K))
                 mOutBy(K) = mUser : mOutSince(K) = Clock()
                 mEvents.Enqueue(KeyEvent(K))
             Else
@@ -425,6 +433,11 @@ Public Module Cabinet
             End If
         Next
         Return If(Refused > 0, New Byte() {0, 72, CByte(Refused)}, New Byte() {0, 0})
+    End Function
+
+    ''' <summary>A key out being returned: 11 (returned past due) after its due time, else 0, 3 or 4 by its users.</summary>
+    Function ReturnStatus(ByVal K As Integer) As Integer
+        Return If(mDueBack.ContainsKey(K) AndAlso Clock() > mDueBack(K), 11, {0, 3, 4}(MultiUser(K)))
     End Function
 
     Function KeyEvent(ByVal K As Integer) As Byte()
@@ -548,6 +561,7 @@ Public Module Cabinet
                     Rec(36) = CByte(W(3)) : Rec(37) = CByte(W(4))
                     Rec(27) = CByte(If(W.Contains("trip"), 2, If(W.Contains("dual"), 1, 0)))
                     If Array.IndexOf(W, "out") > 0 Then mOutBy(N) = CInt(W(Array.IndexOf(W, "out") + 1)) : mOutSince(N) = Date.Now
+                    If Array.IndexOf(W, "due") > 0 Then mDueBack(N) = Date.Now.AddMinutes(CInt(W(Array.IndexOf(W, "due") + 1)))
                     mTables(KEYS)(N) = Rec
                 Case "group"                                        ' no name keys...
                     Rec = New Byte(RecLen(GROUPS) - 1) {}
@@ -567,6 +581,10 @@ Public Module Cabinet
                     mAlarms.Add(A.ToArray) : mNextAlarmID += 1
                 Case "note"
                     mNotes(N) = String.Join(" ", W.Skip(2))
+                Case "option"
+                    mOptions(N) = CByte(W(2))
+                Case "keypad"
+                    mKeypadBusy = True
             End Select
         Next
     End Sub
