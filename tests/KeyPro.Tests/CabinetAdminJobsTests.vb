@@ -30,6 +30,8 @@ Public Class CabinetAdminJobsTests
     Private ReadOnly oErrors As New List(Of Exception)
     Private WithEvents oStepTimer As New Timer With {.Interval = 20}
     Private ReadOnly oInvoker As New Form
+    Private mDeadline As Date
+    Private mActing As Boolean
 
     ''' <summary>The cabinet's data (stubs/KeyWatcher data file lines).</summary>
     Private ReadOnly aCabinet As String() = {
@@ -127,15 +129,26 @@ Public Class CabinetAdminJobsTests
     End Sub
 
     Private Sub oStepTimer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles oStepTimer.Tick
+        ' A job that hangs in a window of its own is ended by closing every window, so the test fails, not hangs.
+        If mDeadline <> Date.MinValue AndAlso Now > mDeadline Then
+            mDeadline = Date.MinValue
+            oErrors.Add(New TimeoutException("the job did not end; steps left " & oSteps.Count & "; windows " &
+                        String.Join(",", Application.OpenForms.Cast(Of Form).Where(Function(f) f.Visible).Select(Function(f) f.Name)) & vbLf & CabinetLog()))
+            oSteps.Clear()
+            CloseAll()
+        End If
         Try
-            If oSteps.Count > 0 AndAlso oSteps.Peek.Item1.Invoke() Then
+            ' One step at a time: a user's click returns once the job has dealt with it.
+            If Not mActing AndAlso oSteps.Count > 0 AndAlso oSteps.Peek.Item1.Invoke() Then
                 Dim Act As Action = oSteps.Dequeue.Item2
+                mActing = True
                 oInvoker.BeginInvoke(New MethodInvoker(Sub()
                                                            Try
                                                                Act()
                                                            Catch ex As Exception
                                                                oErrors.Add(ex)
                                                            End Try
+                                                           mActing = False
                                                        End Sub))
             End If
         Catch ex As Exception
@@ -151,8 +164,15 @@ Public Class CabinetAdminJobsTests
         Return DbWindow.Ctl(Of T)(oOwner, sName)
     End Function
 
+    ''' <summary>Clicks a button, first showing the tab page it is on.</summary>
     Private Shared Sub Click(ByVal oForm As Form, ByVal sButton As String)
-        Ctl(Of Button)(oForm, sButton).PerformClick()
+        Dim oButton As Button = Ctl(Of Button)(oForm, sButton)
+        Dim oParent As Control = oButton.Parent
+        Do Until oParent Is Nothing
+            If TypeOf oParent Is TabPage Then CType(oParent.Parent, TabControl).SelectedTab = CType(oParent, TabPage)
+            oParent = oParent.Parent
+        Loop
+        oButton.PerformClick()
     End Sub
 
     ''' <summary>The cabinet logon window: user ID and PIN typed, OK.</summary>
@@ -167,35 +187,38 @@ Public Class CabinetAdminJobsTests
     End Sub
 
     ''' <summary>Starts the job as its window does and waits until the controller reports it complete.</summary>
-    Private Sub Run(ByVal KWFunction As SCM_ControlMgr.KW_FunctionType, Optional ByVal Seconds As Integer = 30)
+    Private Sub Run(ByVal KWFunction As SCM_ControlMgr.KW_FunctionType, Optional ByVal Seconds As Integer = 20)
         oDone.Clear()
+        mDeadline = Now.AddSeconds(Seconds)
         oMgr.SCM_FunctionStart("KW1", KWFunction)
-        WaitDone(Seconds)
+        WaitDone()
     End Sub
 
-    Private Sub WaitDone(Optional ByVal Seconds As Integer = 30)
-        Dim Until As Date = Now.AddSeconds(Seconds)
-        Do Until oDone.Count > 0 And oSteps.Count = 0
-            Assert.True(Now < Until, "the job did not end; steps left " & oSteps.Count & vbLf & CabinetLog())
+    Private Sub WaitDone()
+        Do Until (oDone.Count > 0 And oSteps.Count = 0) Or oErrors.Count > 0
             Application.DoEvents()
             Threading.Thread.Sleep(5)
         Loop
+        mDeadline = Date.MinValue
         Assert.Empty(oErrors)
         Assert.False(oMgr.mActiveFunctionFlag)
     End Sub
-#End Region
 
-    Public Sub Dispose() Implements IDisposable.Dispose
-        oStepTimer.Dispose()
-        oDialogs.Dispose()
+    Private Shared Sub CloseAll()
         For Each oForm As Form In Application.OpenForms.Cast(Of Form).ToList()
             For Each sFlag As String In {"mParentShutdownRequest", "mCloseFlag"}
                 Dim F As FieldInfo = oForm.GetType.GetField(sFlag)
                 If F IsNot Nothing Then F.SetValue(oForm, True)
             Next
             oForm.Close()
-            oForm.Dispose()
         Next
+    End Sub
+#End Region
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        oStepTimer.Dispose()
+        oDialogs.Dispose()
+        CloseAll()
         oInvoker.Dispose()
         Application.DoEvents()
         If oCabinet IsNot Nothing Then
@@ -257,6 +280,59 @@ Public Class CabinetAdminJobsTests
         Assert.All(aBefore, Sub(r) Assert.Equal(Now.Year, CDate(r.Split("|"c)(2)).Year))
         Assert.Equal({aBefore(0)}, aAfter)
         Assert.Contains("FD LOGOFF(0)", CabinetLog())
+        Assert.Empty(oDialogs.Messages)
+    End Sub
+
+    ''' <summary>What the setup window shows: serial, date, line 1, card reader type, door sensor list.</summary>
+    Private Shared Function SetupShows(ByVal F As frmSetup) As String
+        Dim sType As String = {"CR_T0", "CR_T1", "CR_T2", "CR_T3", "CR_T4", "CR_T5", "CR_T6", "CR_T7"}.FirstOrDefault(Function(c) Ctl(Of RadioButton)(F, c).Checked)
+        Return String.Join("|", Ctl(Of Label)(F, "KWSN_lbl").Text, Ctl(Of MonthCalendar)(F, "KWDayCalander").SelectionStart.ToString("yyyy-MM-dd"),
+                           Ctl(Of TextBox)(F, "Line1").Text.Trim(ChrW(0), " "c), Ctl(Of CheckBox)(F, "CardReader_CB").Checked & sType,
+                           String.Join(",", Ctl(Of ListBox)(F, "SlaveSettings_LB").Items.Cast(Of Object).Select(Function(o) o.ToString)))
+    End Function
+
+    <Fact>
+    Public Sub Setup_ReadsClockAndOptions_SetsTimeDateCardReaderDoorSensorOptions_CloseEndsSession()
+        StartCabinet()
+        NewMgr()
+        Dim sFirst As String = Nothing, sSecond As String = Nothing
+        LogOn(7, 1234)
+        WhenThen(Function() Shown(Of frmSetup)() IsNot Nothing,
+                 Sub()
+                     Dim F As frmSetup = Shown(Of frmSetup)()
+                     sFirst = SetupShows(F)
+                     Ctl(Of MonthCalendar)(F, "KWDayCalander").SetDate(New Date(2027, 3, 4))
+                     Ctl(Of DateTimePicker)(F, "KW_Time").Value = New Date(2027, 3, 4, 10, 20, 30)
+                     ' Each click returns once the cabinet has answered.
+                     Click(F, "UpdateTimeDateCmd")
+                     Ctl(Of CheckBox)(F, "CardReader_CB").Checked = True
+                     Ctl(Of RadioButton)(F, "CR_T3").Checked = True
+                     Click(F, "UpdateCR_Cmd")
+                     Ctl(Of TextBox)(F, "BoxIDTXT").Text = "2"
+                     Ctl(Of RadioButton)(F, "Door_Enable_Rad").Checked = True
+                     Click(F, "UpdateDoorSensorCmd")
+                 End Sub)
+        ' The door sensor list is read again once the cabinet reports the change done.
+        WhenThen(Function() Ctl(Of Button)(Shown(Of frmSetup)(), "UpdateDoorSensorCmd").Enabled,
+                 Sub()
+                     Dim F As frmSetup = Shown(Of frmSetup)()
+                     Ctl(Of TextBox)(F, "Line1").Text = "HELLO"
+                     Ctl(Of CheckBox)(F, "CardReader_CB").Checked = True
+                     Click(F, "UpdateCmd")
+                 End Sub)
+        WhenThen(Function() Shown(Of frmSetup)() IsNot Nothing, Sub() Click(Shown(Of frmSetup)(), "CloseCmd"))
+        Run(SCM_ControlMgr.KW_FunctionType.SETUP)
+        Assert.Empty(Application.OpenForms.OfType(Of frmSetup))
+
+        LogOn(7, 1234)
+        WhenThen(Function() Shown(Of frmSetup)() IsNot Nothing,
+                 Sub()
+                     sSecond = SetupShows(Shown(Of frmSetup)())
+                     Click(Shown(Of frmSetup)(), "CloseCmd")
+                 End Sub)
+        Run(SCM_ControlMgr.KW_FunctionType.SETUP)
+        Assert.Equal(SERIAL & "|" & Today.ToString("yyyy-MM-dd") & "|KEYWATCHER|False|Box #1<Disabled>,Box #2<Disabled>", sFirst)
+        Assert.Equal(SERIAL & "|2027-03-04|HELLO|TrueCR_T3|Box #1<Disabled>,Box #2<Enabled>", sSecond)
         Assert.Empty(oDialogs.Messages)
     End Sub
 
