@@ -336,4 +336,22 @@ Public Class CabinetAdminJobsTests
         Assert.Empty(oDialogs.Messages)
     End Sub
 
+
+    <Fact>
+    Public Sub LiveKeyReports_InUseInventoryKeyAndAlarmStatus_HandedOnAsCollections()
+        StartCabinet()
+        NewMgr()
+        Run(SCM_ControlMgr.KW_FunctionType.LIVEKEY_INUSE_REPORT)
+        Assert.Equal({"2 1 8"}, oLiveKeyCol.Cast(Of LiveKeyInfo).Select(Function(k) k.mKeyNo & " " & k.mBoxNo & " " & k.mUserID_1).ToArray)
+        Run(SCM_ControlMgr.KW_FunctionType.LIVEKEY_INVENTORY_REPORT)
+        Assert.Equal({"1 1 1", "3 2 1"}, oLiveKeyCol.Cast(Of LiveKeyInfo).Select(Function(k) k.mKeyNo & " " & k.mBoxNo & " " & k.mSlotNo).ToArray)
+        Run(SCM_ControlMgr.KW_FunctionType.LIVEKEY_AND_ALARM_REPORT)
+        ' Each key (in, or out and by whom) then each alarm.
+        Assert.Equal({"1 in 0", "2 out 8", "3 in 0", "alarm 7 key 2", "alarm 3 key 3", "alarm 14 key 0"},
+                     oLiveKeyCol.Cast(Of LiveKey_n_AlarmPacket).Select(Function(k) If(k.mAlarmRecordFlag, "alarm " & k.mAlarmID & " key " & k.mKeyNo,
+                                                                                      k.mKeyNo & If(k.mKeyIN_Flag, " in ", " out ") & k.mUserID_1)).ToArray)
+        Assert.Empty(Application.OpenForms.OfType(Of frmLiveKeyPleaseWait))
+        Assert.Empty(oDialogs.Messages)
+    End Sub
+
 End Class
