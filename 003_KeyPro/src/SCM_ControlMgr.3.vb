@@ -41,7 +41,8 @@ Partial Public Class SCM_ControlMgr
         oSCM.Disconnect()
 
         'We need to Increment Transaction counter at this point.  This ensures that Transactions that are Captured will not be recaptured.
-        oKWConfigMgr.SetLastKWTransactionID(mActiveKW, oSCM_UL_TransBot.mBotLastTransID)
+        ' Only once the bot has stored them: a run that failed before has no last ID (0).
+        If oSCM_UL_TransBot.mBotLastTransID > 0 Then oKWConfigMgr.SetLastKWTransactionID(mActiveKW, oSCM_UL_TransBot.mBotLastTransID)
 
         'Email Alarm Notification Process
         If oKWConfigMgr.KW_Info.mEmailAlarmConfigFlag = True Then

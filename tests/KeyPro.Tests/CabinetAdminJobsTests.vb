@@ -1,3 +1,4 @@
+Imports System.Data
 Imports System.Diagnostics
 Imports System.Linq
 Imports System.Net
@@ -64,6 +65,7 @@ Public Class CabinetAdminJobsTests
         Kpi("KW_Info", "KW_SN", SERIAL)
         Kpi("KW_Info", "ConnectType", CStr(CInt(KWConnectionModeType.LAN)))
         Kpi("LAN", "IPAdr", "127.0.0.1")
+        Kpi("KW_Info", "MaxCommErrCt", "10")
         IO.File.Copy(IO.Path.Combine(IO.Path.GetDirectoryName(GetType(SCM_ControlMgr).Assembly.Location), "TemplateDB.mdb"),
                      IO.Path.Combine(sConfigPath, "KW1.mdb"))
         Dim h As IntPtr = oInvoker.Handle
@@ -352,6 +354,94 @@ Public Class CabinetAdminJobsTests
                                                                                       k.mKeyNo & If(k.mKeyIN_Flag, " in ", " out ") & k.mUserID_1)).ToArray)
         Assert.Empty(Application.OpenForms.OfType(Of frmLiveKeyPleaseWait))
         Assert.Empty(oDialogs.Messages)
+    End Sub
+
+
+    ''' <summary>A session of the test's own with the cabinet, as the cabinet's keypad user or the PC would have one.</summary>
+    Private Sub CabinetSession(ByVal Session As Action(Of SCM, Func(Of KWMsg)))
+        Dim oSCM As New SCM
+        Dim KW As New KWParams With {.mSerial = SERIAL, .mConnectionType = KWConnectionModeType.LAN, .mIpAddress = "127.0.0.1", .mIPRemotePort = mPort}
+        Assert.Equal(1, oSCM.ConnectKW(KW, New KeyProParams))
+        Session(oSCM, Function()
+                          Dim Until As Date = Now.AddSeconds(5)
+                          Do Until oSCM.mValidMsgFlag Or Now > Until
+                              Threading.Thread.Sleep(2)
+                          Loop
+                          oSCM.mValidMsgFlag = False
+                          Return oSCM.mRx_Msg
+                      End Function)
+        oSCM.Disconnect()
+    End Sub
+
+    Private Function DBRows(ByVal sSQL As String) As String()
+        Dim oRead As New KW_DB_Mgr
+        Assert.True(oRead.DBini(sConfigPath, "KW1"))
+        Return oRead.GetReportData(sSQL, True).Rows.Cast(Of DataRow).Select(Function(r) String.Join("|", r.ItemArray)).ToArray
+    End Function
+
+    <Fact>
+    Public Sub CollectTransactions_ByHand_RowsStored_LastIndexKept_AlarmMailed()
+        StartCabinet()
+        ' At the cabinet: user 7 logs on and cancels alarm 1.
+        CabinetSession(Sub(oSCM, Reply)
+                           oSCM.LogOn(7, 1234)
+                           Reply()
+                           Dim Msg As New KWMsg With {.mCommand = KWMsg.Cmds.AUX_CANCEL_ALARM_LIST_REQ, .mMsgSize = 2}
+                           Msg(1) = 1
+                           oSCM.Send_KW_Msg(Msg, True)
+                           Reply()
+                           oSCM.LogOff()
+                           Reply()
+                       End Sub)
+        Dim aMail As New List(Of String)
+        Dim sHost As String = "127.0." & New Random().Next(1, 250) & "." & New Random().Next(2, 250)
+        Dim oSink As TcpListener = CType(GetType(ReportTests).GetMethod("SmtpSink", BindingFlags.NonPublic Or BindingFlags.Static).Invoke(Nothing, New Object() {sHost, aMail}), TcpListener)
+        Try
+            Kpi("AutomatedAlert", "EmailAlert", "TRUE")
+            Kpi("AutomatedAlert", "AllAlarmMode", "TRUE")
+            Kpi("AutomatedAlert", "SMTPServer", sHost)
+            Kpi("AutomatedAlert", "Notify_1", "guard@site.test")
+            Call New IniMgr(sIniFile).SetKeyValue("AutomatedAlert", "SenderID", "keypro@site.test")
+            NewMgr()
+            Run(SCM_ControlMgr.KW_FunctionType.DOWNLOAD_TRANSACTIONS)
+            Assert.Equal({"1|1|7", "2|128|7"}, DBRows("SELECT KWTransactionNo, EventCode, User1ID FROM Transactions ORDER BY KWTransactionNo"))
+            Assert.Equal("2", KpiValue("Transaction", "LastIndex"))
+            Assert.Empty(oDialogs.Messages)
+            Dim Until As Date = Now.AddSeconds(5)
+            Do Until aMail.Count > 0 Or Now > Until
+                Application.DoEvents()
+            Loop
+            Assert.Single(aMail)
+            Assert.Matches("(?i)RCPT TO: ?<guard@site.test>", aMail(0))
+            Assert.Contains(SERIAL, aMail(0))
+        Finally
+            oSink.Stop()
+        End Try
+
+        ' Nothing new: the user is told, the rows and the last index stay.
+        Run(SCM_ControlMgr.KW_FunctionType.DOWNLOAD_TRANSACTIONS)
+        Assert.Equal({Text("2546")}, oDialogs.Messages)
+        Assert.Equal(2, DBRows("SELECT KWTransactionNo FROM Transactions").Length)
+        Assert.Equal("2", KpiValue("Transaction", "LastIndex"))
+    End Sub
+
+
+    ''' <summary>A text of the program's string table.</summary>
+    Private Shared Function Text(ByVal sTag As String) As String
+        Return New Resources.ResourceManager("KeyPro.KeyPro", GetType(SCM_ControlMgr).Assembly).GetString(sTag)
+    End Function
+
+
+    <Fact>
+    Public Sub CollectTransactions_CabinetOfAnotherSerial_FailsKeepingTheLastIndex()
+        StartCabinet()
+        Kpi("KW_Info", "KW_SN", "111111")
+        Kpi("Transaction", "LastIndex", "5")
+        NewMgr()
+        Run(SCM_ControlMgr.KW_FunctionType.DOWNLOAD_TRANSACTIONS)
+        Assert.Equal({Text("0954")}, oDialogs.Messages)
+        Assert.Equal("5", KpiValue("Transaction", "LastIndex"))
+        Assert.Empty(DBRows("SELECT KWTransactionNo FROM Transactions"))
     End Sub
 
 End Class
