@@ -1,3 +1,4 @@
+Imports System.Data
 Imports System.Diagnostics
 Imports System.Linq
 Imports System.Net
@@ -30,6 +31,8 @@ Public Class CabinetAdminJobsTests
     Private ReadOnly oErrors As New List(Of Exception)
     Private WithEvents oStepTimer As New Timer With {.Interval = 20}
     Private ReadOnly oInvoker As New Form
+    Private mDeadline As Date
+    Private mActing As Boolean
 
     ''' <summary>The cabinet's data (stubs/KeyWatcher data file lines).</summary>
     Private ReadOnly aCabinet As String() = {
@@ -62,6 +65,7 @@ Public Class CabinetAdminJobsTests
         Kpi("KW_Info", "KW_SN", SERIAL)
         Kpi("KW_Info", "ConnectType", CStr(CInt(KWConnectionModeType.LAN)))
         Kpi("LAN", "IPAdr", "127.0.0.1")
+        Kpi("KW_Info", "MaxCommErrCt", "10")
         IO.File.Copy(IO.Path.Combine(IO.Path.GetDirectoryName(GetType(SCM_ControlMgr).Assembly.Location), "TemplateDB.mdb"),
                      IO.Path.Combine(sConfigPath, "KW1.mdb"))
         Dim h As IntPtr = oInvoker.Handle
@@ -127,15 +131,26 @@ Public Class CabinetAdminJobsTests
     End Sub
 
     Private Sub oStepTimer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles oStepTimer.Tick
+        ' A job that hangs in a window of its own is ended by closing every window, so the test fails, not hangs.
+        If mDeadline <> Date.MinValue AndAlso Now > mDeadline Then
+            mDeadline = Date.MinValue
+            oErrors.Add(New TimeoutException("the job did not end; steps left " & oSteps.Count & "; windows " &
+                        String.Join(",", Application.OpenForms.Cast(Of Form).Where(Function(f) f.Visible).Select(Function(f) f.Name)) & vbLf & CabinetLog()))
+            oSteps.Clear()
+            CloseAll()
+        End If
         Try
-            If oSteps.Count > 0 AndAlso oSteps.Peek.Item1.Invoke() Then
+            ' One step at a time: a user's click returns once the job has dealt with it.
+            If Not mActing AndAlso oSteps.Count > 0 AndAlso oSteps.Peek.Item1.Invoke() Then
                 Dim Act As Action = oSteps.Dequeue.Item2
+                mActing = True
                 oInvoker.BeginInvoke(New MethodInvoker(Sub()
                                                            Try
                                                                Act()
                                                            Catch ex As Exception
                                                                oErrors.Add(ex)
                                                            End Try
+                                                           mActing = False
                                                        End Sub))
             End If
         Catch ex As Exception
@@ -151,8 +166,15 @@ Public Class CabinetAdminJobsTests
         Return DbWindow.Ctl(Of T)(oOwner, sName)
     End Function
 
+    ''' <summary>Clicks a button, first showing the tab page it is on.</summary>
     Private Shared Sub Click(ByVal oForm As Form, ByVal sButton As String)
-        Ctl(Of Button)(oForm, sButton).PerformClick()
+        Dim oButton As Button = Ctl(Of Button)(oForm, sButton)
+        Dim oParent As Control = oButton.Parent
+        Do Until oParent Is Nothing
+            If TypeOf oParent Is TabPage Then CType(oParent.Parent, TabControl).SelectedTab = CType(oParent, TabPage)
+            oParent = oParent.Parent
+        Loop
+        oButton.PerformClick()
     End Sub
 
     ''' <summary>The cabinet logon window: user ID and PIN typed, OK.</summary>
@@ -167,35 +189,38 @@ Public Class CabinetAdminJobsTests
     End Sub
 
     ''' <summary>Starts the job as its window does and waits until the controller reports it complete.</summary>
-    Private Sub Run(ByVal KWFunction As SCM_ControlMgr.KW_FunctionType, Optional ByVal Seconds As Integer = 30)
+    Private Sub Run(ByVal KWFunction As SCM_ControlMgr.KW_FunctionType, Optional ByVal Seconds As Integer = 20)
         oDone.Clear()
+        mDeadline = Now.AddSeconds(Seconds)
         oMgr.SCM_FunctionStart("KW1", KWFunction)
-        WaitDone(Seconds)
+        WaitDone()
     End Sub
 
-    Private Sub WaitDone(Optional ByVal Seconds As Integer = 30)
-        Dim Until As Date = Now.AddSeconds(Seconds)
-        Do Until oDone.Count > 0 And oSteps.Count = 0
-            Assert.True(Now < Until, "the job did not end; steps left " & oSteps.Count & vbLf & CabinetLog())
+    Private Sub WaitDone()
+        Do Until (oDone.Count > 0 And oSteps.Count = 0) Or oErrors.Count > 0
             Application.DoEvents()
             Threading.Thread.Sleep(5)
         Loop
+        mDeadline = Date.MinValue
         Assert.Empty(oErrors)
         Assert.False(oMgr.mActiveFunctionFlag)
     End Sub
-#End Region
 
-    Public Sub Dispose() Implements IDisposable.Dispose
-        oStepTimer.Dispose()
-        oDialogs.Dispose()
+    Private Shared Sub CloseAll()
         For Each oForm As Form In Application.OpenForms.Cast(Of Form).ToList()
             For Each sFlag As String In {"mParentShutdownRequest", "mCloseFlag"}
                 Dim F As FieldInfo = oForm.GetType.GetField(sFlag)
                 If F IsNot Nothing Then F.SetValue(oForm, True)
             Next
             oForm.Close()
-            oForm.Dispose()
         Next
+    End Sub
+#End Region
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        oStepTimer.Dispose()
+        oDialogs.Dispose()
+        CloseAll()
         oInvoker.Dispose()
         Application.DoEvents()
         If oCabinet IsNot Nothing Then
@@ -258,6 +283,165 @@ Public Class CabinetAdminJobsTests
         Assert.Equal({aBefore(0)}, aAfter)
         Assert.Contains("FD LOGOFF(0)", CabinetLog())
         Assert.Empty(oDialogs.Messages)
+    End Sub
+
+    ''' <summary>What the setup window shows: serial, date, line 1, card reader type, door sensor list.</summary>
+    Private Shared Function SetupShows(ByVal F As frmSetup) As String
+        Dim sType As String = {"CR_T0", "CR_T1", "CR_T2", "CR_T3", "CR_T4", "CR_T5", "CR_T6", "CR_T7"}.FirstOrDefault(Function(c) Ctl(Of RadioButton)(F, c).Checked)
+        Return String.Join("|", Ctl(Of Label)(F, "KWSN_lbl").Text, Ctl(Of MonthCalendar)(F, "KWDayCalander").SelectionStart.ToString("yyyy-MM-dd"),
+                           Ctl(Of TextBox)(F, "Line1").Text.Trim(ChrW(0), " "c), Ctl(Of CheckBox)(F, "CardReader_CB").Checked & sType,
+                           String.Join(",", Ctl(Of ListBox)(F, "SlaveSettings_LB").Items.Cast(Of Object).Select(Function(o) o.ToString)))
+    End Function
+
+    <Fact>
+    Public Sub Setup_ReadsClockAndOptions_SetsTimeDateCardReaderDoorSensorOptions_CloseEndsSession()
+        StartCabinet()
+        NewMgr()
+        Dim sFirst As String = Nothing, sSecond As String = Nothing
+        LogOn(7, 1234)
+        WhenThen(Function() Shown(Of frmSetup)() IsNot Nothing,
+                 Sub()
+                     Dim F As frmSetup = Shown(Of frmSetup)()
+                     sFirst = SetupShows(F)
+                     Ctl(Of MonthCalendar)(F, "KWDayCalander").SetDate(New Date(2027, 3, 4))
+                     Ctl(Of DateTimePicker)(F, "KW_Time").Value = New Date(2027, 3, 4, 10, 20, 30)
+                     ' Each click returns once the cabinet has answered.
+                     Click(F, "UpdateTimeDateCmd")
+                     Ctl(Of CheckBox)(F, "CardReader_CB").Checked = True
+                     Ctl(Of RadioButton)(F, "CR_T3").Checked = True
+                     Click(F, "UpdateCR_Cmd")
+                     Ctl(Of TextBox)(F, "BoxIDTXT").Text = "2"
+                     Ctl(Of RadioButton)(F, "Door_Enable_Rad").Checked = True
+                     Click(F, "UpdateDoorSensorCmd")
+                 End Sub)
+        ' The door sensor list is read again once the cabinet reports the change done.
+        WhenThen(Function() Ctl(Of Button)(Shown(Of frmSetup)(), "UpdateDoorSensorCmd").Enabled,
+                 Sub()
+                     Dim F As frmSetup = Shown(Of frmSetup)()
+                     Ctl(Of TextBox)(F, "Line1").Text = "HELLO"
+                     Ctl(Of CheckBox)(F, "CardReader_CB").Checked = True
+                     Click(F, "UpdateCmd")
+                 End Sub)
+        WhenThen(Function() Shown(Of frmSetup)() IsNot Nothing, Sub() Click(Shown(Of frmSetup)(), "CloseCmd"))
+        Run(SCM_ControlMgr.KW_FunctionType.SETUP)
+        Assert.Empty(Application.OpenForms.OfType(Of frmSetup))
+
+        LogOn(7, 1234)
+        WhenThen(Function() Shown(Of frmSetup)() IsNot Nothing,
+                 Sub()
+                     sSecond = SetupShows(Shown(Of frmSetup)())
+                     Click(Shown(Of frmSetup)(), "CloseCmd")
+                 End Sub)
+        Run(SCM_ControlMgr.KW_FunctionType.SETUP)
+        Assert.Equal(SERIAL & "|" & Today.ToString("yyyy-MM-dd") & "|KEYWATCHER|False|Box #1<Disabled>,Box #2<Disabled>", sFirst)
+        Assert.Equal(SERIAL & "|2027-03-04|HELLO|TrueCR_T3|Box #1<Disabled>,Box #2<Enabled>", sSecond)
+        Assert.Empty(oDialogs.Messages)
+    End Sub
+
+
+    <Fact>
+    Public Sub LiveKeyReports_InUseInventoryKeyAndAlarmStatus_HandedOnAsCollections()
+        StartCabinet()
+        NewMgr()
+        Run(SCM_ControlMgr.KW_FunctionType.LIVEKEY_INUSE_REPORT)
+        Assert.Equal({"2 1 8"}, oLiveKeyCol.Cast(Of LiveKeyInfo).Select(Function(k) k.mKeyNo & " " & k.mBoxNo & " " & k.mUserID_1).ToArray)
+        Run(SCM_ControlMgr.KW_FunctionType.LIVEKEY_INVENTORY_REPORT)
+        Assert.Equal({"1 1 1", "3 2 1"}, oLiveKeyCol.Cast(Of LiveKeyInfo).Select(Function(k) k.mKeyNo & " " & k.mBoxNo & " " & k.mSlotNo).ToArray)
+        Run(SCM_ControlMgr.KW_FunctionType.LIVEKEY_AND_ALARM_REPORT)
+        ' Each key (in, or out and by whom) then each alarm.
+        Assert.Equal({"1 in 0", "2 out 8", "3 in 0", "alarm 7 key 2", "alarm 3 key 3", "alarm 14 key 0"},
+                     oLiveKeyCol.Cast(Of LiveKey_n_AlarmPacket).Select(Function(k) If(k.mAlarmRecordFlag, "alarm " & k.mAlarmID & " key " & k.mKeyNo,
+                                                                                      k.mKeyNo & If(k.mKeyIN_Flag, " in ", " out ") & k.mUserID_1)).ToArray)
+        Assert.Empty(Application.OpenForms.OfType(Of frmLiveKeyPleaseWait))
+        Assert.Empty(oDialogs.Messages)
+    End Sub
+
+
+    ''' <summary>A session of the test's own with the cabinet, as the cabinet's keypad user or the PC would have one.</summary>
+    Private Sub CabinetSession(ByVal Session As Action(Of SCM, Func(Of KWMsg)))
+        Dim oSCM As New SCM
+        Dim KW As New KWParams With {.mSerial = SERIAL, .mConnectionType = KWConnectionModeType.LAN, .mIpAddress = "127.0.0.1", .mIPRemotePort = mPort}
+        Assert.Equal(1, oSCM.ConnectKW(KW, New KeyProParams))
+        Session(oSCM, Function()
+                          Dim Until As Date = Now.AddSeconds(5)
+                          Do Until oSCM.mValidMsgFlag Or Now > Until
+                              Threading.Thread.Sleep(2)
+                          Loop
+                          oSCM.mValidMsgFlag = False
+                          Return oSCM.mRx_Msg
+                      End Function)
+        oSCM.Disconnect()
+    End Sub
+
+    Private Function DBRows(ByVal sSQL As String) As String()
+        Dim oRead As New KW_DB_Mgr
+        Assert.True(oRead.DBini(sConfigPath, "KW1"))
+        Return oRead.GetReportData(sSQL, True).Rows.Cast(Of DataRow).Select(Function(r) String.Join("|", r.ItemArray)).ToArray
+    End Function
+
+    <Fact>
+    Public Sub CollectTransactions_ByHand_RowsStored_LastIndexKept_AlarmMailed()
+        StartCabinet()
+        ' At the cabinet: user 7 logs on and cancels alarm 1.
+        CabinetSession(Sub(oSCM, Reply)
+                           oSCM.LogOn(7, 1234)
+                           Reply()
+                           Dim Msg As New KWMsg With {.mCommand = KWMsg.Cmds.AUX_CANCEL_ALARM_LIST_REQ, .mMsgSize = 2}
+                           Msg(1) = 1
+                           oSCM.Send_KW_Msg(Msg, True)
+                           Reply()
+                           oSCM.LogOff()
+                           Reply()
+                       End Sub)
+        Dim aMail As New List(Of String)
+        Dim sHost As String = "127.0." & New Random().Next(1, 250) & "." & New Random().Next(2, 250)
+        Dim oSink As TcpListener = CType(GetType(ReportTests).GetMethod("SmtpSink", BindingFlags.NonPublic Or BindingFlags.Static).Invoke(Nothing, New Object() {sHost, aMail}), TcpListener)
+        Try
+            Kpi("AutomatedAlert", "EmailAlert", "TRUE")
+            Kpi("AutomatedAlert", "AllAlarmMode", "TRUE")
+            Kpi("AutomatedAlert", "SMTPServer", sHost)
+            Kpi("AutomatedAlert", "Notify_1", "guard@site.test")
+            Call New IniMgr(sIniFile).SetKeyValue("AutomatedAlert", "SenderID", "keypro@site.test")
+            NewMgr()
+            Run(SCM_ControlMgr.KW_FunctionType.DOWNLOAD_TRANSACTIONS)
+            Assert.Equal({"1|1|7", "2|128|7"}, DBRows("SELECT KWTransactionNo, EventCode, User1ID FROM Transactions ORDER BY KWTransactionNo"))
+            Assert.Equal("2", KpiValue("Transaction", "LastIndex"))
+            Assert.Empty(oDialogs.Messages)
+            Dim Until As Date = Now.AddSeconds(5)
+            Do Until aMail.Count > 0 Or Now > Until
+                Application.DoEvents()
+            Loop
+            Assert.Single(aMail)
+            Assert.Matches("(?i)RCPT TO: ?<guard@site.test>", aMail(0))
+            Assert.Contains(SERIAL, aMail(0))
+        Finally
+            oSink.Stop()
+        End Try
+
+        ' Nothing new: the user is told, the rows and the last index stay.
+        Run(SCM_ControlMgr.KW_FunctionType.DOWNLOAD_TRANSACTIONS)
+        Assert.Equal({Text("2546")}, oDialogs.Messages)
+        Assert.Equal(2, DBRows("SELECT KWTransactionNo FROM Transactions").Length)
+        Assert.Equal("2", KpiValue("Transaction", "LastIndex"))
+    End Sub
+
+
+    ''' <summary>A text of the program's string table.</summary>
+    Private Shared Function Text(ByVal sTag As String) As String
+        Return New Resources.ResourceManager("KeyPro.KeyPro", GetType(SCM_ControlMgr).Assembly).GetString(sTag)
+    End Function
+
+
+    <Fact>
+    Public Sub CollectTransactions_CabinetOfAnotherSerial_FailsKeepingTheLastIndex()
+        StartCabinet()
+        Kpi("KW_Info", "KW_SN", "111111")
+        Kpi("Transaction", "LastIndex", "5")
+        NewMgr()
+        Run(SCM_ControlMgr.KW_FunctionType.DOWNLOAD_TRANSACTIONS)
+        Assert.Equal({Text("0954")}, oDialogs.Messages)
+        Assert.Equal("5", KpiValue("Transaction", "LastIndex"))
+        Assert.Empty(DBRows("SELECT KWTransactionNo FROM Transactions"))
     End Sub
 
 End Class
