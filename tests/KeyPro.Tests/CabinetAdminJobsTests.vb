@@ -1,0 +1,447 @@
+Imports System.Data
+Imports System.Diagnostics
+Imports System.Linq
+Imports System.Net
+Imports System.Net.Sockets
+Imports System.Reflection
+Imports KeyPro
+
+''' <summary>
+''' The cabinet's administration and data jobs run as the program runs them: SCM_ControlMgr (set up
+''' as frmMain sets it up) starts each job for cabinet KW1, configured for LAN at 127.0.0.1 and the
+''' port of a KeyWatcher stand-in started for each test (stubs/KeyWatcher, its own process, so each
+''' test has a fresh cabinet). The windows the jobs open are answered from a timer as a user would.
+''' </summary>
+Public Class CabinetAdminJobsTests
+    Implements IDisposable
+
+    Private Const SERIAL As String = "654321"
+    Private ReadOnly sConfigPath As String
+    Private ReadOnly sIniFile As String
+    Private ReadOnly yOldIni As Byte()
+    Private oCabinet As Process
+    Private ReadOnly oLog As New Text.StringBuilder
+    Private mPort As Integer
+    Private oMgr As SCM_ControlMgr
+    Private oDB As KW_DB_Mgr
+    Private ReadOnly oDone As New List(Of SCM_ControlMgr.KW_FunctionType)
+    Private oLiveKeyCol As Collection
+    Private ReadOnly oDialogs As New DialogAnswerer
+    Private ReadOnly oSteps As New Queue(Of Tuple(Of Func(Of Boolean), Action))
+    Private ReadOnly oErrors As New List(Of Exception)
+    Private WithEvents oStepTimer As New Timer With {.Interval = 20}
+    Private ReadOnly oInvoker As New Form
+    Private mDeadline As Date
+    Private mActing As Boolean
+
+    ''' <summary>The cabinet's data (stubs/KeyWatcher data file lines).</summary>
+    Private ReadOnly aCabinet As String() = {
+        "serial " & SERIAL,
+        "user 7 1234 1 Ann Smith",
+        "user 8 5678 2 Bob Jones",
+        "key 1 Van 1 1",
+        "key 2 Truck 1 2 out 8",
+        "key 3 Boat 2 1",
+        "group 1 Fleet 1 2",
+        "tz 1 Day 8 17",
+        "alarm 7 2 1 2",
+        "alarm 3 3 2 1",
+        "alarm 14 0 2 0"}
+
+    Public Sub New()
+        sConfigPath = IO.Path.Combine(IO.Path.GetTempPath(), "kpadm" & Guid.NewGuid().ToString("N"))
+        IO.Directory.CreateDirectory(sConfigPath)
+        sIniFile = IO.Path.Combine(Application.StartupPath, "Key-Pro.ini")
+        If IO.File.Exists(sIniFile) Then
+            yOldIni = IO.File.ReadAllBytes(sIniFile)
+            IO.File.Delete(sIniFile)
+        End If
+        Dim oIni As New IniMgr(sIniFile)
+        oIni.SetKeyValue("Key-Pro", "MainConfigPath", sConfigPath)
+        oIni.SetKeyValue("Key-Pro", "DBBackupPath", sConfigPath)
+        oIni.SetKeyValue("Key-Pro", "DBArchivePath", sConfigPath)
+        oIni.SetKeyValue("Key-Pro", "PCID", "4711")
+        Kpi("KW_Info", "KW_Name", "KW1")
+        Kpi("KW_Info", "KW_SN", SERIAL)
+        Kpi("KW_Info", "ConnectType", CStr(CInt(KWConnectionModeType.LAN)))
+        Kpi("LAN", "IPAdr", "127.0.0.1")
+        Kpi("KW_Info", "MaxCommErrCt", "10")
+        IO.File.Copy(IO.Path.Combine(IO.Path.GetDirectoryName(GetType(SCM_ControlMgr).Assembly.Location), "TemplateDB.mdb"),
+                     IO.Path.Combine(sConfigPath, "KW1.mdb"))
+        Dim h As IntPtr = oInvoker.Handle
+        oStepTimer.Start()
+    End Sub
+
+    Private Sub Kpi(ByVal sSection As String, ByVal sKey As String, ByVal sValue As String, Optional ByVal sKW As String = "KW1")
+        Dim oKpi As New IniMgr(IO.Path.Combine(sConfigPath, sKW & ".kpi"))
+        oKpi.SetKeyValue(sSection, sKey, sValue)
+    End Sub
+
+    Private Function KpiValue(ByVal sSection As String, ByVal sKey As String) As String
+        Return New IniMgr(IO.Path.Combine(sConfigPath, "KW1.kpi")).GetKeyValue(sSection, sKey, "")
+    End Function
+
+    ''' <summary>Starts the stand-in with the cabinet's data on a free port and points KW1 at it.</summary>
+    Private Sub StartCabinet(Optional ByVal aData As String() = Nothing)
+        Dim L As New TcpListener(IPAddress.Loopback, 0)
+        L.Start()
+        mPort = CType(L.LocalEndpoint, IPEndPoint).Port
+        L.Stop()
+        Dim sData As String = IO.Path.Combine(sConfigPath, "cabinet.txt")
+        IO.File.WriteAllLines(sData, If(aData, aCabinet))
+        Dim sExe As String = IO.Path.Combine(IO.Path.GetDirectoryName(GetType(CabinetAdminJobsTests).Assembly.Location), "KeyWatcher.exe")
+        oCabinet = New Process
+        oCabinet.StartInfo = New ProcessStartInfo("mono", """" & sExe & """ " & mPort & " """ & sData & """") With {
+            .UseShellExecute = False, .RedirectStandardOutput = True}
+        AddHandler oCabinet.OutputDataReceived, Sub(s, e)
+                                                    SyncLock oLog
+                                                        oLog.AppendLine(e.Data)
+                                                    End SyncLock
+                                                End Sub
+        oCabinet.Start()
+        oCabinet.BeginOutputReadLine()
+        Dim Until As Date = Now.AddSeconds(10)
+        Do Until CabinetLog().Contains("listening")
+            Assert.True(Now < Until, "the stand-in did not start")
+            Threading.Thread.Sleep(20)
+        Loop
+        Kpi("LAN", "RemotePort", CStr(mPort))
+    End Sub
+
+    Private Function CabinetLog() As String
+        SyncLock oLog
+            Return oLog.ToString
+        End SyncLock
+    End Function
+
+    ''' <summary>The controller as frmMain sets it up: the database manager on the cabinet folder, then Init.</summary>
+    Private Sub NewMgr()
+        oDB = New KW_DB_Mgr
+        oDB.init(sConfigPath)
+        oMgr = New SCM_ControlMgr
+        AddHandler oMgr.KWFunctionComplete, Sub(F As SCM_ControlMgr.KW_FunctionType) oDone.Add(F)
+        AddHandler oMgr.LiveKeyData, Sub(C As Collection) oLiveKeyCol = C
+        oMgr.Init(oDB, False, 0)
+    End Sub
+
+#Region "The user's side"
+    ''' <summary>When Cond holds, Act runs from the message loop (so a job it starts runs there, not in the timer).</summary>
+    Private Sub WhenThen(ByVal Cond As Func(Of Boolean), ByVal Act As Action)
+        oSteps.Enqueue(Tuple.Create(Cond, Act))
+    End Sub
+
+    Private Sub oStepTimer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles oStepTimer.Tick
+        ' A job that hangs in a window of its own is ended by closing every window, so the test fails, not hangs.
+        If mDeadline <> Date.MinValue AndAlso Now > mDeadline Then
+            mDeadline = Date.MinValue
+            oErrors.Add(New TimeoutException("the job did not end; steps left " & oSteps.Count & "; windows " &
+                        String.Join(",", Application.OpenForms.Cast(Of Form).Where(Function(f) f.Visible).Select(Function(f) f.Name)) & vbLf & CabinetLog()))
+            oSteps.Clear()
+            CloseAll()
+        End If
+        Try
+            ' One step at a time: a user's click returns once the job has dealt with it.
+            If Not mActing AndAlso oSteps.Count > 0 AndAlso oSteps.Peek.Item1.Invoke() Then
+                Dim Act As Action = oSteps.Dequeue.Item2
+                mActing = True
+                oInvoker.BeginInvoke(New MethodInvoker(Sub()
+                                                           Try
+                                                               Act()
+                                                           Catch ex As Exception
+                                                               oErrors.Add(ex)
+                                                           End Try
+                                                           mActing = False
+                                                       End Sub))
+            End If
+        Catch ex As Exception
+            oErrors.Add(ex)
+        End Try
+    End Sub
+
+    Private Shared Function Shown(Of T As Form)() As T
+        Return Application.OpenForms.OfType(Of T).FirstOrDefault(Function(f) f.Visible)
+    End Function
+
+    Private Shared Function Ctl(Of T)(ByVal oOwner As Object, ByVal sName As String) As T
+        Return DbWindow.Ctl(Of T)(oOwner, sName)
+    End Function
+
+    ''' <summary>Clicks a button, first showing the tab page it is on.</summary>
+    Private Shared Sub Click(ByVal oForm As Form, ByVal sButton As String)
+        Dim oButton As Button = Ctl(Of Button)(oForm, sButton)
+        Dim oParent As Control = oButton.Parent
+        Do Until oParent Is Nothing
+            If TypeOf oParent Is TabPage Then CType(oParent.Parent, TabControl).SelectedTab = CType(oParent, TabPage)
+            oParent = oParent.Parent
+        Loop
+        oButton.PerformClick()
+    End Sub
+
+    ''' <summary>The cabinet logon window: user ID and PIN typed, OK.</summary>
+    Private Sub LogOn(ByVal UID As Integer, ByVal PIN As Integer)
+        WhenThen(Function() Shown(Of frmLogin)() IsNot Nothing,
+                 Sub()
+                     Dim F As frmLogin = Shown(Of frmLogin)()
+                     Ctl(Of TextBox)(F, "UID_txt").Text = CStr(UID)
+                     Ctl(Of TextBox)(F, "UPIN_txt").Text = CStr(PIN)
+                     Click(F, "OK_Cmd")
+                 End Sub)
+    End Sub
+
+    ''' <summary>Starts the job as its window does and waits until the controller reports it complete.</summary>
+    Private Sub Run(ByVal KWFunction As SCM_ControlMgr.KW_FunctionType, Optional ByVal Seconds As Integer = 20)
+        oDone.Clear()
+        mDeadline = Now.AddSeconds(Seconds)
+        oMgr.SCM_FunctionStart("KW1", KWFunction)
+        WaitDone()
+    End Sub
+
+    Private Sub WaitDone()
+        Do Until (oDone.Count > 0 And oSteps.Count = 0) Or oErrors.Count > 0
+            Application.DoEvents()
+            Threading.Thread.Sleep(5)
+        Loop
+        mDeadline = Date.MinValue
+        Assert.Empty(oErrors)
+        Assert.False(oMgr.mActiveFunctionFlag)
+    End Sub
+
+    Private Shared Sub CloseAll()
+        For Each oForm As Form In Application.OpenForms.Cast(Of Form).ToList()
+            For Each sFlag As String In {"mParentShutdownRequest", "mCloseFlag"}
+                Dim F As FieldInfo = oForm.GetType.GetField(sFlag)
+                If F IsNot Nothing Then F.SetValue(oForm, True)
+            Next
+            oForm.Close()
+        Next
+    End Sub
+#End Region
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        oStepTimer.Dispose()
+        oDialogs.Dispose()
+        CloseAll()
+        oInvoker.Dispose()
+        Application.DoEvents()
+        If oCabinet IsNot Nothing Then
+            If Not oCabinet.HasExited Then oCabinet.Kill()
+            oCabinet.WaitForExit(2000)
+        End If
+        If yOldIni Is Nothing Then IO.File.Delete(sIniFile) Else IO.File.WriteAllBytes(sIniFile, yOldIni)
+        Try
+            IO.Directory.Delete(sConfigPath, True)
+        Catch ex As IO.IOException
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Identify_ShowsSerialAndRevisions_CloseLogsOffTheBackDoor()
+        StartCabinet()
+        NewMgr()
+        Dim aShown As String() = Nothing
+        WhenThen(Function() Shown(Of frmIdentify)() IsNot Nothing,
+                 Sub()
+                     Dim F As frmIdentify = Shown(Of frmIdentify)()
+                     aShown = {"SN_txt", "SoftRevtxt", "CPRevtxt", "LangRevtxt", "LangTypetxt"}.Select(Function(s) Ctl(Of TextBox)(F, s).Text).ToArray
+                     Click(F, "Close_Cmd")
+                 End Sub)
+        Run(SCM_ControlMgr.KW_FunctionType.IDENTIFY)
+        Assert.Equal({SERIAL, "SIM 1.0", "1:0", "01.00", "ENG "}, aShown)
+        Assert.Contains("BD BD_LOGOFF(0)", CabinetLog())
+        Assert.Empty(oDialogs.Messages)
+    End Sub
+
+    Private Shared Function Rows(ByVal oList As ListView) As String()
+        Return oList.Items.Cast(Of ListViewItem).Select(Function(i) String.Join("|", i.SubItems.Cast(Of ListViewItem.ListViewSubItem).Select(Function(x) x.Text))).ToArray
+    End Function
+
+    <Fact>
+    Public Sub Alarms_ListedCancelledListedAgain()
+        StartCabinet()
+        NewMgr()
+        Dim aBefore, aAfter As String() : aBefore = Nothing : aAfter = Nothing
+        LogOn(7, 1234)
+        WhenThen(Function() Shown(Of frmAlarmView)() IsNot Nothing,
+                 Sub()
+                     Dim oList As ListView = Ctl(Of ListView)(Shown(Of frmAlarmView)(), "AlmListView")
+                     aBefore = Rows(oList)
+                     For Each oItem As ListViewItem In oList.Items
+                         oItem.Selected = (oItem.Text <> "2")
+                     Next
+                     Click(Shown(Of frmAlarmView)(), "CancelAlmCmd")
+                 End Sub)
+        WhenThen(Function() Shown(Of frmAlarmView)() IsNot Nothing AndAlso Ctl(Of ListView)(Shown(Of frmAlarmView)(), "AlmListView").Items.Count = 1,
+                 Sub()
+                     aAfter = Rows(Ctl(Of ListView)(Shown(Of frmAlarmView)(), "AlmListView"))
+                     Click(Shown(Of frmAlarmView)(), "CloseCmd")
+                 End Sub)
+        Run(SCM_ControlMgr.KW_FunctionType.ALARM)
+        ' ID, alarm, date and time (this year), box, slot, key; by alarm type.
+        Assert.Equal({"2|Key Not Taken", "1|AC Power Loss", "3|Slave Battery Test Failed"}, aBefore.Select(Function(r) String.Join("|", r.Split("|"c).Take(2))).ToArray)
+        Assert.Equal("1|2|2|", aBefore(1).Split({"|"c}, 4)(3))
+        Assert.All(aBefore, Sub(r) Assert.Equal(Now.Year, CDate(r.Split("|"c)(2)).Year))
+        Assert.Equal({aBefore(0)}, aAfter)
+        Assert.Contains("FD LOGOFF(0)", CabinetLog())
+        Assert.Empty(oDialogs.Messages)
+    End Sub
+
+    ''' <summary>What the setup window shows: serial, date, line 1, card reader type, door sensor list.</summary>
+    Private Shared Function SetupShows(ByVal F As frmSetup) As String
+        Dim sType As String = {"CR_T0", "CR_T1", "CR_T2", "CR_T3", "CR_T4", "CR_T5", "CR_T6", "CR_T7"}.FirstOrDefault(Function(c) Ctl(Of RadioButton)(F, c).Checked)
+        Return String.Join("|", Ctl(Of Label)(F, "KWSN_lbl").Text, Ctl(Of MonthCalendar)(F, "KWDayCalander").SelectionStart.ToString("yyyy-MM-dd"),
+                           Ctl(Of TextBox)(F, "Line1").Text.Trim(ChrW(0), " "c), Ctl(Of CheckBox)(F, "CardReader_CB").Checked & sType,
+                           String.Join(",", Ctl(Of ListBox)(F, "SlaveSettings_LB").Items.Cast(Of Object).Select(Function(o) o.ToString)))
+    End Function
+
+    <Fact>
+    Public Sub Setup_ReadsClockAndOptions_SetsTimeDateCardReaderDoorSensorOptions_CloseEndsSession()
+        StartCabinet()
+        NewMgr()
+        Dim sFirst As String = Nothing, sSecond As String = Nothing
+        LogOn(7, 1234)
+        WhenThen(Function() Shown(Of frmSetup)() IsNot Nothing,
+                 Sub()
+                     Dim F As frmSetup = Shown(Of frmSetup)()
+                     sFirst = SetupShows(F)
+                     Ctl(Of MonthCalendar)(F, "KWDayCalander").SetDate(New Date(2027, 3, 4))
+                     Ctl(Of DateTimePicker)(F, "KW_Time").Value = New Date(2027, 3, 4, 10, 20, 30)
+                     ' Each click returns once the cabinet has answered.
+                     Click(F, "UpdateTimeDateCmd")
+                     Ctl(Of CheckBox)(F, "CardReader_CB").Checked = True
+                     Ctl(Of RadioButton)(F, "CR_T3").Checked = True
+                     Click(F, "UpdateCR_Cmd")
+                     Ctl(Of TextBox)(F, "BoxIDTXT").Text = "2"
+                     Ctl(Of RadioButton)(F, "Door_Enable_Rad").Checked = True
+                     Click(F, "UpdateDoorSensorCmd")
+                 End Sub)
+        ' The door sensor list is read again once the cabinet reports the change done.
+        WhenThen(Function() Ctl(Of Button)(Shown(Of frmSetup)(), "UpdateDoorSensorCmd").Enabled,
+                 Sub()
+                     Dim F As frmSetup = Shown(Of frmSetup)()
+                     Ctl(Of TextBox)(F, "Line1").Text = "HELLO"
+                     Ctl(Of CheckBox)(F, "CardReader_CB").Checked = True
+                     Click(F, "UpdateCmd")
+                 End Sub)
+        WhenThen(Function() Shown(Of frmSetup)() IsNot Nothing, Sub() Click(Shown(Of frmSetup)(), "CloseCmd"))
+        Run(SCM_ControlMgr.KW_FunctionType.SETUP)
+        Assert.Empty(Application.OpenForms.OfType(Of frmSetup))
+
+        LogOn(7, 1234)
+        WhenThen(Function() Shown(Of frmSetup)() IsNot Nothing,
+                 Sub()
+                     sSecond = SetupShows(Shown(Of frmSetup)())
+                     Click(Shown(Of frmSetup)(), "CloseCmd")
+                 End Sub)
+        Run(SCM_ControlMgr.KW_FunctionType.SETUP)
+        Assert.Equal(SERIAL & "|" & Today.ToString("yyyy-MM-dd") & "|KEYWATCHER|False|Box #1<Disabled>,Box #2<Disabled>", sFirst)
+        Assert.Equal(SERIAL & "|2027-03-04|HELLO|TrueCR_T3|Box #1<Disabled>,Box #2<Enabled>", sSecond)
+        Assert.Empty(oDialogs.Messages)
+    End Sub
+
+
+    <Fact>
+    Public Sub LiveKeyReports_InUseInventoryKeyAndAlarmStatus_HandedOnAsCollections()
+        StartCabinet()
+        NewMgr()
+        Run(SCM_ControlMgr.KW_FunctionType.LIVEKEY_INUSE_REPORT)
+        Assert.Equal({"2 1 8"}, oLiveKeyCol.Cast(Of LiveKeyInfo).Select(Function(k) k.mKeyNo & " " & k.mBoxNo & " " & k.mUserID_1).ToArray)
+        Run(SCM_ControlMgr.KW_FunctionType.LIVEKEY_INVENTORY_REPORT)
+        Assert.Equal({"1 1 1", "3 2 1"}, oLiveKeyCol.Cast(Of LiveKeyInfo).Select(Function(k) k.mKeyNo & " " & k.mBoxNo & " " & k.mSlotNo).ToArray)
+        Run(SCM_ControlMgr.KW_FunctionType.LIVEKEY_AND_ALARM_REPORT)
+        ' Each key (in, or out and by whom) then each alarm.
+        Assert.Equal({"1 in 0", "2 out 8", "3 in 0", "alarm 7 key 2", "alarm 3 key 3", "alarm 14 key 0"},
+                     oLiveKeyCol.Cast(Of LiveKey_n_AlarmPacket).Select(Function(k) If(k.mAlarmRecordFlag, "alarm " & k.mAlarmID & " key " & k.mKeyNo,
+                                                                                      k.mKeyNo & If(k.mKeyIN_Flag, " in ", " out ") & k.mUserID_1)).ToArray)
+        Assert.Empty(Application.OpenForms.OfType(Of frmLiveKeyPleaseWait))
+        Assert.Empty(oDialogs.Messages)
+    End Sub
+
+
+    ''' <summary>A session of the test's own with the cabinet, as the cabinet's keypad user or the PC would have one.</summary>
+    Private Sub CabinetSession(ByVal Session As Action(Of SCM, Func(Of KWMsg)))
+        Dim oSCM As New SCM
+        Dim KW As New KWParams With {.mSerial = SERIAL, .mConnectionType = KWConnectionModeType.LAN, .mIpAddress = "127.0.0.1", .mIPRemotePort = mPort}
+        Assert.Equal(1, oSCM.ConnectKW(KW, New KeyProParams))
+        Session(oSCM, Function()
+                          Dim Until As Date = Now.AddSeconds(5)
+                          Do Until oSCM.mValidMsgFlag Or Now > Until
+                              Threading.Thread.Sleep(2)
+                          Loop
+                          oSCM.mValidMsgFlag = False
+                          Return oSCM.mRx_Msg
+                      End Function)
+        oSCM.Disconnect()
+    End Sub
+
+    Private Function DBRows(ByVal sSQL As String) As String()
+        Dim oRead As New KW_DB_Mgr
+        Assert.True(oRead.DBini(sConfigPath, "KW1"))
+        Return oRead.GetReportData(sSQL, True).Rows.Cast(Of DataRow).Select(Function(r) String.Join("|", r.ItemArray)).ToArray
+    End Function
+
+    <Fact>
+    Public Sub CollectTransactions_ByHand_RowsStored_LastIndexKept_AlarmMailed()
+        StartCabinet()
+        ' At the cabinet: user 7 logs on and cancels alarm 1.
+        CabinetSession(Sub(oSCM, Reply)
+                           oSCM.LogOn(7, 1234)
+                           Reply()
+                           Dim Msg As New KWMsg With {.mCommand = KWMsg.Cmds.AUX_CANCEL_ALARM_LIST_REQ, .mMsgSize = 2}
+                           Msg(1) = 1
+                           oSCM.Send_KW_Msg(Msg, True)
+                           Reply()
+                           oSCM.LogOff()
+                           Reply()
+                       End Sub)
+        Dim aMail As New List(Of String)
+        Dim sHost As String = "127.0." & New Random().Next(1, 250) & "." & New Random().Next(2, 250)
+        Dim oSink As TcpListener = CType(GetType(ReportTests).GetMethod("SmtpSink", BindingFlags.NonPublic Or BindingFlags.Static).Invoke(Nothing, New Object() {sHost, aMail}), TcpListener)
+        Try
+            Kpi("AutomatedAlert", "EmailAlert", "TRUE")
+            Kpi("AutomatedAlert", "AllAlarmMode", "TRUE")
+            Kpi("AutomatedAlert", "SMTPServer", sHost)
+            Kpi("AutomatedAlert", "Notify_1", "guard@site.test")
+            Call New IniMgr(sIniFile).SetKeyValue("AutomatedAlert", "SenderID", "keypro@site.test")
+            NewMgr()
+            Run(SCM_ControlMgr.KW_FunctionType.DOWNLOAD_TRANSACTIONS)
+            Assert.Equal({"1|1|7", "2|128|7"}, DBRows("SELECT KWTransactionNo, EventCode, User1ID FROM Transactions ORDER BY KWTransactionNo"))
+            Assert.Equal("2", KpiValue("Transaction", "LastIndex"))
+            Assert.Empty(oDialogs.Messages)
+            Dim Until As Date = Now.AddSeconds(5)
+            Do Until aMail.Count > 0 Or Now > Until
+                Application.DoEvents()
+            Loop
+            Assert.Single(aMail)
+            Assert.Matches("(?i)RCPT TO: ?<guard@site.test>", aMail(0))
+            Assert.Contains(SERIAL, aMail(0))
+        Finally
+            oSink.Stop()
+        End Try
+
+        ' Nothing new: the user is told, the rows and the last index stay.
+        Run(SCM_ControlMgr.KW_FunctionType.DOWNLOAD_TRANSACTIONS)
+        Assert.Equal({Text("2546")}, oDialogs.Messages)
+        Assert.Equal(2, DBRows("SELECT KWTransactionNo FROM Transactions").Length)
+        Assert.Equal("2", KpiValue("Transaction", "LastIndex"))
+    End Sub
+
+
+    ''' <summary>A text of the program's string table.</summary>
+    Private Shared Function Text(ByVal sTag As String) As String
+        Return New Resources.ResourceManager("KeyPro.KeyPro", GetType(SCM_ControlMgr).Assembly).GetString(sTag)
+    End Function
+
+
+    <Fact>
+    Public Sub CollectTransactions_CabinetOfAnotherSerial_FailsKeepingTheLastIndex()
+        StartCabinet()
+        Kpi("KW_Info", "KW_SN", "111111")
+        Kpi("Transaction", "LastIndex", "5")
+        NewMgr()
+        Run(SCM_ControlMgr.KW_FunctionType.DOWNLOAD_TRANSACTIONS)
+        Assert.Equal({Text("0954")}, oDialogs.Messages)
+        Assert.Equal("5", KpiValue("Transaction", "LastIndex"))
+        Assert.Empty(DBRows("SELECT KWTransactionNo FROM Transactions"))
+    End Sub
+
+End Class
