@@ -193,10 +193,8 @@ Partial Public Class SCM_ControlMgr
 
                     Case FuncSt.StartKeyReturn
                         ' Back-door mode ends here, before the front-door logon. From this
-                        ' point a cancel sends a front-door logoff. The status polls run on the
-                        ' windows' thread.
+                        ' point a cancel sends a front-door logoff.
                         mBD_ModeActive = False
-                        oPollingTimer.SynchronizingObject = frm_KWLogin
 
                         If (mKW_SKR_Flag = True) Then
                             ' OK and Cancel are disabled while the front-door logon and the
@@ -314,8 +312,9 @@ Partial Public Class SCM_ControlMgr
                         End If
 
                     Case FuncSt.ReturnKey_Auto_WatchProgress
-                        ' Progress is polled every 2000 ms by the timer. The loop is released
-                        ' until the timer handler moves the state on.
+                        ' Progress is polled every 2000 ms by the timer, on the shown window's
+                        ' thread. The loop is released until the timer handler moves the state on.
+                        oPollingTimer.SynchronizingObject = IIf(frm_ReturnKey Is Nothing, frm_AutoManKey, frm_ReturnKey)
                         oPollingTimer.Interval = 2000
                         oPollingTimer.Enabled = True
                         mContinueFlag = False
@@ -373,6 +372,7 @@ Partial Public Class SCM_ControlMgr
                         End If
 
                     Case FuncSt.ReturnKey_Man_WatchProgress
+                        oPollingTimer.SynchronizingObject = IIf(frm_ReturnKey Is Nothing, frm_AutoManKey, frm_ReturnKey)
                         oPollingTimer.Interval = 2000
                         oPollingTimer.Enabled = True
                         mContinueFlag = False
@@ -418,6 +418,7 @@ Partial Public Class SCM_ControlMgr
                         End If
 
                     Case FuncSt.ReturnKey_NR_WatchProgress
+                        oPollingTimer.SynchronizingObject = IIf(frm_ReturnKey Is Nothing, frm_AutoManKey, frm_ReturnKey)
                         oPollingTimer.Interval = 2000
                         oPollingTimer.Enabled = True
                         mContinueFlag = False

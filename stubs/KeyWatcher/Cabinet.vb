@@ -85,8 +85,8 @@ Public Module Cabinet
 
     Public Sub Main(ByVal Args() As String)
         Dim Port As Integer = If(Args.Length > 0, CInt(Args(0)), 3001)
-        If Args.Length > 1 Then Load(Args(1))
         mOptions(3) = 1 : PutText(mOptions, 15, "KEYWATCHER", 16) : PutText(mOptions, 31, "STAND-IN", 16)
+        If Args.Length > 1 Then Load(Args(1))
         Dim Listener As New TcpListener(IPAddress.Loopback, Port)
         Listener.Start()
         Console.WriteLine("KeyWatcher stand-in, serial " & mSerial & ", listening on 127.0.0.1:" & Port)

@@ -4,16 +4,19 @@ Imports System.Net.Sockets
 Imports System.Reflection
 Imports System.Threading
 Imports KeyPro
+Imports KS = MelvaRen.MelvaRen.KPKeyStatus
 
 ''' <summary>
 ''' The KeyWatcher stand-in (stubs/KeyWatcher) run as its own process on a free port of 127.0.0.1
-''' with the given data file lines, and asked about its state over the protocol.
+''' with the given data file lines, and asked about its state over the protocol. Log holds the lines
+''' it writes: each command it answered ("FD LOGOFF(0) -> LOGOFF_REPLY [0]").
 ''' </summary>
 Public Class CabinetProcess
     Implements IDisposable
 
     Public ReadOnly Port As Integer
     Public ReadOnly Serial As String
+    Public ReadOnly Log As New List(Of String)
     Private ReadOnly oProc As Process
     Private ReadOnly sDataFile As String = IO.Path.GetTempFileName()
 
@@ -27,10 +30,24 @@ Public Class CabinetProcess
         Dim sExe As String = IO.Path.Combine(IO.Path.GetDirectoryName(GetType(CabinetProcess).Assembly.Location), "KeyWatcher.exe")
         oProc = Process.Start(New ProcessStartInfo(Process.GetCurrentProcess().MainModule.FileName, """" & sExe & """ " & Port & " """ & sDataFile & """") With
                               {.UseShellExecute = False, .RedirectStandardOutput = True})
-        Assert.Contains("listening", oProc.StandardOutput.ReadLine())
-        ' The log is read on, so the stand-in never blocks on a full pipe.
-        oProc.StandardOutput.ReadToEndAsync()
+        Dim oListening As New ManualResetEvent(False)
+        AddHandler oProc.OutputDataReceived, Sub(o, e)
+                                                 If e.Data Is Nothing Then Return
+                                                 SyncLock Log
+                                                     Log.Add(e.Data)
+                                                 End SyncLock
+                                                 If e.Data.Contains("listening") Then oListening.Set()
+                                             End Sub
+        oProc.BeginOutputReadLine()
+        Assert.True(oListening.WaitOne(10000), "the stand-in did not start")
     End Sub
+
+    ''' <summary>The commands it answered (the log's lines with " -> ").</summary>
+    Public Function Commands() As String()
+        SyncLock Log
+            Return Log.Where(Function(l) l.Contains(" -> ")).ToArray
+        End SyncLock
+    End Function
 
     ''' <summary>The cabinet stops answering.</summary>
     Public Sub Halt()
@@ -87,6 +104,7 @@ Public Class CabinetProcess
 
     Public Sub Dispose() Implements IDisposable.Dispose
         Halt()
+        If Environment.GetEnvironmentVariable("KPTRACE") IsNot Nothing Then Console.Error.WriteLine(String.Join(vbLf, Log))
         IO.File.Delete(sDataFile)
     End Sub
 End Class
@@ -264,7 +282,11 @@ Public Class CabinetKeyJobsTests
     ''' <summary>Key number, status and out-by user of each slot in use on the window's first slot display.</summary>
     Private Shared Function Slots(ByVal f As frmRemoveReturnKeyMain) As String()
         Dim m As MelvaRen.MelvaRen = KeyJob.Ctl(Of MelvaRen.MelvaRen)(f, "MelvaRen1")
-        Return Enumerable.Range(0, 10).Where(Function(i) m.KeySlotNo(i) > 0).Select(Function(i) m.KeySlotNo(i) & " " & m.KeySlotStatus(i).ToString & " " & m.KeyOutByArray(i)).ToArray
+        Return Enumerable.Range(0, 10).Where(Function(i) m.KeySlotNo(i) > 0).Select(Function(i) Slot(m.KeySlotNo(i), m.KeySlotStatus(i), m.KeyOutByArray(i))).ToArray
+    End Function
+
+    Private Shared Function Slot(ByVal iKeyNo As Integer, ByVal eStatus As MelvaRen.MelvaRen.KPKeyStatus, ByVal iOutBy As Integer) As String
+        Return iKeyNo & " " & CInt(eStatus) & " " & iOutBy
     End Function
 
     <Fact>
@@ -284,11 +306,144 @@ Public Class CabinetKeyJobsTests
                                                     KeyJob.Ctl(Of Button)(w, "OK_Cmd").PerformClick()
                                                 End Sub)
             j.Run("RemoveKeyCmd")
+            Assert.StartsWith("FD LOGOFF(0) -> ", j.Cabinet.Commands().Last)
             ' Keys 1 and 2 chosen (in), key 3 shown out by user 8.
-            Assert.Equal({"1 KeySlotKeyIn 0", "2 KeySlotKeyIn 0", "3 KeySlotKeyOut 8"}, sChosen)
-            Assert.Equal({"1 KeySlotKeyOut 7", "2 KeySlotKeyOut 7", "3 KeySlotKeyOut 8"}, Slots(f))
+            Assert.Equal({Slot(1, KS.KeySlotKeyIn, 0), Slot(2, KS.KeySlotKeyIn, 0), Slot(3, KS.KeySlotKeyOut, 8)}, sChosen)
+            Assert.Equal({Slot(1, KS.KeySlotKeyOut, 7), Slot(2, KS.KeySlotKeyOut, 7), Slot(3, KS.KeySlotKeyOut, 8)}, Slots(f))
             Assert.Equal(New Dictionary(Of Integer, Integer) From {{1, 7}, {2, 7}, {3, 8}}, j.Cabinet.KeysOut())
             Assert.Empty(j.Messages)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub RemoveKeys_DualAndTripleKeys_SecondAndThirdUserLogOn()
+        Dim f As frmRemoveReturnKeyMain = Nothing
+        Using j As New KeyJob(oFix, Sub(db) SeedKeys(db, "Safe", "Vault"),
+                              "serial 2345", "user 7 1234 1 Ann Smith", "user 8 4321 1 Bob Jones", "user 9 5555 1 Cy Brown",
+                              "key 1 Safe 1 1 dual", "key 2 Vault 1 2 trip")
+            j.Logon(7, 1234)
+            j.OnForm(Of frmRemoveReturnKeyMain)(Sub(w)
+                                                    f = w
+                                                    PickKey(w, 1)
+                                                    PickKey(w, 2)
+                                                    KeyJob.Ctl(Of Button)(w, "OK_Cmd").PerformClick()
+                                                End Sub)
+            j.Logon(8, 4321)
+            j.Logon(9, 5555)
+            j.Run("RemoveKeyCmd")
+            Assert.Equal({Slot(1, KS.KeySlotKeyOut, 7), Slot(2, KS.KeySlotKeyOut, 7)}, Slots(f))
+            Assert.Equal(New Dictionary(Of Integer, Integer) From {{1, 7}, {2, 7}}, j.Cabinet.KeysOut())
+            ' Logged as dual (32, 33) and triple (34, 35, 36) removals by users 7, 8 and 9.
+            Assert.Equal({"32 7 1", "33 8 1", "34 7 2", "35 8 2", "36 9 2"}, j.Cabinet.Transactions().Where(Function(t) t(0) >= 32).Select(Function(t) t(0) & " " & t(1) & " " & t(2)).ToArray)
+        End Using
+    End Sub
+
+    ''' <summary>Picks the row of the list in the auto/manual return window (key count or box) and clicks OK.</summary>
+    Private Shared Sub AutoManOK(ByVal f As frm_AutoManKeyReturn, ByVal sCombo As String, ByVal iIndex As Integer)
+        KeyJob.Ctl(Of ComboBox)(f, sCombo).SelectedIndex = iIndex
+        KeyJob.Ctl(Of Button)(f, "OK_Cmd").PerformClick()
+    End Sub
+
+    Private Shared Function Returned(ByVal f As frm_AutoManKeyReturn) As String()
+        Return KeyJob.Ctl(Of ListView)(f, "KeyReturnListView").Items.Cast(Of ListViewItem).Select(Function(i) i.Text).ToArray
+    End Function
+
+    <Fact>
+    Public Sub ReturnKeys_AutoMode_TheCountOfKeysGoesBack()
+        Dim f As frm_AutoManKeyReturn = Nothing
+        Using j As New KeyJob(oFix, Sub(db) SeedKeys(db, "Van", "Truck", "Car"),
+                              "serial 2345", "user 7 1234 1 Ann Smith", "option 3 1",
+                              "key 1 Van 1 1 out 7", "key 2 Truck 1 2 out 7", "key 3 Car 2 1 out 7")
+            j.Logon(7, 1234)
+            j.OnForm(Of frm_AutoManKeyReturn)(Sub(w)
+                                                  f = w
+                                                  AutoManOK(w, "KeyCt_Cbo", 1)
+                                              End Sub)
+            j.Run("ReturnKeyCmd")
+            Assert.Equal(2, Returned(f).Length)
+            Assert.Equal(1, j.Cabinet.KeysOut().Count)
+            Assert.Empty(j.Messages)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ReturnKeys_ManualMode_TheKeysOfTheBoxGoBack()
+        Dim f As frm_AutoManKeyReturn = Nothing
+        Using j As New KeyJob(oFix, Sub(db) SeedKeys(db, "Van", "Truck", "Car"),
+                              "serial 2345", "user 7 1234 1 Ann Smith", "option 3 0",
+                              "key 1 Van 1 1 out 7", "key 2 Truck 2 1 out 7", "key 3 Car 2 2 out 7")
+            j.Logon(7, 1234)
+            j.OnForm(Of frm_AutoManKeyReturn)(Sub(w)
+                                                  f = w
+                                                  Assert.Equal(2, KeyJob.Ctl(Of ComboBox)(w, "VBox_cbo").Items.Count)
+                                                  AutoManOK(w, "VBox_cbo", 1)
+                                              End Sub)
+            j.Run("ReturnKeyCmd")
+            Assert.Equal(2, Returned(f).Length)
+            Assert.Equal(New Dictionary(Of Integer, Integer) From {{1, 7}}, j.Cabinet.KeysOut())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ReturnKeys_NonRandomMode_TheChosenKeysGoBack()
+        Dim f As frmRemoveReturnKeyMain = Nothing
+        Dim sChosen() As String = Nothing
+        Using j As New KeyJob(oFix, Sub(db) SeedKeys(db, "Van", "Truck", "Car"),
+                              "serial 2345", "user 7 1234 1 Ann Smith", "option 3 2",
+                              "key 1 Van 1 1 out 7", "key 2 Truck 1 2 out 7", "key 3 Car 1 3")
+            j.Logon(7, 1234)
+            j.OnForm(Of frmRemoveReturnKeyMain)(Sub(w)
+                                                    f = w
+                                                    PickKey(w, 1)
+                                                    PickKey(w, 3)
+                                                    sChosen = Slots(w)
+                                                    KeyJob.Ctl(Of Button)(w, "OK_Cmd").PerformClick()
+                                                End Sub)
+            j.Run("ReturnKeyCmd")
+            ' Key 1 may go back, key 3 is in.
+            Assert.Equal({Slot(1, KS.KeySlotOut_OKReturn, 0), Slot(3, KS.KeySlotKeyIn, 0)}, sChosen)
+            Assert.Equal(Slot(1, KS.KeySlotKeyIn, 0), Slots(f)(0))
+            Assert.Equal(New Dictionary(Of Integer, Integer) From {{2, 7}}, j.Cabinet.KeysOut())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ReturnKeysWithNotes_ViolationShown_NoteWithReasonAndUserStoredAndSent()
+        Dim sChosen() As String = Nothing
+        Dim sReasons() As String = Nothing, sUsers() As String = Nothing
+        Using j As New KeyJob(oFix, Sub(db)
+                                        SeedKeys(db, "Van", "Truck")
+                                        db.AddStaticPack(New DB_StaticVar With {.mStaticVarID = DB_StaticVar.StaticVarTypes.KeyReturnReasons, .mS1 = "Late shift", .mN5 = 1})
+                                        db.UpdateKeyAuthorization(New Object() {1, "Dan", "Boss", "555", 2})
+                                    End Sub,
+                              "serial 2345", "user 7 1234 1 Ann Smith",
+                              "key 1 Van 1 1 out 7", "key 2 Truck 1 2 out 7 due -30")
+            j.Logon(7, 1234)
+            j.OnForm(Of frmRemoveReturnKeyMain)(Sub(w)
+                                                    PickKey(w, 2)
+                                                    sChosen = Slots(w)
+                                                    KeyJob.Ctl(Of Button)(KeyJob.Ctl(Of MelvaRen.MelvaRen)(w, "MelvaRen1"), "Note_Cmd1").PerformClick()
+                                                End Sub)
+            j.OnForm(Of frmApt_Note)(Sub(n)
+                                         sReasons = KeyJob.Ctl(Of ComboBox)(n, "KeyRemovalReason_Cbo").Items.Cast(Of Object).Select(Function(i) CStr(i)).ToArray
+                                         sUsers = KeyJob.Ctl(Of ComboBox)(n, "AptUser_lb").Items.Cast(Of Object).Select(Function(i) CStr(i)).ToArray
+                                         KeyJob.Ctl(Of ComboBox)(n, "KeyRemovalReason_Cbo").SelectedIndex = 1
+                                         KeyJob.Ctl(Of ComboBox)(n, "AptUser_lb").SelectedIndex = 1
+                                         KeyJob.Ctl(Of RichTextBox)(n, "Comment_rt").Text = "Traffic"
+                                         KeyJob.Ctl(Of Button)(n, "OK_Cmd").PerformClick()
+                                     End Sub)
+            j.Then_(Function() Sub() KeyJob.Ctl(Of Button)(Application.OpenForms.OfType(Of frmRemoveReturnKeyMain).Single, "OK_Cmd").PerformClick())
+            KeyJob.Ctl(Of CheckBox)(j.Functions, "Notes_CB").Checked = True
+            j.Run("ReturnKeyCmd")
+            ' Key 2 comes back past due: the return violation is shown.
+            Assert.Equal({Slot(2, KS.KeySlotOut_OKReturn_RVWarning, 0)}, sChosen)
+            Assert.Equal("Late shift", sReasons(1))
+            Assert.Equal("Dan Boss 555", sUsers(1))
+            Dim oNote As DataRow = j.DB.GetReportData("SELECT * FROM KW_Static WHERE StaticVarID=1", True).Rows(0)
+            Assert.Equal({"Late shift", "Dan Boss 555", "Traffic"}, {oNote("S1"), oNote("S2"), oNote("S3")})
+            ' The note's ID goes to the cabinet with the key and into its log.
+            Assert.Equal({17, 7, 2, CInt(oNote("N5"))}, j.Cabinet.Transactions().Last)
+            Assert.Equal(New Dictionary(Of Integer, Integer) From {{1, 7}}, j.Cabinet.KeysOut())
         End Using
     End Sub
 
