@@ -118,7 +118,7 @@ Partial Class SCM_ControlMgr
                         oSCMptr.LogOff()
                         mBotExitCode = KW_BotEventType.FunctionComplete
                         WaitOnMsg(KWMsg.Cmds.AUX_LOGOFF_REPLY, _
-                                   FuncSt.BotExit, _
+                                   FuncSt.Terminate, _
                                   FuncSt.CommError, _
                                   OptProc.NoOp)
                         'Begin bot exit sequence cases        

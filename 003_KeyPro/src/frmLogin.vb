@@ -42,10 +42,12 @@ Public Class frmLogin
     Private Sub DoTheOK()
         If mBioLoginReq Then
             If Not UID_txt.Text = "" Then
-                ' Disable and hide before raising so a second click or Enter cannot raise Login
-                ' twice; DoEvents lets the hide paint before the handler runs.
+                ' Disable and close before raising so a second click or Enter cannot raise Login
+                ' twice; DoEvents lets the close paint before the handler runs. Closed, not only
+                ' hidden: under Mono only a closed dialog gives back the windows it disabled.
                 Me.OK_Cmd.Enabled = False
-                Me.Visible = False
+                mParentShutdownRequest = True
+                Me.Close()
                 System.Windows.Forms.Application.DoEvents()
                 RaiseEvent Login(CInt(Val(UID_txt.Text)), -1)
             End If
@@ -54,7 +56,8 @@ Public Class frmLogin
             ' no message.
             If Not (UID_txt.Text = "") And Not (UPIN_txt.Text = "") Then
                 Me.OK_Cmd.Enabled = False
-                Me.Visible = False
+                mParentShutdownRequest = True
+                Me.Close()
                 System.Windows.Forms.Application.DoEvents()
                 RaiseEvent Login(CInt(Val(UID_txt.Text)), CInt(Val(UPIN_txt.Text)))
             End If

@@ -126,7 +126,7 @@ Public Class KeyJob
     Public ReadOnly Functions As New frmKW_Functions
     Private ReadOnly oSteps As New Queue(Of Func(Of Action))
     Private ReadOnly oSeen As New HashSet(Of Form)
-    Private ReadOnly oLoop As New ApplicationContext
+    Private oLoop As ApplicationContext
     Private ReadOnly oPoster As New Control
     Private WithEvents oTimer As New Windows.Forms.Timer With {.Interval = 20}
     Private mDone As Integer
@@ -178,13 +178,18 @@ Public Class KeyJob
                             End Sub)
     End Sub
 
-    ''' <summary>Clicks a button of the KeyWatcher Functions window, then works the queued steps until the job ends.</summary>
+    ''' <summary>
+    ''' Clicks a button of the KeyWatcher Functions window, then works the queued steps until the job
+    ''' ends (KWFunctionComplete), no window is modal and every step is taken.
+    ''' </summary>
     Public Sub Run(ByVal sButton As String, Optional ByVal iSeconds As Integer = 20)
         Dim oUser As List(Of Func(Of Action)) = oSteps.ToList
         oSteps.Clear()
         Then_(Function() Sub() Ctl(Of Button)(Functions, sButton).PerformClick())
         oUser.ForEach(AddressOf oSteps.Enqueue)
         mUntil = Now.AddSeconds(iSeconds)
+        mDone = 0
+        oLoop = New ApplicationContext
         oTimer.Start()
         Application.Run(oLoop)
         oTimer.Stop()
@@ -192,6 +197,9 @@ Public Class KeyJob
         Assert.True(mDone = 1, "the job did not end; steps left: " & oSteps.Count & "; messages: " & String.Join(" | ", Messages))
         Assert.Empty(oSteps)
         Assert.False(Main.oSCM_Control_Mgr.mActiveFunctionFlag)
+        ' The job's windows are gone and the KeyWatcher Functions window takes input again.
+        Assert.Empty(Application.OpenForms.Cast(Of Form).Where(Function(f) f IsNot Functions))
+        Assert.True(Functions.Enabled)
     End Sub
 
     Private Sub OnIdle(ByVal sender As Object, ByVal e As EventArgs)
@@ -199,6 +207,9 @@ Public Class KeyJob
             If oForm.GetType().Name = "MessageBoxForm" AndAlso oForm.Visible AndAlso oSeen.Add(oForm) Then
                 Messages.Add(CStr(oForm.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(oForm)))
                 oForm.DialogResult = DialogResult.OK
+                ' Mono's message box is never disposed: its finalizer would detach it from its owner
+                ' (the logon window) once both are garbage and crash the test run, so it is detached now.
+                oForm.Owner = Nothing
             End If
         Next
         If oSteps.Count = 0 Or mError IsNot Nothing Then Return
@@ -444,6 +455,103 @@ Public Class CabinetKeyJobsTests
             ' The note's ID goes to the cabinet with the key and into its log.
             Assert.Equal({17, 7, 2, CInt(oNote("N5"))}, j.Cabinet.Transactions().Last)
             Assert.Equal(New Dictionary(Of Integer, Integer) From {{1, 7}}, j.Cabinet.KeysOut())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub RemoveGroup_TheGroupsKeysReleasedAndListed_OneLogoff()
+        Dim f As frmRemoveGrp = Nothing
+        Using j As New KeyJob(oFix, Sub(db)
+                                        SeedKeys(db, "Van", "Truck", "Car")
+                                        Dim oGrp As New DB_Group_Record With {.mGrpNo = 3, .mGrpName = "Night"}
+                                        oGrp.mGrpKeyList(0) = 1
+                                        oGrp.mGrpKeyList(1) = 2
+                                        db.StoreGroup(oGrp, True)
+                                    End Sub,
+                              "serial 2345", "user 7 1234 1 Ann Smith",
+                              "key 1 Van 1 1", "key 2 Truck 1 2", "key 3 Car 1 3", "group 3 Night 1 2")
+            j.Logon(7, 1234)
+            j.OnForm(Of frmRemoveGrp)(Sub(w)
+                                          f = w
+                                          KeyJob.Ctl(Of ComboBox)(w, "GrpListCombo").SelectedIndex = 0
+                                          KeyJob.Ctl(Of Button)(w, "OK_Cmd").PerformClick()
+                                      End Sub)
+            j.Run("RemoveGrpCmd")
+            Assert.Equal(1, j.Cabinet.Commands().Count(Function(c) c.StartsWith("FD LOGOFF")))
+            Assert.Equal(2, KeyJob.Ctl(Of ListBox)(f, "KeyRemovalList").Items.Count)
+            Assert.Equal(New Dictionary(Of Integer, Integer) From {{1, 7}, {2, 7}}, j.Cabinet.KeysOut())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ReleaseLocation_TheKeyInTheBoxAndSlotIsReleased()
+        Using j As New KeyJob(oFix, Nothing,
+                              "serial 2345", "user 7 1234 1 Ann Smith", "key 1 Van 1 1", "key 2 Truck 2 5")
+            j.Logon(7, 1234)
+            j.OnForm(Of frmRelLocation)(Sub(w)
+                                            KeyJob.Ctl(Of ComboBox)(w, "MaxVboxCmbo").SelectedIndex = 1
+                                            KeyJob.Ctl(Of TextBox)(w, "Slot_txt").Text = "5"
+                                            KeyJob.Ctl(Of Button)(w, "OK_Cmd").PerformClick()
+                                        End Sub)
+            j.Run("Rel_Loc_Cmd")
+            Assert.Equal(New Dictionary(Of Integer, Integer) From {{2, 7}}, j.Cabinet.KeysOut())
+            Assert.Empty(j.Messages)
+        End Using
+    End Sub
+
+    ''' <summary>The message a job's end shows, from the string table.</summary>
+    Private Shared Function Text(ByVal sID As String) As String
+        Return New Resources.ResourceManager("KeyPro.KeyPro", GetType(frmMain).Assembly).GetString(sID)
+    End Function
+
+    <Fact>
+    Public Sub WrongLogon_EachJobEndsWithInvalidLogon()
+        Using j As New KeyJob(oFix, Sub(db) SeedKeys(db, "Van"), "serial 2345", "user 7 1234 1 Ann Smith", "key 1 Van 1 1")
+            For Each sButton As String In {"RemoveKeyCmd", "ReturnKeyCmd", "RemoveGrpCmd", "Rel_Loc_Cmd"}
+                j.Logon(7, 9999)
+                j.Run(sButton)
+            Next
+            Assert.Equal(Enumerable.Repeat(Text("0957"), 4), j.Messages)
+            Assert.Empty(j.Cabinet.KeysOut())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub CabinetBusy_EachJobEndsWithSystemBusy()
+        Using j As New KeyJob(oFix, Sub(db) SeedKeys(db, "Van"), "serial 2345", "user 7 1234 1 Ann Smith", "key 1 Van 1 1", "keypad 5")
+            For Each sButton As String In {"RemoveKeyCmd", "ReturnKeyCmd", "RemoveGrpCmd", "Rel_Loc_Cmd"}
+                j.Logon(7, 1234)
+                j.Run(sButton)
+            Next
+            Assert.Equal(Enumerable.Repeat(Text("0955"), 4), j.Messages)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub CabinetStopsAnswering_RemoveKeys_EndsNotResponding()
+        Using j As New KeyJob(oFix, Sub(db) SeedKeys(db, "Van"), "serial 2345", "user 7 1234 1 Ann Smith", "key 1 Van 1 1")
+            j.Logon(7, 1234)
+            j.OnForm(Of frmRemoveReturnKeyMain)(Sub(w)
+                                                    j.Cabinet.Halt()
+                                                    PickKey(w, 1)
+                                                End Sub)
+            j.Run("RemoveKeyCmd")
+            Assert.Equal({Text("0956")}, j.Messages)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub CabinetStopsAnswering_ReturnKeysWithNotes_TimeoutReachesTheBot()
+        Using j As New KeyJob(oFix, Sub(db) SeedKeys(db, "Van"), "serial 2345", "user 7 1234 1 Ann Smith", "key 1 Van 1 1 out 7")
+            j.Logon(7, 1234)
+            j.OnForm(Of frmRemoveReturnKeyMain)(Sub(w)
+                                                    PickKey(w, 1)
+                                                    j.Cabinet.Halt()
+                                                    KeyJob.Ctl(Of Button)(w, "OK_Cmd").PerformClick()
+                                                End Sub)
+            KeyJob.Ctl(Of CheckBox)(j.Functions, "Notes_CB").Checked = True
+            j.Run("ReturnKeyCmd")
+            Assert.Equal({Text("0954")}, j.Messages)
         End Using
     End Sub
 
