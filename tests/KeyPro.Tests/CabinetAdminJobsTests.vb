@@ -92,7 +92,7 @@ Public Class CabinetAdminJobsTests
         Dim sExe As String = IO.Path.Combine(IO.Path.GetDirectoryName(GetType(CabinetAdminJobsTests).Assembly.Location), "KeyWatcher.exe")
         oCabinet = New Process
         oCabinet.StartInfo = New ProcessStartInfo("mono", """" & sExe & """ " & mPort & " """ & sData & """") With {
-            .UseShellExecute = False, .RedirectStandardOutput = True}
+            .UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True}
         AddHandler oCabinet.OutputDataReceived, Sub(s, e)
                                                     SyncLock oLog
                                                         oLog.AppendLine(e.Data)
@@ -218,15 +218,18 @@ Public Class CabinetAdminJobsTests
 #End Region
 
     Public Sub Dispose() Implements IDisposable.Dispose
+        If oCabinet IsNot Nothing AndAlso Not oCabinet.HasExited Then oCabinet.Kill()
         oStepTimer.Dispose()
+        ' The controller's scheduler and retry timer stop with the test.
+        If oMgr IsNot Nothing Then
+            Ctl(Of Object)(oMgr, "oKW_Scheduler").Enabled(False)
+            Ctl(Of Timers.Timer)(oMgr, "oQueTimer").Enabled = False
+        End If
         oDialogs.Dispose()
         CloseAll()
         oInvoker.Dispose()
         Application.DoEvents()
-        If oCabinet IsNot Nothing Then
-            If Not oCabinet.HasExited Then oCabinet.Kill()
-            oCabinet.WaitForExit(2000)
-        End If
+        If oCabinet IsNot Nothing Then oCabinet.WaitForExit(2000)
         If yOldIni Is Nothing Then IO.File.Delete(sIniFile) Else IO.File.WriteAllBytes(sIniFile, yOldIni)
         Try
             IO.Directory.Delete(sConfigPath, True)
@@ -442,6 +445,47 @@ Public Class CabinetAdminJobsTests
         Assert.Equal({Text("0954")}, oDialogs.Messages)
         Assert.Equal("5", KpiValue("Transaction", "LastIndex"))
         Assert.Empty(DBRows("SELECT KWTransactionNo FROM Transactions"))
+    End Sub
+
+
+    ''' <summary>A minute of the scheduler's timer (its Tick handler called, as the timer calls it).</summary>
+    Private Sub SchedulerMinute()
+        Dim oSched As Object = Ctl(Of Object)(oMgr, "oKW_Scheduler")
+        oSched.GetType.GetMethod("MainTmr_Tick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(oSched, New Object() {Nothing, EventArgs.Empty})
+    End Sub
+
+    Private Sub CabinetLogOn()
+        CabinetSession(Sub(oSCM, Reply)
+                           oSCM.LogOn(7, 1234)
+                           Reply()
+                           oSCM.LogOff()
+                           Reply()
+                       End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub CollectTransactions_ByTheScheduler_NotWhileTheMainWindowsBoxPausesIt()
+        StartCabinet()
+        ' This PC polls KW1 online (every minute).
+        Kpi("KW_Info", "PollingPCID", "4711")
+        Kpi("SCHEDULER", "Enabled", "TRUE")
+        Kpi("SCHEDULER", "Interval", "2,0,0,0,0,0,1")
+        NewMgr()
+        CabinetLogOn()
+        SchedulerMinute()
+        Assert.Equal({"1|1"}, DBRows("SELECT KWTransactionNo, EventCode FROM Transactions"))
+        Assert.Equal("1", KpiValue("Transaction", "LastIndex"))
+
+        oMgr.DisableTransactionCollecting(True)
+        CabinetLogOn()
+        SchedulerMinute()
+        Assert.Single(DBRows("SELECT KWTransactionNo FROM Transactions"))
+        oMgr.DisableTransactionCollecting(False)
+        SchedulerMinute()
+        Assert.Equal({"1|1", "2|1"}, DBRows("SELECT KWTransactionNo, EventCode FROM Transactions ORDER BY KWTransactionNo"))
+        Assert.Equal("2", KpiValue("Transaction", "LastIndex"))
+        Assert.Empty(oDialogs.Messages)
+        Assert.Empty(Application.OpenForms.OfType(Of frmTransStats))
     End Sub
 
 End Class
