@@ -179,7 +179,13 @@ Public Class CabinetAdminJobsTests
 
     ''' <summary>The cabinet logon window: user ID and PIN typed, OK.</summary>
     Private Sub LogOn(ByVal UID As Integer, ByVal PIN As Integer)
-        WhenThen(Function() Shown(Of frmLogin)() IsNot Nothing,
+        ' The user types once the window is up (its Load pumps messages before the modal loop runs).
+        Dim Seen As Date = Date.MaxValue
+        WhenThen(Function()
+                     If Shown(Of frmLogin)() Is Nothing Then Return False
+                     If Seen = Date.MaxValue Then Seen = Now
+                     Return Now > Seen.AddMilliseconds(200)
+                 End Function,
                  Sub()
                      Dim F As frmLogin = Shown(Of frmLogin)()
                      Ctl(Of TextBox)(F, "UID_txt").Text = CStr(UID)
@@ -486,6 +492,28 @@ Public Class CabinetAdminJobsTests
         Assert.Equal("2", KpiValue("Transaction", "LastIndex"))
         Assert.Empty(oDialogs.Messages)
         Assert.Empty(Application.OpenForms.OfType(Of frmTransStats))
+    End Sub
+
+
+    ''' <summary>The stand-in's data as PCDatabase lists it.</summary>
+    Private ReadOnly aCabinetDB As String() = {"7|Ann|Smith|1", "8|Bob|Jones|2", "1|Van|1|1", "2|Truck|1|2", "3|Boat|2|1", "1|Fleet", "1|1", "1|2", "1|Day|8|17"}
+
+    Private Function PCDatabase() As String()
+        Return DBRows("SELECT UserID, UserFName, UserLName, UserAccessLevel FROM Users ORDER BY UserID").Concat(
+               DBRows("SELECT KeyNo, KeyName, SlaveID, SlotID FROM Keys ORDER BY KeyNo")).Concat(
+               DBRows("SELECT GrpNo, GrpName FROM Groups ORDER BY GrpNo")).Concat(
+               DBRows("SELECT GrpNo, KeyNo FROM GroupKeyLists ORDER BY GrpNo, KeyNo")).Concat(
+               DBRows("SELECT TZNo, TZName, StartHr, EndHr FROM TimeZones ORDER BY TZNo")).ToArray
+    End Function
+
+    <Fact>
+    Public Sub UploadDB_TheCabinetsDatabaseIntoThePC()
+        StartCabinet()
+        NewMgr()
+        LogOn(7, 1234)
+        Run(SCM_ControlMgr.KW_FunctionType.UPLOAD_DB)
+        Assert.Equal(aCabinetDB, PCDatabase())
+        Assert.Empty(oDialogs.Messages)
     End Sub
 
 End Class
