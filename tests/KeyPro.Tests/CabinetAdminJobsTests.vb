@@ -516,4 +516,31 @@ Public Class CabinetAdminJobsTests
         Assert.Empty(oDialogs.Messages)
     End Sub
 
+
+    ''' <summary>Key 3 renamed and key 4 added on the PC, as the database window's key editor saves them.</summary>
+    Private Sub EditKeysOnThePC()
+        For Each K In {Tuple.Create(3, "Ship", 1, KW_DB_Mgr.DBModType.Update), Tuple.Create(4, "Cart", 2, KW_DB_Mgr.DBModType.AddNew)}
+            Dim oKey As New DB_Key_Record With {.mKeyNo = K.Item1, .mKeyName = K.Item2, .mKeyName2 = ""}
+            oKey.oLearnedKeyInfoBU.SlaveID = 2
+            oKey.oLearnedKeyInfoBU.SlotID = K.Item3
+            oDB.KeyModifyRecord(oKey, K.Item4)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub DownloadDB_ThePCsDatabaseIntoTheCabinet()
+        StartCabinet()
+        NewMgr()
+        LogOn(7, 1234)
+        Run(SCM_ControlMgr.KW_FunctionType.UPLOAD_DB)
+        EditKeysOnThePC()
+        LogOn(7, 1234)
+        Run(SCM_ControlMgr.KW_FunctionType.DOWNLOAD_DB)
+        Assert.Empty(oDialogs.Messages)
+        ' What the cabinet holds now, read back.
+        LogOn(7, 1234)
+        Run(SCM_ControlMgr.KW_FunctionType.UPLOAD_DB)
+        Assert.Equal(aCabinetDB.Take(4).Concat({"3|Ship|2|1", "4|Cart|2|2"}).Concat(aCabinetDB.Skip(5)), PCDatabase())
+    End Sub
+
 End Class
