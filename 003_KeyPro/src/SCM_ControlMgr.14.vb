@@ -509,8 +509,8 @@ Partial Public Class SCM_ControlMgr
         Private oPollingTimer As New System.Timers.Timer
 
         Public Sub New()
-            ' Polls every 250 ms once enabled; System.Timers.Timer raises Elapsed on a thread-pool
-            ' thread, not the UI thread.
+            ' Polls every 250 ms once enabled; Elapsed is raised on the setup window's thread (its
+            ' SynchronizingObject, set when the window is made).
             oPollingTimer.Interval = 250D
             oPollingTimer.Enabled = False
             ' The handler is attached once here, so enabling and disabling the timer does not add

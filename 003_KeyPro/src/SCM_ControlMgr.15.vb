@@ -66,6 +66,8 @@ Partial Public Class SCM_ControlMgr
                 Select Case oBotStateControl.mActiveState
                     Case FuncSt.UserValidated
                         frm_Setup = New frmSetup
+                        ' Polls and pings run on the window's thread, as Mono's forms need.
+                        oPollingTimer.SynchronizingObject = frm_Setup
                         ComPacket.mCommand = KWMsg.Cmds.AUX_SETUP_START
                         ComPacket.mMsgSize = 0
                         oSCMptr.Send_KW_Msg(ComPacket, True)

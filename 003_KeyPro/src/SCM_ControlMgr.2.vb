@@ -259,6 +259,8 @@ Partial Public Class SCM_ControlMgr
 
                             End If
                     End Select
+                    ' A branch that started no bot (no database, no L1 user) closes the link too.
+                    If Not mActiveFunctionFlag Then oSCM.Disconnect()
                 Else
                     'Unable Connect to KW
                     mActiveFunctionFlag = False
@@ -415,7 +417,8 @@ Partial Public Class SCM_ControlMgr
 
             End If
 
-            FuncCompleteFlag = True
+            ' No cabinet is synced without a logon (a fingerprint logon that failed leaves PIN < 0).
+            FuncCompleteFlag = (PIN >= 0)
 
             While FuncCompleteFlag
                 Select Case xState
@@ -504,7 +507,8 @@ Partial Public Class SCM_ControlMgr
                                 End If
 
                             End If
-
+                            ' The sync bot's end has closed the link; a cabinet not synced closes it here.
+                            oSCM.Disconnect()
                         Else
                             oSCM.Disconnect()
                             oLogger.AddLogEntry("KW Connection Error" & oKWConfigMgr.KW_Info.mKWName)

@@ -72,8 +72,8 @@ Partial Public Class SCM_ControlMgr
 
                 Case 11
                     ComPacket.mCommand = KWMsg.Cmds.AUX_UPD_USER_DB_RECORD
-                    ' A Nothing entry is the only exit from this case shown here. It sets the next
-                    ' table's state, but the loop still goes on over any entries after it.
+                    ' A Nothing entry sets the next table's state; a record the cabinet did not
+                    ' take leaves the loop in the error state.
                     For mDB_Ptr = 0 To UBound(oDB_List)
                         oUserRecord = CType(oDB_List(mDB_Ptr), DB_User_Record)
                         If oUserRecord IsNot Nothing Then
@@ -92,6 +92,8 @@ Partial Public Class SCM_ControlMgr
                             frmDLStatus.PingProgress()
                             oSCMptr.Send_KW_Msg(ComPacket, True)
                             WaitOnMsg(KWMsg.Cmds.AUX_UPD_USER_DB_RECORD_REPLY, FuncSt.StreamUsers, FuncSt.CommError, OptProc.ParseUserResponce)
+                            ' A record not taken ends the stream, so the table's end cannot hide it.
+                            If oBotStateControl.mActiveState <> FuncSt.StreamUsers Then Exit For
                         Else
                             ' Bio templates are only sent to a biometric unit. Otherwise the flow
                             ' goes straight to keys.
@@ -160,6 +162,8 @@ Partial Public Class SCM_ControlMgr
                             frmDLStatus.PingProgress()
                             oSCMptr.Send_KW_Msg(ComPacket, True)
                             WaitOnMsg(KWMsg.Cmds.AUX_UPD_KEY_DB_RECORD_REPLY, FuncSt.StreamKeys, FuncSt.CommError, OptProc.ParseKeyResponce)
+                            ' A record not taken ends the stream, so the table's end cannot hide it.
+                            If oBotStateControl.mActiveState <> FuncSt.StreamKeys Then Exit For
                         Else
                             oBotStateControl.mActiveState = 20
                         End If
@@ -191,7 +195,9 @@ Partial Public Class SCM_ControlMgr
                             ComPacket.mMsgSize = 109
                             frmDLStatus.PingProgress()
                             oSCMptr.Send_KW_Msg(ComPacket, True)
-                            WaitOnMsg(KWMsg.Cmds.AUX_UPD_RESTRIC_NODE_DB_RECORD_REPLY, FuncSt.StreamKeys, FuncSt.CommError, OptProc.ParseNodeResponce)
+                            WaitOnMsg(KWMsg.Cmds.AUX_UPD_RESTRIC_NODE_DB_RECORD_REPLY, FuncSt.StreamRest, FuncSt.CommError, OptProc.ParseNodeResponce)
+                            ' A record not taken ends the stream, so the table's end cannot hide it.
+                            If oBotStateControl.mActiveState <> FuncSt.StreamRest Then Exit For
                         Else
                             oBotStateControl.mActiveState = 40
                         End If
@@ -221,6 +227,8 @@ Partial Public Class SCM_ControlMgr
                             frmDLStatus.PingProgress()
                             oSCMptr.Send_KW_Msg(ComPacket, True)
                             WaitOnMsg(KWMsg.Cmds.AUX_UPD_GROUP_DB_RECORD_REPLY, FuncSt.StreamGrps, FuncSt.CommError, OptProc.ParseGrpResponce)
+                            ' A record not taken ends the stream, so the table's end cannot hide it.
+                            If oBotStateControl.mActiveState <> FuncSt.StreamGrps Then Exit For
                         Else
                             oBotStateControl.mActiveState = 50
                         End If
@@ -251,6 +259,8 @@ Partial Public Class SCM_ControlMgr
                             frmDLStatus.PingProgress()
                             oSCMptr.Send_KW_Msg(ComPacket, True)
                             WaitOnMsg(KWMsg.Cmds.AUX_UPD_TZ_DB_RECORD_REPLY, FuncSt.StreamTZs, FuncSt.CommError, OptProc.ParseTZResponce)
+                            ' A record not taken ends the stream, so the table's end cannot hide it.
+                            If oBotStateControl.mActiveState <> FuncSt.StreamTZs Then Exit For
                         Else
                             oBotStateControl.mActiveState = 100
                             ' The status form closes once time zones end. Signatures, notes and

@@ -64,6 +64,7 @@ Public Class frmAlarmView
             ' Assigning a new instance to the WithEvents field moves the Elapsed handler to it.
             ' The idle count restarts from zero.
             mtmrFormCloseTimer = New System.Timers.Timer
+            mtmrFormCloseTimer.SynchronizingObject = Me     ' Mono's forms need their own thread
             mIdleCt = 0 'Reset timeout counter
             mtmrFormCloseTimer.Interval = 5000 '5sec interval
             mtmrFormCloseTimer.Enabled = True
@@ -345,8 +346,8 @@ Public Class frmAlarmView
 
     Private WithEvents mtmrFormCloseTimer As New System.Timers.Timer
     ''' <summary>
-    ''' No SynchronizingObject is set, so this runs on a thread pool thread, and PingKW and Cancel
-    ''' handlers run there, not on the UI thread.
+    ''' Runs on this window's thread (ActivatePingTimer sets the SynchronizingObject), and so do the
+    ''' PingKW and Cancel handlers.
     ''' </summary>
     Private Sub mtmrFormCloseTimer_Elapsed(ByVal sender As System.Object, ByVal e As System.Timers.ElapsedEventArgs) Handles mtmrFormCloseTimer.Elapsed
 

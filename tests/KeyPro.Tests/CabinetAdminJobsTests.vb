@@ -543,4 +543,64 @@ Public Class CabinetAdminJobsTests
         Assert.Equal(aCabinetDB.Take(4).Concat({"3|Ship|2|1", "4|Cart|2|2"}).Concat(aCabinetDB.Skip(5)), PCDatabase())
     End Sub
 
+
+#Region "Error paths"
+    <Fact>
+    Public Sub Alarms_KeypadInUse_CabinetBusy()
+        StartCabinet(aCabinet.Concat({"keypad 8"}).ToArray)
+        NewMgr()
+        LogOn(7, 1234)
+        Run(SCM_ControlMgr.KW_FunctionType.ALARM)
+        Assert.Equal({Text("0955")}, oDialogs.Messages)
+        Assert.Empty(Application.OpenForms.OfType(Of frmAlarmView).Where(Function(f) f.Visible))
+    End Sub
+
+    <Fact>
+    Public Sub UploadDB_CabinetOfAnotherSerial_NothingStored()
+        StartCabinet()
+        Kpi("KW_Info", "KW_SN", "111111")
+        NewMgr()
+        LogOn(7, 1234)
+        Run(SCM_ControlMgr.KW_FunctionType.UPLOAD_DB)
+        Assert.Equal({Text("0961")}, oDialogs.Messages)
+        Assert.Empty(PCDatabase())
+    End Sub
+
+    <Fact>
+    Public Sub DownloadDB_NoL1UserOnThePC_Refused_LinkClosed()
+        StartCabinet()
+        NewMgr()
+        Dim oStats As New List(Of SCM.ConnStats)
+        AddHandler oMgr.CommStatus, Sub(N As SCM.ConnStats, S As String) oStats.Add(N)
+        oDone.Clear()
+        oMgr.SCM_FunctionStart("KW1", SCM_ControlMgr.KW_FunctionType.DOWNLOAD_DB)
+        Assert.Equal({Text("2525")}, oDialogs.Messages)
+        Assert.Equal(SCM.ConnStats.NotConnected, oStats.Last)
+        Assert.False(oMgr.mActiveFunctionFlag)
+    End Sub
+
+    <Fact>
+    Public Sub DownloadDB_CabinetStopsAnswering_EndsAtTheFirstRecordNotTaken()
+        ' Enough keys that the download is still sending them when the cabinet stops.
+        StartCabinet(aCabinet.Concat(Enumerable.Range(10, 40).Select(Function(k) "key " & k & " K" & k & " 3 " & k)).ToArray)
+        NewMgr()
+        LogOn(7, 1234)
+        Run(SCM_ControlMgr.KW_FunctionType.UPLOAD_DB)
+        Dim Watcher As Threading.Tasks.Task = Threading.Tasks.Task.Run(
+            Sub()
+                Do Until CabinetLog().Contains("UPD_KEY_DB_RECORD")
+                    Threading.Thread.Sleep(1)
+                Loop
+                Process.Start("kill", "-STOP " & oCabinet.Id).WaitForExit()
+            End Sub)
+        LogOn(7, 1234)
+        Dim Started As Date = Now
+        Run(SCM_ControlMgr.KW_FunctionType.DOWNLOAD_DB)
+        Assert.Equal({Text("0954")}, oDialogs.Messages)
+        ' One reply timeout (4 s), not one for each key left.
+        Assert.InRange((Now - Started).TotalSeconds, 3, 10)
+        Assert.Empty(Application.OpenForms.OfType(Of frmSCM_DBStatus).Where(Function(f) f.Visible))
+    End Sub
+#End Region
+
 End Class
