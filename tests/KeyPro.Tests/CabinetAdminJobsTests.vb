@@ -603,4 +603,51 @@ Public Class CabinetAdminJobsTests
     End Sub
 #End Region
 
+
+    ''' <summary>
+    ''' At the cabinet: key 1 renamed Bus (its record's CRC no longer the PC's), and the database
+    ''' signatures changed with it, as an edit at the cabinet leaves them.
+    ''' </summary>
+    Private Sub EditKeyAtTheCabinet()
+        CabinetSession(Sub(oSCM, Reply)
+                           oSCM.LogOn(7, 1234)
+                           Reply()
+                           Dim Msg As New KWMsg With {.mCommand = KWMsg.Cmds.AUX_UPD_KEY_DB_RECORD, .mMsgSize = 48}
+                           Dim Rec As Byte() = {1, 0, 1, 0, 1, AscW("B"c), AscW("u"c), AscW("s"c)}
+                           For i As Integer = 0 To Rec.Length - 1
+                               Msg(i) = Rec(i)
+                           Next
+                           Msg(3 + 36) = 1 : Msg(3 + 37) = 1 : Msg(3 + 40) = &H12 : Msg(3 + 41) = &H34
+                           oSCM.Send_KW_Msg(Msg, True)
+                           Reply()
+                           Msg = New KWMsg With {.mCommand = KWMsg.Cmds.AUX_SET_DB_FLAG_SIGS, .mMsgSize = 11}
+                           For i As Integer = 1 To 10
+                               Msg(i) = CByte(i)
+                           Next
+                           oSCM.Send_KW_Msg(Msg, True)
+                           Reply()
+                           oSCM.LogOff()
+                           Reply()
+                       End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub SyncDB_BothWaysByChecksums()
+        StartCabinet()
+        NewMgr()
+        LogOn(7, 1234)
+        Run(SCM_ControlMgr.KW_FunctionType.UPLOAD_DB)
+        EditKeysOnThePC()
+        EditKeyAtTheCabinet()
+        LogOn(7, 1234)
+        Run(SCM_ControlMgr.KW_FunctionType.SYSNC_DB)
+        Assert.Empty(oDialogs.Messages)
+        Dim aSynced As String() = aCabinetDB.Take(2).Concat({"1|Bus|1|1", "2|Truck|1|2", "3|Ship|2|1", "4|Cart|2|2"}).Concat(aCabinetDB.Skip(5)).ToArray
+        Assert.Equal(aSynced, PCDatabase())
+        ' The cabinet holds the same, read back.
+        LogOn(7, 1234)
+        Run(SCM_ControlMgr.KW_FunctionType.UPLOAD_DB)
+        Assert.Equal(aSynced, PCDatabase())
+    End Sub
+
 End Class
