@@ -4,6 +4,7 @@ Imports System.Linq
 Imports System.Net
 Imports System.Net.Sockets
 Imports System.Reflection
+Imports System.Text.RegularExpressions
 Imports KeyPro
 
 ''' <summary>
@@ -20,6 +21,7 @@ Public Class CabinetAdminJobsTests
     Private ReadOnly sIniFile As String
     Private ReadOnly yOldIni As Byte()
     Private oCabinet As Process
+    Private ReadOnly oCabinets As New List(Of Process)
     Private ReadOnly oLog As New Text.StringBuilder
     Private mPort As Integer
     Private oMgr As SCM_ControlMgr
@@ -33,6 +35,7 @@ Public Class CabinetAdminJobsTests
     Private ReadOnly oInvoker As New Form
     Private mDeadline As Date
     Private mActing As Boolean
+    Private ReadOnly oSeenForms As New HashSet(Of Form)
 
     ''' <summary>The cabinet's data (stubs/KeyWatcher data file lines).</summary>
     Private ReadOnly aCabinet As String() = {
@@ -81,31 +84,33 @@ Public Class CabinetAdminJobsTests
         Return New IniMgr(IO.Path.Combine(sConfigPath, "KW1.kpi")).GetKeyValue(sSection, sKey, "")
     End Function
 
-    ''' <summary>Starts the stand-in with the cabinet's data on a free port and points KW1 at it.</summary>
-    Private Sub StartCabinet(Optional ByVal aData As String() = Nothing)
+    ''' <summary>Starts a stand-in with the cabinet's data on a free port and points the cabinet (KW1) at it.</summary>
+    Private Sub StartCabinet(Optional ByVal aData As String() = Nothing, Optional ByVal sKW As String = "KW1")
         Dim L As New TcpListener(IPAddress.Loopback, 0)
         L.Start()
-        mPort = CType(L.LocalEndpoint, IPEndPoint).Port
+        Dim Port As Integer = CType(L.LocalEndpoint, IPEndPoint).Port
         L.Stop()
-        Dim sData As String = IO.Path.Combine(sConfigPath, "cabinet.txt")
+        Dim sData As String = IO.Path.Combine(sConfigPath, sKW & ".txt")
         IO.File.WriteAllLines(sData, If(aData, aCabinet))
         Dim sExe As String = IO.Path.Combine(IO.Path.GetDirectoryName(GetType(CabinetAdminJobsTests).Assembly.Location), "KeyWatcher.exe")
-        oCabinet = New Process
-        oCabinet.StartInfo = New ProcessStartInfo("mono", """" & sExe & """ " & mPort & " """ & sData & """") With {
+        Dim oProcess As New Process
+        oProcess.StartInfo = New ProcessStartInfo("mono", """" & sExe & """ " & Port & " """ & sData & """") With {
             .UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True}
-        AddHandler oCabinet.OutputDataReceived, Sub(s, e)
+        AddHandler oProcess.OutputDataReceived, Sub(s, e)
                                                     SyncLock oLog
-                                                        oLog.AppendLine(e.Data)
+                                                        oLog.AppendLine(sKW & " " & e.Data)
                                                     End SyncLock
                                                 End Sub
-        oCabinet.Start()
-        oCabinet.BeginOutputReadLine()
+        oProcess.Start()
+        oCabinets.Add(oProcess)
+        oProcess.BeginOutputReadLine()
         Dim Until As Date = Now.AddSeconds(10)
-        Do Until CabinetLog().Contains("listening")
+        Do Until CabinetLog().Contains(sKW & " KeyWatcher stand-in")
             Assert.True(Now < Until, "the stand-in did not start")
             Threading.Thread.Sleep(20)
         Loop
-        Kpi("LAN", "RemotePort", CStr(mPort))
+        Kpi("LAN", "RemotePort", CStr(Port), sKW)
+        If sKW = "KW1" Then oCabinet = oProcess : mPort = Port
     End Sub
 
     Private Function CabinetLog() As String
@@ -131,6 +136,7 @@ Public Class CabinetAdminJobsTests
     End Sub
 
     Private Sub oStepTimer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles oStepTimer.Tick
+        oSeenForms.UnionWith(Application.OpenForms.Cast(Of Form))
         ' A job that hangs in a window of its own is ended by closing every window, so the test fails, not hangs.
         If mDeadline <> Date.MinValue AndAlso Now > mDeadline Then
             mDeadline = Date.MinValue
@@ -203,7 +209,7 @@ Public Class CabinetAdminJobsTests
     End Sub
 
     Private Sub WaitDone()
-        Do Until (oDone.Count > 0 And oSteps.Count = 0) Or oErrors.Count > 0
+        Do Until (oDone.Count > 0 And oSteps.Count = 0 And Not mActing) Or oErrors.Count > 0
             Application.DoEvents()
             Threading.Thread.Sleep(5)
         Loop
@@ -224,7 +230,9 @@ Public Class CabinetAdminJobsTests
 #End Region
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        If oCabinet IsNot Nothing AndAlso Not oCabinet.HasExited Then oCabinet.Kill()
+        For Each oProcess As Process In oCabinets
+            If Not oProcess.HasExited Then oProcess.Kill()
+        Next
         oStepTimer.Dispose()
         ' The controller's scheduler and retry timer stop with the test.
         If oMgr IsNot Nothing Then
@@ -235,7 +243,9 @@ Public Class CabinetAdminJobsTests
         CloseAll()
         oInvoker.Dispose()
         Application.DoEvents()
-        If oCabinet IsNot Nothing Then oCabinet.WaitForExit(2000)
+        For Each oProcess As Process In oCabinets
+            oProcess.WaitForExit(2000)
+        Next
         If yOldIni Is Nothing Then IO.File.Delete(sIniFile) Else IO.File.WriteAllBytes(sIniFile, yOldIni)
         Try
             IO.Directory.Delete(sConfigPath, True)
@@ -256,7 +266,7 @@ Public Class CabinetAdminJobsTests
                  End Sub)
         Run(SCM_ControlMgr.KW_FunctionType.IDENTIFY)
         Assert.Equal({SERIAL, "SIM 1.0", "1:0", "01.00", "ENG "}, aShown)
-        Assert.Contains("BD BD_LOGOFF(0)", CabinetLog())
+        Assert.Contains("KW1 BD BD_LOGOFF(0)", CabinetLog())
         Assert.Empty(oDialogs.Messages)
     End Sub
 
@@ -290,7 +300,7 @@ Public Class CabinetAdminJobsTests
         Assert.Equal("1|2|2|", aBefore(1).Split({"|"c}, 4)(3))
         Assert.All(aBefore, Sub(r) Assert.Equal(Now.Year, CDate(r.Split("|"c)(2)).Year))
         Assert.Equal({aBefore(0)}, aAfter)
-        Assert.Contains("FD LOGOFF(0)", CabinetLog())
+        Assert.Contains("KW1 FD LOGOFF(0)", CabinetLog())
         Assert.Empty(oDialogs.Messages)
     End Sub
 
@@ -648,6 +658,36 @@ Public Class CabinetAdminJobsTests
         LogOn(7, 1234)
         Run(SCM_ControlMgr.KW_FunctionType.UPLOAD_DB)
         Assert.Equal(aSynced, PCDatabase())
+    End Sub
+
+
+    <Fact>
+    Public Sub SyncAllCabinets_OneSynced_ABusyOneTriedThreeTimes()
+        StartCabinet()
+        NewMgr()
+        LogOn(7, 1234)
+        Run(SCM_ControlMgr.KW_FunctionType.UPLOAD_DB)
+        EditKeysOnThePC()
+        ' KW2: another cabinet, its keypad in use the whole time.
+        IO.File.Copy(IO.Path.Combine(sConfigPath, "KW1.mdb"), IO.Path.Combine(sConfigPath, "KW2.mdb"))
+        Kpi("KW_Info", "KW_Name", "KW2", "KW2")
+        Kpi("KW_Info", "KW_SN", "222222", "KW2")
+        Kpi("KW_Info", "ConnectType", CStr(CInt(KWConnectionModeType.LAN)), "KW2")
+        Kpi("LAN", "IPAdr", "127.0.0.1", "KW2")
+        StartCabinet({"serial 222222", "user 7 1234 1 Ann Smith", "keypad 8"}, "KW2")
+
+        oDone.Clear()
+        oMgr.SCM_SyncKWSystem()
+        LogOn(7, 1234)
+        mDeadline = Now.AddSeconds(20)
+        WaitDone()
+        Assert.Empty(oDialogs.Messages)
+        Assert.Equal(2, Regex.Matches(CabinetLog(), "KW1 FD UPD_KEY_DB_RECORD").Count)
+        Assert.Equal(aCabinetDB.Take(4).Concat({"3|Ship|2|1", "4|Cart|2|2"}).Concat(aCabinetDB.Skip(5)), PCDatabase())
+        Assert.Equal(3, Regex.Matches(CabinetLog(), "KW2 FD LOGON\(4\) -> ERR").Count)
+        Dim oStats As frmSyncAllStats = oSeenForms.OfType(Of frmSyncAllStats).Single
+        Assert.False(oStats.Visible)
+        Assert.Equal({"KW2>1st", "KW2>2nd", "KW2>3rd"}, Ctl(Of ListBox)(oStats, "ListBox1").Items.Cast(Of String).Select(Function(t) t.Split({">"c}, 2)(1).Trim).ToArray)
     End Sub
 
 End Class
