@@ -690,4 +690,24 @@ Public Class CabinetAdminJobsTests
         Assert.Equal({"KW2>1st", "KW2>2nd", "KW2>3rd"}, Ctl(Of ListBox)(oStats, "ListBox1").Items.Cast(Of String).Select(Function(t) t.Split({">"c}, 2)(1).Trim).ToArray)
     End Sub
 
+
+    <Fact>
+    Public Sub Setup_CabinetStopsAnsweringWhilePolled_NotResponding()
+        StartCabinet()
+        NewMgr()
+        LogOn(7, 1234)
+        WhenThen(Function() Shown(Of frmSetup)() IsNot Nothing,
+                 Sub()
+                     Dim F As frmSetup = Shown(Of frmSetup)()
+                     Ctl(Of TextBox)(F, "BoxIDTXT").Text = "1"
+                     Ctl(Of RadioButton)(F, "Door_Enable_Rad").Checked = True
+                     Click(F, "UpdateDoorSensorCmd")
+                     ' The cabinet has taken the change and stops before the status poll.
+                     Process.Start("kill", "-STOP " & oCabinet.Id).WaitForExit()
+                 End Sub)
+        Run(SCM_ControlMgr.KW_FunctionType.SETUP)
+        Assert.Equal({Text("0956")}, oDialogs.Messages)
+        Assert.Empty(Application.OpenForms.OfType(Of frmSetup))
+    End Sub
+
 End Class
