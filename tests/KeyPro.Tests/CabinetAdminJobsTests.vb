@@ -4,6 +4,7 @@ Imports System.Linq
 Imports System.Net
 Imports System.Net.Sockets
 Imports System.Reflection
+Imports System.Text.RegularExpressions
 Imports KeyPro
 
 ''' <summary>
@@ -20,6 +21,7 @@ Public Class CabinetAdminJobsTests
     Private ReadOnly sIniFile As String
     Private ReadOnly yOldIni As Byte()
     Private oCabinet As Process
+    Private ReadOnly oCabinets As New List(Of Process)
     Private ReadOnly oLog As New Text.StringBuilder
     Private mPort As Integer
     Private oMgr As SCM_ControlMgr
@@ -33,6 +35,7 @@ Public Class CabinetAdminJobsTests
     Private ReadOnly oInvoker As New Form
     Private mDeadline As Date
     Private mActing As Boolean
+    Private ReadOnly oSeenForms As New HashSet(Of Form)
 
     ''' <summary>The cabinet's data (stubs/KeyWatcher data file lines).</summary>
     Private ReadOnly aCabinet As String() = {
@@ -81,31 +84,33 @@ Public Class CabinetAdminJobsTests
         Return New IniMgr(IO.Path.Combine(sConfigPath, "KW1.kpi")).GetKeyValue(sSection, sKey, "")
     End Function
 
-    ''' <summary>Starts the stand-in with the cabinet's data on a free port and points KW1 at it.</summary>
-    Private Sub StartCabinet(Optional ByVal aData As String() = Nothing)
+    ''' <summary>Starts a stand-in with the cabinet's data on a free port and points the cabinet (KW1) at it.</summary>
+    Private Sub StartCabinet(Optional ByVal aData As String() = Nothing, Optional ByVal sKW As String = "KW1")
         Dim L As New TcpListener(IPAddress.Loopback, 0)
         L.Start()
-        mPort = CType(L.LocalEndpoint, IPEndPoint).Port
+        Dim Port As Integer = CType(L.LocalEndpoint, IPEndPoint).Port
         L.Stop()
-        Dim sData As String = IO.Path.Combine(sConfigPath, "cabinet.txt")
+        Dim sData As String = IO.Path.Combine(sConfigPath, sKW & ".txt")
         IO.File.WriteAllLines(sData, If(aData, aCabinet))
         Dim sExe As String = IO.Path.Combine(IO.Path.GetDirectoryName(GetType(CabinetAdminJobsTests).Assembly.Location), "KeyWatcher.exe")
-        oCabinet = New Process
-        oCabinet.StartInfo = New ProcessStartInfo("mono", """" & sExe & """ " & mPort & " """ & sData & """") With {
-            .UseShellExecute = False, .RedirectStandardOutput = True}
-        AddHandler oCabinet.OutputDataReceived, Sub(s, e)
+        Dim oProcess As New Process
+        oProcess.StartInfo = New ProcessStartInfo("mono", """" & sExe & """ " & Port & " """ & sData & """") With {
+            .UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True}
+        AddHandler oProcess.OutputDataReceived, Sub(s, e)
                                                     SyncLock oLog
-                                                        oLog.AppendLine(e.Data)
+                                                        oLog.AppendLine(sKW & " " & e.Data)
                                                     End SyncLock
                                                 End Sub
-        oCabinet.Start()
-        oCabinet.BeginOutputReadLine()
+        oProcess.Start()
+        oCabinets.Add(oProcess)
+        oProcess.BeginOutputReadLine()
         Dim Until As Date = Now.AddSeconds(10)
-        Do Until CabinetLog().Contains("listening")
+        Do Until CabinetLog().Contains(sKW & " KeyWatcher stand-in")
             Assert.True(Now < Until, "the stand-in did not start")
             Threading.Thread.Sleep(20)
         Loop
-        Kpi("LAN", "RemotePort", CStr(mPort))
+        Kpi("LAN", "RemotePort", CStr(Port), sKW)
+        If sKW = "KW1" Then oCabinet = oProcess : mPort = Port
     End Sub
 
     Private Function CabinetLog() As String
@@ -131,6 +136,7 @@ Public Class CabinetAdminJobsTests
     End Sub
 
     Private Sub oStepTimer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles oStepTimer.Tick
+        oSeenForms.UnionWith(Application.OpenForms.Cast(Of Form))
         ' A job that hangs in a window of its own is ended by closing every window, so the test fails, not hangs.
         If mDeadline <> Date.MinValue AndAlso Now > mDeadline Then
             mDeadline = Date.MinValue
@@ -179,7 +185,13 @@ Public Class CabinetAdminJobsTests
 
     ''' <summary>The cabinet logon window: user ID and PIN typed, OK.</summary>
     Private Sub LogOn(ByVal UID As Integer, ByVal PIN As Integer)
-        WhenThen(Function() Shown(Of frmLogin)() IsNot Nothing,
+        ' The user types once the window is up (its Load pumps messages before the modal loop runs).
+        Dim Seen As Date = Date.MaxValue
+        WhenThen(Function()
+                     If Shown(Of frmLogin)() Is Nothing Then Return False
+                     If Seen = Date.MaxValue Then Seen = Now
+                     Return Now > Seen.AddMilliseconds(200)
+                 End Function,
                  Sub()
                      Dim F As frmLogin = Shown(Of frmLogin)()
                      Ctl(Of TextBox)(F, "UID_txt").Text = CStr(UID)
@@ -197,7 +209,7 @@ Public Class CabinetAdminJobsTests
     End Sub
 
     Private Sub WaitDone()
-        Do Until (oDone.Count > 0 And oSteps.Count = 0) Or oErrors.Count > 0
+        Do Until (oDone.Count > 0 And oSteps.Count = 0 And Not mActing) Or oErrors.Count > 0
             Application.DoEvents()
             Threading.Thread.Sleep(5)
         Loop
@@ -218,15 +230,22 @@ Public Class CabinetAdminJobsTests
 #End Region
 
     Public Sub Dispose() Implements IDisposable.Dispose
+        For Each oProcess As Process In oCabinets
+            If Not oProcess.HasExited Then oProcess.Kill()
+        Next
         oStepTimer.Dispose()
+        ' The controller's scheduler and retry timer stop with the test.
+        If oMgr IsNot Nothing Then
+            Ctl(Of Object)(oMgr, "oKW_Scheduler").Enabled(False)
+            Ctl(Of Timers.Timer)(oMgr, "oQueTimer").Enabled = False
+        End If
         oDialogs.Dispose()
         CloseAll()
         oInvoker.Dispose()
         Application.DoEvents()
-        If oCabinet IsNot Nothing Then
-            If Not oCabinet.HasExited Then oCabinet.Kill()
-            oCabinet.WaitForExit(2000)
-        End If
+        For Each oProcess As Process In oCabinets
+            oProcess.WaitForExit(2000)
+        Next
         If yOldIni Is Nothing Then IO.File.Delete(sIniFile) Else IO.File.WriteAllBytes(sIniFile, yOldIni)
         Try
             IO.Directory.Delete(sConfigPath, True)
@@ -247,7 +266,7 @@ Public Class CabinetAdminJobsTests
                  End Sub)
         Run(SCM_ControlMgr.KW_FunctionType.IDENTIFY)
         Assert.Equal({SERIAL, "SIM 1.0", "1:0", "01.00", "ENG "}, aShown)
-        Assert.Contains("BD BD_LOGOFF(0)", CabinetLog())
+        Assert.Contains("KW1 BD BD_LOGOFF(0)", CabinetLog())
         Assert.Empty(oDialogs.Messages)
     End Sub
 
@@ -281,7 +300,7 @@ Public Class CabinetAdminJobsTests
         Assert.Equal("1|2|2|", aBefore(1).Split({"|"c}, 4)(3))
         Assert.All(aBefore, Sub(r) Assert.Equal(Now.Year, CDate(r.Split("|"c)(2)).Year))
         Assert.Equal({aBefore(0)}, aAfter)
-        Assert.Contains("FD LOGOFF(0)", CabinetLog())
+        Assert.Contains("KW1 FD LOGOFF(0)", CabinetLog())
         Assert.Empty(oDialogs.Messages)
     End Sub
 
@@ -442,6 +461,253 @@ Public Class CabinetAdminJobsTests
         Assert.Equal({Text("0954")}, oDialogs.Messages)
         Assert.Equal("5", KpiValue("Transaction", "LastIndex"))
         Assert.Empty(DBRows("SELECT KWTransactionNo FROM Transactions"))
+    End Sub
+
+
+    ''' <summary>A minute of the scheduler's timer (its Tick handler called, as the timer calls it).</summary>
+    Private Sub SchedulerMinute()
+        Dim oSched As Object = Ctl(Of Object)(oMgr, "oKW_Scheduler")
+        oSched.GetType.GetMethod("MainTmr_Tick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(oSched, New Object() {Nothing, EventArgs.Empty})
+    End Sub
+
+    Private Sub CabinetLogOn()
+        CabinetSession(Sub(oSCM, Reply)
+                           oSCM.LogOn(7, 1234)
+                           Reply()
+                           oSCM.LogOff()
+                           Reply()
+                       End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub CollectTransactions_ByTheScheduler_NotWhileTheMainWindowsBoxPausesIt()
+        StartCabinet()
+        ' This PC polls KW1 online (every minute).
+        Kpi("KW_Info", "PollingPCID", "4711")
+        Kpi("SCHEDULER", "Enabled", "TRUE")
+        Kpi("SCHEDULER", "Interval", "2,0,0,0,0,0,1")
+        NewMgr()
+        CabinetLogOn()
+        SchedulerMinute()
+        Assert.Equal({"1|1"}, DBRows("SELECT KWTransactionNo, EventCode FROM Transactions"))
+        Assert.Equal("1", KpiValue("Transaction", "LastIndex"))
+
+        oMgr.DisableTransactionCollecting(True)
+        CabinetLogOn()
+        SchedulerMinute()
+        Assert.Single(DBRows("SELECT KWTransactionNo FROM Transactions"))
+        oMgr.DisableTransactionCollecting(False)
+        SchedulerMinute()
+        Assert.Equal({"1|1", "2|1"}, DBRows("SELECT KWTransactionNo, EventCode FROM Transactions ORDER BY KWTransactionNo"))
+        Assert.Equal("2", KpiValue("Transaction", "LastIndex"))
+        Assert.Empty(oDialogs.Messages)
+        Assert.Empty(Application.OpenForms.OfType(Of frmTransStats))
+    End Sub
+
+
+    ''' <summary>The stand-in's data as PCDatabase lists it.</summary>
+    Private ReadOnly aCabinetDB As String() = {"7|Ann|Smith|1", "8|Bob|Jones|2", "1|Van|1|1", "2|Truck|1|2", "3|Boat|2|1", "1|Fleet", "1|1", "1|2", "1|Day|8|17"}
+
+    Private Function PCDatabase() As String()
+        Return DBRows("SELECT UserID, UserFName, UserLName, UserAccessLevel FROM Users ORDER BY UserID").Concat(
+               DBRows("SELECT KeyNo, KeyName, SlaveID, SlotID FROM Keys ORDER BY KeyNo")).Concat(
+               DBRows("SELECT GrpNo, GrpName FROM Groups ORDER BY GrpNo")).Concat(
+               DBRows("SELECT GrpNo, KeyNo FROM GroupKeyLists ORDER BY GrpNo, KeyNo")).Concat(
+               DBRows("SELECT TZNo, TZName, StartHr, EndHr FROM TimeZones ORDER BY TZNo")).ToArray
+    End Function
+
+    <Fact>
+    Public Sub UploadDB_TheCabinetsDatabaseIntoThePC()
+        StartCabinet()
+        NewMgr()
+        LogOn(7, 1234)
+        Run(SCM_ControlMgr.KW_FunctionType.UPLOAD_DB)
+        Assert.Equal(aCabinetDB, PCDatabase())
+        Assert.Empty(oDialogs.Messages)
+    End Sub
+
+
+    ''' <summary>Key 3 renamed and key 4 added on the PC, as the database window's key editor saves them.</summary>
+    Private Sub EditKeysOnThePC()
+        For Each K In {Tuple.Create(3, "Ship", 1, KW_DB_Mgr.DBModType.Update), Tuple.Create(4, "Cart", 2, KW_DB_Mgr.DBModType.AddNew)}
+            Dim oKey As New DB_Key_Record With {.mKeyNo = K.Item1, .mKeyName = K.Item2, .mKeyName2 = ""}
+            oKey.oLearnedKeyInfoBU.SlaveID = 2
+            oKey.oLearnedKeyInfoBU.SlotID = K.Item3
+            oDB.KeyModifyRecord(oKey, K.Item4)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub DownloadDB_ThePCsDatabaseIntoTheCabinet()
+        StartCabinet()
+        NewMgr()
+        LogOn(7, 1234)
+        Run(SCM_ControlMgr.KW_FunctionType.UPLOAD_DB)
+        EditKeysOnThePC()
+        LogOn(7, 1234)
+        Run(SCM_ControlMgr.KW_FunctionType.DOWNLOAD_DB)
+        Assert.Empty(oDialogs.Messages)
+        ' What the cabinet holds now, read back.
+        LogOn(7, 1234)
+        Run(SCM_ControlMgr.KW_FunctionType.UPLOAD_DB)
+        Assert.Equal(aCabinetDB.Take(4).Concat({"3|Ship|2|1", "4|Cart|2|2"}).Concat(aCabinetDB.Skip(5)), PCDatabase())
+    End Sub
+
+
+#Region "Error paths"
+    <Fact>
+    Public Sub Alarms_KeypadInUse_CabinetBusy()
+        StartCabinet(aCabinet.Concat({"keypad 8"}).ToArray)
+        NewMgr()
+        LogOn(7, 1234)
+        Run(SCM_ControlMgr.KW_FunctionType.ALARM)
+        Assert.Equal({Text("0955")}, oDialogs.Messages)
+        Assert.Empty(Application.OpenForms.OfType(Of frmAlarmView).Where(Function(f) f.Visible))
+    End Sub
+
+    <Fact>
+    Public Sub UploadDB_CabinetOfAnotherSerial_NothingStored()
+        StartCabinet()
+        Kpi("KW_Info", "KW_SN", "111111")
+        NewMgr()
+        LogOn(7, 1234)
+        Run(SCM_ControlMgr.KW_FunctionType.UPLOAD_DB)
+        Assert.Equal({Text("0961")}, oDialogs.Messages)
+        Assert.Empty(PCDatabase())
+    End Sub
+
+    <Fact>
+    Public Sub DownloadDB_NoL1UserOnThePC_Refused_LinkClosed()
+        StartCabinet()
+        NewMgr()
+        Dim oStats As New List(Of SCM.ConnStats)
+        AddHandler oMgr.CommStatus, Sub(N As SCM.ConnStats, S As String) oStats.Add(N)
+        oDone.Clear()
+        oMgr.SCM_FunctionStart("KW1", SCM_ControlMgr.KW_FunctionType.DOWNLOAD_DB)
+        Assert.Equal({Text("2525")}, oDialogs.Messages)
+        Assert.Equal(SCM.ConnStats.NotConnected, oStats.Last)
+        Assert.False(oMgr.mActiveFunctionFlag)
+    End Sub
+
+    <Fact>
+    Public Sub DownloadDB_CabinetStopsAnswering_EndsAtTheFirstRecordNotTaken()
+        ' Enough keys that the download is still sending them when the cabinet stops.
+        StartCabinet(aCabinet.Concat(Enumerable.Range(10, 40).Select(Function(k) "key " & k & " K" & k & " 3 " & k)).ToArray)
+        NewMgr()
+        LogOn(7, 1234)
+        Run(SCM_ControlMgr.KW_FunctionType.UPLOAD_DB)
+        Dim Watcher As Threading.Tasks.Task = Threading.Tasks.Task.Run(
+            Sub()
+                Do Until CabinetLog().Contains("UPD_KEY_DB_RECORD")
+                    Threading.Thread.Sleep(1)
+                Loop
+                Process.Start("kill", "-STOP " & oCabinet.Id).WaitForExit()
+            End Sub)
+        LogOn(7, 1234)
+        Dim Started As Date = Now
+        Run(SCM_ControlMgr.KW_FunctionType.DOWNLOAD_DB)
+        Assert.Equal({Text("0954")}, oDialogs.Messages)
+        ' One reply timeout (4 s), not one for each key left.
+        Assert.InRange((Now - Started).TotalSeconds, 3, 10)
+        Assert.Empty(Application.OpenForms.OfType(Of frmSCM_DBStatus).Where(Function(f) f.Visible))
+    End Sub
+#End Region
+
+
+    ''' <summary>
+    ''' At the cabinet: key 1 renamed Bus (its record's CRC no longer the PC's), and the database
+    ''' signatures changed with it, as an edit at the cabinet leaves them.
+    ''' </summary>
+    Private Sub EditKeyAtTheCabinet()
+        CabinetSession(Sub(oSCM, Reply)
+                           oSCM.LogOn(7, 1234)
+                           Reply()
+                           Dim Msg As New KWMsg With {.mCommand = KWMsg.Cmds.AUX_UPD_KEY_DB_RECORD, .mMsgSize = 48}
+                           Dim Rec As Byte() = {1, 0, 1, 0, 1, AscW("B"c), AscW("u"c), AscW("s"c)}
+                           For i As Integer = 0 To Rec.Length - 1
+                               Msg(i) = Rec(i)
+                           Next
+                           Msg(3 + 36) = 1 : Msg(3 + 37) = 1 : Msg(3 + 40) = &H12 : Msg(3 + 41) = &H34
+                           oSCM.Send_KW_Msg(Msg, True)
+                           Reply()
+                           Msg = New KWMsg With {.mCommand = KWMsg.Cmds.AUX_SET_DB_FLAG_SIGS, .mMsgSize = 11}
+                           For i As Integer = 1 To 10
+                               Msg(i) = CByte(i)
+                           Next
+                           oSCM.Send_KW_Msg(Msg, True)
+                           Reply()
+                           oSCM.LogOff()
+                           Reply()
+                       End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub SyncDB_BothWaysByChecksums()
+        StartCabinet()
+        NewMgr()
+        LogOn(7, 1234)
+        Run(SCM_ControlMgr.KW_FunctionType.UPLOAD_DB)
+        EditKeysOnThePC()
+        EditKeyAtTheCabinet()
+        LogOn(7, 1234)
+        Run(SCM_ControlMgr.KW_FunctionType.SYSNC_DB)
+        Assert.Empty(oDialogs.Messages)
+        Dim aSynced As String() = aCabinetDB.Take(2).Concat({"1|Bus|1|1", "2|Truck|1|2", "3|Ship|2|1", "4|Cart|2|2"}).Concat(aCabinetDB.Skip(5)).ToArray
+        Assert.Equal(aSynced, PCDatabase())
+        ' The cabinet holds the same, read back.
+        LogOn(7, 1234)
+        Run(SCM_ControlMgr.KW_FunctionType.UPLOAD_DB)
+        Assert.Equal(aSynced, PCDatabase())
+    End Sub
+
+
+    <Fact>
+    Public Sub SyncAllCabinets_OneSynced_ABusyOneTriedThreeTimes()
+        StartCabinet()
+        NewMgr()
+        LogOn(7, 1234)
+        Run(SCM_ControlMgr.KW_FunctionType.UPLOAD_DB)
+        EditKeysOnThePC()
+        ' KW2: another cabinet, its keypad in use the whole time.
+        IO.File.Copy(IO.Path.Combine(sConfigPath, "KW1.mdb"), IO.Path.Combine(sConfigPath, "KW2.mdb"))
+        Kpi("KW_Info", "KW_Name", "KW2", "KW2")
+        Kpi("KW_Info", "KW_SN", "222222", "KW2")
+        Kpi("KW_Info", "ConnectType", CStr(CInt(KWConnectionModeType.LAN)), "KW2")
+        Kpi("LAN", "IPAdr", "127.0.0.1", "KW2")
+        StartCabinet({"serial 222222", "user 7 1234 1 Ann Smith", "keypad 8"}, "KW2")
+
+        oDone.Clear()
+        oMgr.SCM_SyncKWSystem()
+        LogOn(7, 1234)
+        mDeadline = Now.AddSeconds(20)
+        WaitDone()
+        Assert.Empty(oDialogs.Messages)
+        Assert.Equal(2, Regex.Matches(CabinetLog(), "KW1 FD UPD_KEY_DB_RECORD").Count)
+        Assert.Equal(aCabinetDB.Take(4).Concat({"3|Ship|2|1", "4|Cart|2|2"}).Concat(aCabinetDB.Skip(5)), PCDatabase())
+        Assert.Equal(3, Regex.Matches(CabinetLog(), "KW2 FD LOGON\(4\) -> ERR").Count)
+        Dim oStats As frmSyncAllStats = oSeenForms.OfType(Of frmSyncAllStats).Single
+        Assert.False(oStats.Visible)
+        Assert.Equal({"KW2>1st", "KW2>2nd", "KW2>3rd"}, Ctl(Of ListBox)(oStats, "ListBox1").Items.Cast(Of String).Select(Function(t) t.Split({">"c}, 2)(1).Trim).ToArray)
+    End Sub
+
+
+    <Fact>
+    Public Sub Setup_CabinetStopsAnsweringWhilePolled_NotResponding()
+        StartCabinet()
+        NewMgr()
+        LogOn(7, 1234)
+        WhenThen(Function() Shown(Of frmSetup)() IsNot Nothing,
+                 Sub()
+                     Dim F As frmSetup = Shown(Of frmSetup)()
+                     Ctl(Of TextBox)(F, "BoxIDTXT").Text = "1"
+                     Ctl(Of RadioButton)(F, "Door_Enable_Rad").Checked = True
+                     Click(F, "UpdateDoorSensorCmd")
+                     ' The cabinet has taken the change and stops before the status poll.
+                     Process.Start("kill", "-STOP " & oCabinet.Id).WaitForExit()
+                 End Sub)
+        Run(SCM_ControlMgr.KW_FunctionType.SETUP)
+        Assert.Equal({Text("0956")}, oDialogs.Messages)
+        Assert.Empty(Application.OpenForms.OfType(Of frmSetup))
     End Sub
 
 End Class
