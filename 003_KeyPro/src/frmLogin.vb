@@ -69,6 +69,9 @@ Public Class frmLogin
 
     End Sub
     Private Sub frmLogin_Closed(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Closed
+        ' Let go of the window ShowDialog made the owner: under Mono a closed dialog left to the
+        ' finalizer otherwise lays out that owner, perhaps long disposed, and the program dies.
+        Me.Owner = Nothing
     End Sub
 
     Private Sub frmLogin_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing

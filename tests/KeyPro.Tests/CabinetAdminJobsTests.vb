@@ -241,6 +241,10 @@ Public Class CabinetAdminJobsTests
         End If
         oDialogs.Dispose()
         CloseAll()
+        ' Every window of the test is disposed, none left to the finalizer (see DialogAnswerer).
+        For Each oForm As Form In oSeenForms
+            oForm.Dispose()
+        Next
         oInvoker.Dispose()
         Application.DoEvents()
         For Each oProcess As Process In oCabinets

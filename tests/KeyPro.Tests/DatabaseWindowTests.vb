@@ -83,8 +83,15 @@ Public Class DialogAnswerer
         Next
     End Sub
 
+    ''' <summary>
+    ''' The dialogs answered are disposed too: Mono lets a form left to the finalizer lay out its
+    ''' owner (or owned form), whose font may be finalized already, and that ends the process.
+    ''' </summary>
     Public Sub Dispose() Implements IDisposable.Dispose
         oTimer.Dispose()
+        For Each oForm As Form In oSeen
+            oForm.Dispose()
+        Next
     End Sub
 End Class
 
