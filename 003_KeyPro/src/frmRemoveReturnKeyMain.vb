@@ -565,7 +565,11 @@ Public Class frmRemoveReturnKeyMain
     End Sub
 
 
-    Private Sub Key_List_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Key_List.Click
+    ''' <summary>
+    ''' A key picked from the list (Mono's simple combo box raises SelectionChangeCommitted, not Click,
+    ''' for a click in its list).
+    ''' </summary>
+    Private Sub Key_List_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Key_List.Click, Key_List.SelectionChangeCommitted
         Dim kw As KeyList_KW
         If Me.Key_List.SelectedIndex > -1 Then
             ' Key_List holds only items from GetKeyNameCollection, which this cast expects to be

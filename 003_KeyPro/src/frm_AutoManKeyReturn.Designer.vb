@@ -66,6 +66,7 @@ Partial Class frm_AutoManKeyReturn
         Me.KeyReturnListView.Size = New System.Drawing.Size(256, 104)
         Me.KeyReturnListView.TabIndex = 6
         Me.KeyReturnListView.View = System.Windows.Forms.View.Details
+        Me.KeyReturnListView.Columns.Add("", 250)
         '
         'AKR_Gb
         '

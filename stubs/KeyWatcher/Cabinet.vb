@@ -440,8 +440,9 @@ Public Module Cabinet
         Return If(mDueBack.ContainsKey(K) AndAlso Clock() > mDueBack(K), 11, {0, 3, 4}(MultiUser(K)))
     End Function
 
+    ''' <summary>A status reply: a key taken or put back (bit 1, event 5), its number and its box.</summary>
     Function KeyEvent(ByVal K As Integer) As Byte()
-        Return {2, 5, CByte(K >> 8), CByte(K And 255), 0}
+        Return {2, 5, CByte(K >> 8), CByte(K And 255), CByte(mTables(KEYS)(K)(36) And &H3F)}
     End Function
 
     ''' <summary>0 single user, 1 dual, 2 triple (key record byte 27).</summary>

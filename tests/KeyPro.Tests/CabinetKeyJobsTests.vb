@@ -287,7 +287,7 @@ Public Class CabinetKeyJobsTests
     Private Shared Sub PickKey(ByVal f As frmRemoveReturnKeyMain, ByVal iKeyNo As Integer)
         Dim oList As ComboBox = KeyJob.Ctl(Of ComboBox)(f, "Key_List")
         oList.SelectedItem = oList.Items.Cast(Of KeyList_KW).Single(Function(k) k.mKeyNo = iKeyNo)
-        DbWindow.Raise(oList, "OnClick", EventArgs.Empty)
+        DbWindow.Raise(oList, "OnSelectionChangeCommitted", EventArgs.Empty)
     End Sub
 
     ''' <summary>Key number, status and out-by user of each slot in use on the window's first slot display.</summary>
@@ -371,8 +371,9 @@ Public Class CabinetKeyJobsTests
                                                   AutoManOK(w, "KeyCt_Cbo", 1)
                                               End Sub)
             j.Run("ReturnKeyCmd")
-            Assert.Equal(2, Returned(f).Length)
-            Assert.Equal(1, j.Cabinet.KeysOut().Count)
+            ' Each key put back is listed with its box.
+            Assert.Equal({Text("2569") & ">1 " & Text("0584") & "1", Text("2569") & ">2 " & Text("0584") & "1"}, Returned(f))
+            Assert.Equal(New Dictionary(Of Integer, Integer) From {{3, 7}}, j.Cabinet.KeysOut())
             Assert.Empty(j.Messages)
         End Using
     End Sub
@@ -528,12 +529,13 @@ Public Class CabinetKeyJobsTests
     End Sub
 
     <Fact>
-    Public Sub CabinetStopsAnswering_RemoveKeys_EndsNotResponding()
+    Public Sub CabinetStopsAnswering_RemoveKeysWhileReleasing_PollingEndsNotResponding()
         Using j As New KeyJob(oFix, Sub(db) SeedKeys(db, "Van"), "serial 2345", "user 7 1234 1 Ann Smith", "key 1 Van 1 1")
             j.Logon(7, 1234)
             j.OnForm(Of frmRemoveReturnKeyMain)(Sub(w)
-                                                    j.Cabinet.Halt()
                                                     PickKey(w, 1)
+                                                    KeyJob.Ctl(Of Button)(w, "OK_Cmd").PerformClick()
+                                                    j.Cabinet.Halt()
                                                 End Sub)
             j.Run("RemoveKeyCmd")
             Assert.Equal({Text("0956")}, j.Messages)
