@@ -9,14 +9,14 @@ Imports KS = MelvaRen.MelvaRen.KPKeyStatus
 ''' <summary>
 ''' The KeyWatcher stand-in (stubs/KeyWatcher) run as its own process on a free port of 127.0.0.1
 ''' with the given data file lines, and asked about its state over the protocol. Log holds the lines
-''' it writes: each command it answered ("FD LOGOFF(0) -> LOGOFF_REPLY [0]").
+''' it writes: each command it answered with the reply's command and first bytes ("FD LOGOFF(0) -> 4 [0]").
 ''' </summary>
 Public Class CabinetProcess
     Implements IDisposable
 
     Public ReadOnly Port As Integer
     Public ReadOnly Serial As String
-    Public ReadOnly Log As New List(Of String)
+    Private ReadOnly Log As New List(Of String)
     Private ReadOnly oProc As Process
     Private ReadOnly sDataFile As String = IO.Path.GetTempFileName()
 
@@ -104,7 +104,6 @@ Public Class CabinetProcess
 
     Public Sub Dispose() Implements IDisposable.Dispose
         Halt()
-        If Environment.GetEnvironmentVariable("KPTRACE") IsNot Nothing Then Console.Error.WriteLine(String.Join(vbLf, Log))
         IO.File.Delete(sDataFile)
     End Sub
 End Class
@@ -193,7 +192,7 @@ Public Class KeyJob
         oTimer.Start()
         Application.Run(oLoop)
         oTimer.Stop()
-        If mError IsNot Nothing Then Throw New Exception("a step failed", mError)
+        If mError IsNot Nothing Then Throw New Exception("a step failed; the cabinet answered: " & String.Join(" | ", Cabinet.Commands()), mError)
         Assert.True(mDone = 1, "the job did not end; steps left: " & oSteps.Count & "; messages: " & String.Join(" | ", Messages))
         Assert.Empty(oSteps)
         Assert.False(Main.oSCM_Control_Mgr.mActiveFunctionFlag)
