@@ -312,8 +312,9 @@ Partial Public Class SCM_ControlMgr
                         End If
 
                     Case FuncSt.ReturnKey_Auto_WatchProgress
-                        ' Progress is polled every 2000 ms by the timer. The loop is released
-                        ' until the timer handler moves the state on.
+                        ' Progress is polled every 2000 ms by the timer, on the shown window's
+                        ' thread. The loop is released until the timer handler moves the state on.
+                        oPollingTimer.SynchronizingObject = IIf(frm_ReturnKey Is Nothing, frm_AutoManKey, frm_ReturnKey)
                         oPollingTimer.Interval = 2000
                         oPollingTimer.Enabled = True
                         mContinueFlag = False
@@ -371,6 +372,7 @@ Partial Public Class SCM_ControlMgr
                         End If
 
                     Case FuncSt.ReturnKey_Man_WatchProgress
+                        oPollingTimer.SynchronizingObject = IIf(frm_ReturnKey Is Nothing, frm_AutoManKey, frm_ReturnKey)
                         oPollingTimer.Interval = 2000
                         oPollingTimer.Enabled = True
                         mContinueFlag = False
@@ -416,6 +418,7 @@ Partial Public Class SCM_ControlMgr
                         End If
 
                     Case FuncSt.ReturnKey_NR_WatchProgress
+                        oPollingTimer.SynchronizingObject = IIf(frm_ReturnKey Is Nothing, frm_AutoManKey, frm_ReturnKey)
                         oPollingTimer.Interval = 2000
                         oPollingTimer.Enabled = True
                         mContinueFlag = False

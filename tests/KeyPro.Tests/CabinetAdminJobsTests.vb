@@ -1,0 +1,713 @@
+Imports System.Data
+Imports System.Diagnostics
+Imports System.Linq
+Imports System.Net
+Imports System.Net.Sockets
+Imports System.Reflection
+Imports System.Text.RegularExpressions
+Imports KeyPro
+
+''' <summary>
+''' The cabinet's administration and data jobs run as the program runs them: SCM_ControlMgr (set up
+''' as frmMain sets it up) starts each job for cabinet KW1, configured for LAN at 127.0.0.1 and the
+''' port of a KeyWatcher stand-in started for each test (stubs/KeyWatcher, its own process, so each
+''' test has a fresh cabinet). The windows the jobs open are answered from a timer as a user would.
+''' </summary>
+Public Class CabinetAdminJobsTests
+    Implements IDisposable
+
+    Private Const SERIAL As String = "654321"
+    Private ReadOnly sConfigPath As String
+    Private ReadOnly sIniFile As String
+    Private ReadOnly yOldIni As Byte()
+    Private oCabinet As Process
+    Private ReadOnly oCabinets As New List(Of Process)
+    Private ReadOnly oLog As New Text.StringBuilder
+    Private mPort As Integer
+    Private oMgr As SCM_ControlMgr
+    Private oDB As KW_DB_Mgr
+    Private ReadOnly oDone As New List(Of SCM_ControlMgr.KW_FunctionType)
+    Private oLiveKeyCol As Collection
+    Private ReadOnly oDialogs As New DialogAnswerer
+    Private ReadOnly oSteps As New Queue(Of Tuple(Of Func(Of Boolean), Action))
+    Private ReadOnly oErrors As New List(Of Exception)
+    Private WithEvents oStepTimer As New Timer With {.Interval = 20}
+    Private ReadOnly oInvoker As New Form
+    Private mDeadline As Date
+    Private mActing As Boolean
+    Private ReadOnly oSeenForms As New HashSet(Of Form)
+
+    ''' <summary>The cabinet's data (stubs/KeyWatcher data file lines).</summary>
+    Private ReadOnly aCabinet As String() = {
+        "serial " & SERIAL,
+        "user 7 1234 1 Ann Smith",
+        "user 8 5678 2 Bob Jones",
+        "key 1 Van 1 1",
+        "key 2 Truck 1 2 out 8",
+        "key 3 Boat 2 1",
+        "group 1 Fleet 1 2",
+        "tz 1 Day 8 17",
+        "alarm 7 2 1 2",
+        "alarm 3 3 2 1",
+        "alarm 14 0 2 0"}
+
+    Public Sub New()
+        sConfigPath = IO.Path.Combine(IO.Path.GetTempPath(), "kpadm" & Guid.NewGuid().ToString("N"))
+        IO.Directory.CreateDirectory(sConfigPath)
+        sIniFile = IO.Path.Combine(Application.StartupPath, "Key-Pro.ini")
+        If IO.File.Exists(sIniFile) Then
+            yOldIni = IO.File.ReadAllBytes(sIniFile)
+            IO.File.Delete(sIniFile)
+        End If
+        Dim oIni As New IniMgr(sIniFile)
+        oIni.SetKeyValue("Key-Pro", "MainConfigPath", sConfigPath)
+        oIni.SetKeyValue("Key-Pro", "DBBackupPath", sConfigPath)
+        oIni.SetKeyValue("Key-Pro", "DBArchivePath", sConfigPath)
+        oIni.SetKeyValue("Key-Pro", "PCID", "4711")
+        Kpi("KW_Info", "KW_Name", "KW1")
+        Kpi("KW_Info", "KW_SN", SERIAL)
+        Kpi("KW_Info", "ConnectType", CStr(CInt(KWConnectionModeType.LAN)))
+        Kpi("LAN", "IPAdr", "127.0.0.1")
+        Kpi("KW_Info", "MaxCommErrCt", "10")
+        IO.File.Copy(IO.Path.Combine(IO.Path.GetDirectoryName(GetType(SCM_ControlMgr).Assembly.Location), "TemplateDB.mdb"),
+                     IO.Path.Combine(sConfigPath, "KW1.mdb"))
+        Dim h As IntPtr = oInvoker.Handle
+        oStepTimer.Start()
+    End Sub
+
+    Private Sub Kpi(ByVal sSection As String, ByVal sKey As String, ByVal sValue As String, Optional ByVal sKW As String = "KW1")
+        Dim oKpi As New IniMgr(IO.Path.Combine(sConfigPath, sKW & ".kpi"))
+        oKpi.SetKeyValue(sSection, sKey, sValue)
+    End Sub
+
+    Private Function KpiValue(ByVal sSection As String, ByVal sKey As String) As String
+        Return New IniMgr(IO.Path.Combine(sConfigPath, "KW1.kpi")).GetKeyValue(sSection, sKey, "")
+    End Function
+
+    ''' <summary>Starts a stand-in with the cabinet's data on a free port and points the cabinet (KW1) at it.</summary>
+    Private Sub StartCabinet(Optional ByVal aData As String() = Nothing, Optional ByVal sKW As String = "KW1")
+        Dim L As New TcpListener(IPAddress.Loopback, 0)
+        L.Start()
+        Dim Port As Integer = CType(L.LocalEndpoint, IPEndPoint).Port
+        L.Stop()
+        Dim sData As String = IO.Path.Combine(sConfigPath, sKW & ".txt")
+        IO.File.WriteAllLines(sData, If(aData, aCabinet))
+        Dim sExe As String = IO.Path.Combine(IO.Path.GetDirectoryName(GetType(CabinetAdminJobsTests).Assembly.Location), "KeyWatcher.exe")
+        Dim oProcess As New Process
+        oProcess.StartInfo = New ProcessStartInfo("mono", """" & sExe & """ " & Port & " """ & sData & """") With {
+            .UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True}
+        AddHandler oProcess.OutputDataReceived, Sub(s, e)
+                                                    SyncLock oLog
+                                                        oLog.AppendLine(sKW & " " & e.Data)
+                                                    End SyncLock
+                                                End Sub
+        oProcess.Start()
+        oCabinets.Add(oProcess)
+        oProcess.BeginOutputReadLine()
+        Dim Until As Date = Now.AddSeconds(10)
+        Do Until CabinetLog().Contains(sKW & " KeyWatcher stand-in")
+            Assert.True(Now < Until, "the stand-in did not start")
+            Threading.Thread.Sleep(20)
+        Loop
+        Kpi("LAN", "RemotePort", CStr(Port), sKW)
+        If sKW = "KW1" Then oCabinet = oProcess : mPort = Port
+    End Sub
+
+    Private Function CabinetLog() As String
+        SyncLock oLog
+            Return oLog.ToString
+        End SyncLock
+    End Function
+
+    ''' <summary>The controller as frmMain sets it up: the database manager on the cabinet folder, then Init.</summary>
+    Private Sub NewMgr()
+        oDB = New KW_DB_Mgr
+        oDB.init(sConfigPath)
+        oMgr = New SCM_ControlMgr
+        AddHandler oMgr.KWFunctionComplete, Sub(F As SCM_ControlMgr.KW_FunctionType) oDone.Add(F)
+        AddHandler oMgr.LiveKeyData, Sub(C As Collection) oLiveKeyCol = C
+        oMgr.Init(oDB, False, 0)
+    End Sub
+
+#Region "The user's side"
+    ''' <summary>When Cond holds, Act runs from the message loop (so a job it starts runs there, not in the timer).</summary>
+    Private Sub WhenThen(ByVal Cond As Func(Of Boolean), ByVal Act As Action)
+        oSteps.Enqueue(Tuple.Create(Cond, Act))
+    End Sub
+
+    Private Sub oStepTimer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles oStepTimer.Tick
+        oSeenForms.UnionWith(Application.OpenForms.Cast(Of Form))
+        ' A job that hangs in a window of its own is ended by closing every window, so the test fails, not hangs.
+        If mDeadline <> Date.MinValue AndAlso Now > mDeadline Then
+            mDeadline = Date.MinValue
+            oErrors.Add(New TimeoutException("the job did not end; steps left " & oSteps.Count & "; windows " &
+                        String.Join(",", Application.OpenForms.Cast(Of Form).Where(Function(f) f.Visible).Select(Function(f) f.Name)) & vbLf & CabinetLog()))
+            oSteps.Clear()
+            CloseAll()
+        End If
+        Try
+            ' One step at a time: a user's click returns once the job has dealt with it.
+            If Not mActing AndAlso oSteps.Count > 0 AndAlso oSteps.Peek.Item1.Invoke() Then
+                Dim Act As Action = oSteps.Dequeue.Item2
+                mActing = True
+                oInvoker.BeginInvoke(New MethodInvoker(Sub()
+                                                           Try
+                                                               Act()
+                                                           Catch ex As Exception
+                                                               oErrors.Add(ex)
+                                                           End Try
+                                                           mActing = False
+                                                       End Sub))
+            End If
+        Catch ex As Exception
+            oErrors.Add(ex)
+        End Try
+    End Sub
+
+    Private Shared Function Shown(Of T As Form)() As T
+        Return Application.OpenForms.OfType(Of T).FirstOrDefault(Function(f) f.Visible)
+    End Function
+
+    Private Shared Function Ctl(Of T)(ByVal oOwner As Object, ByVal sName As String) As T
+        Return DbWindow.Ctl(Of T)(oOwner, sName)
+    End Function
+
+    ''' <summary>Clicks a button, first showing the tab page it is on.</summary>
+    Private Shared Sub Click(ByVal oForm As Form, ByVal sButton As String)
+        Dim oButton As Button = Ctl(Of Button)(oForm, sButton)
+        Dim oParent As Control = oButton.Parent
+        Do Until oParent Is Nothing
+            If TypeOf oParent Is TabPage Then CType(oParent.Parent, TabControl).SelectedTab = CType(oParent, TabPage)
+            oParent = oParent.Parent
+        Loop
+        oButton.PerformClick()
+    End Sub
+
+    ''' <summary>The cabinet logon window: user ID and PIN typed, OK.</summary>
+    Private Sub LogOn(ByVal UID As Integer, ByVal PIN As Integer)
+        ' The user types once the window is up (its Load pumps messages before the modal loop runs).
+        Dim Seen As Date = Date.MaxValue
+        WhenThen(Function()
+                     If Shown(Of frmLogin)() Is Nothing Then Return False
+                     If Seen = Date.MaxValue Then Seen = Now
+                     Return Now > Seen.AddMilliseconds(200)
+                 End Function,
+                 Sub()
+                     Dim F As frmLogin = Shown(Of frmLogin)()
+                     Ctl(Of TextBox)(F, "UID_txt").Text = CStr(UID)
+                     Ctl(Of TextBox)(F, "UPIN_txt").Text = CStr(PIN)
+                     Click(F, "OK_Cmd")
+                 End Sub)
+    End Sub
+
+    ''' <summary>Starts the job as its window does and waits until the controller reports it complete.</summary>
+    Private Sub Run(ByVal KWFunction As SCM_ControlMgr.KW_FunctionType, Optional ByVal Seconds As Integer = 20)
+        oDone.Clear()
+        mDeadline = Now.AddSeconds(Seconds)
+        oMgr.SCM_FunctionStart("KW1", KWFunction)
+        WaitDone()
+    End Sub
+
+    Private Sub WaitDone()
+        Do Until (oDone.Count > 0 And oSteps.Count = 0 And Not mActing) Or oErrors.Count > 0
+            Application.DoEvents()
+            Threading.Thread.Sleep(5)
+        Loop
+        mDeadline = Date.MinValue
+        Assert.Empty(oErrors)
+        Assert.False(oMgr.mActiveFunctionFlag)
+    End Sub
+
+    Private Shared Sub CloseAll()
+        For Each oForm As Form In Application.OpenForms.Cast(Of Form).ToList()
+            For Each sFlag As String In {"mParentShutdownRequest", "mCloseFlag"}
+                Dim F As FieldInfo = oForm.GetType.GetField(sFlag)
+                If F IsNot Nothing Then F.SetValue(oForm, True)
+            Next
+            oForm.Close()
+        Next
+    End Sub
+#End Region
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        For Each oProcess As Process In oCabinets
+            If Not oProcess.HasExited Then oProcess.Kill()
+        Next
+        oStepTimer.Dispose()
+        ' The controller's scheduler and retry timer stop with the test.
+        If oMgr IsNot Nothing Then
+            Ctl(Of Object)(oMgr, "oKW_Scheduler").Enabled(False)
+            Ctl(Of Timers.Timer)(oMgr, "oQueTimer").Enabled = False
+        End If
+        oDialogs.Dispose()
+        CloseAll()
+        oInvoker.Dispose()
+        Application.DoEvents()
+        For Each oProcess As Process In oCabinets
+            oProcess.WaitForExit(2000)
+        Next
+        If yOldIni Is Nothing Then IO.File.Delete(sIniFile) Else IO.File.WriteAllBytes(sIniFile, yOldIni)
+        Try
+            IO.Directory.Delete(sConfigPath, True)
+        Catch ex As IO.IOException
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Identify_ShowsSerialAndRevisions_CloseLogsOffTheBackDoor()
+        StartCabinet()
+        NewMgr()
+        Dim aShown As String() = Nothing
+        WhenThen(Function() Shown(Of frmIdentify)() IsNot Nothing,
+                 Sub()
+                     Dim F As frmIdentify = Shown(Of frmIdentify)()
+                     aShown = {"SN_txt", "SoftRevtxt", "CPRevtxt", "LangRevtxt", "LangTypetxt"}.Select(Function(s) Ctl(Of TextBox)(F, s).Text).ToArray
+                     Click(F, "Close_Cmd")
+                 End Sub)
+        Run(SCM_ControlMgr.KW_FunctionType.IDENTIFY)
+        Assert.Equal({SERIAL, "SIM 1.0", "1:0", "01.00", "ENG "}, aShown)
+        Assert.Contains("KW1 BD BD_LOGOFF(0)", CabinetLog())
+        Assert.Empty(oDialogs.Messages)
+    End Sub
+
+    Private Shared Function Rows(ByVal oList As ListView) As String()
+        Return oList.Items.Cast(Of ListViewItem).Select(Function(i) String.Join("|", i.SubItems.Cast(Of ListViewItem.ListViewSubItem).Select(Function(x) x.Text))).ToArray
+    End Function
+
+    <Fact>
+    Public Sub Alarms_ListedCancelledListedAgain()
+        StartCabinet()
+        NewMgr()
+        Dim aBefore, aAfter As String() : aBefore = Nothing : aAfter = Nothing
+        LogOn(7, 1234)
+        WhenThen(Function() Shown(Of frmAlarmView)() IsNot Nothing,
+                 Sub()
+                     Dim oList As ListView = Ctl(Of ListView)(Shown(Of frmAlarmView)(), "AlmListView")
+                     aBefore = Rows(oList)
+                     For Each oItem As ListViewItem In oList.Items
+                         oItem.Selected = (oItem.Text <> "2")
+                     Next
+                     Click(Shown(Of frmAlarmView)(), "CancelAlmCmd")
+                 End Sub)
+        WhenThen(Function() Shown(Of frmAlarmView)() IsNot Nothing AndAlso Ctl(Of ListView)(Shown(Of frmAlarmView)(), "AlmListView").Items.Count = 1,
+                 Sub()
+                     aAfter = Rows(Ctl(Of ListView)(Shown(Of frmAlarmView)(), "AlmListView"))
+                     Click(Shown(Of frmAlarmView)(), "CloseCmd")
+                 End Sub)
+        Run(SCM_ControlMgr.KW_FunctionType.ALARM)
+        ' ID, alarm, date and time (this year), box, slot, key; by alarm type.
+        Assert.Equal({"2|Key Not Taken", "1|AC Power Loss", "3|Slave Battery Test Failed"}, aBefore.Select(Function(r) String.Join("|", r.Split("|"c).Take(2))).ToArray)
+        Assert.Equal("1|2|2|", aBefore(1).Split({"|"c}, 4)(3))
+        Assert.All(aBefore, Sub(r) Assert.Equal(Now.Year, CDate(r.Split("|"c)(2)).Year))
+        Assert.Equal({aBefore(0)}, aAfter)
+        Assert.Contains("KW1 FD LOGOFF(0)", CabinetLog())
+        Assert.Empty(oDialogs.Messages)
+    End Sub
+
+    ''' <summary>What the setup window shows: serial, date, line 1, card reader type, door sensor list.</summary>
+    Private Shared Function SetupShows(ByVal F As frmSetup) As String
+        Dim sType As String = {"CR_T0", "CR_T1", "CR_T2", "CR_T3", "CR_T4", "CR_T5", "CR_T6", "CR_T7"}.FirstOrDefault(Function(c) Ctl(Of RadioButton)(F, c).Checked)
+        Return String.Join("|", Ctl(Of Label)(F, "KWSN_lbl").Text, Ctl(Of MonthCalendar)(F, "KWDayCalander").SelectionStart.ToString("yyyy-MM-dd"),
+                           Ctl(Of TextBox)(F, "Line1").Text.Trim(ChrW(0), " "c), Ctl(Of CheckBox)(F, "CardReader_CB").Checked & sType,
+                           String.Join(",", Ctl(Of ListBox)(F, "SlaveSettings_LB").Items.Cast(Of Object).Select(Function(o) o.ToString)))
+    End Function
+
+    <Fact>
+    Public Sub Setup_ReadsClockAndOptions_SetsTimeDateCardReaderDoorSensorOptions_CloseEndsSession()
+        StartCabinet()
+        NewMgr()
+        Dim sFirst As String = Nothing, sSecond As String = Nothing
+        LogOn(7, 1234)
+        WhenThen(Function() Shown(Of frmSetup)() IsNot Nothing,
+                 Sub()
+                     Dim F As frmSetup = Shown(Of frmSetup)()
+                     sFirst = SetupShows(F)
+                     Ctl(Of MonthCalendar)(F, "KWDayCalander").SetDate(New Date(2027, 3, 4))
+                     Ctl(Of DateTimePicker)(F, "KW_Time").Value = New Date(2027, 3, 4, 10, 20, 30)
+                     ' Each click returns once the cabinet has answered.
+                     Click(F, "UpdateTimeDateCmd")
+                     Ctl(Of CheckBox)(F, "CardReader_CB").Checked = True
+                     Ctl(Of RadioButton)(F, "CR_T3").Checked = True
+                     Click(F, "UpdateCR_Cmd")
+                     Ctl(Of TextBox)(F, "BoxIDTXT").Text = "2"
+                     Ctl(Of RadioButton)(F, "Door_Enable_Rad").Checked = True
+                     Click(F, "UpdateDoorSensorCmd")
+                 End Sub)
+        ' The door sensor list is read again once the cabinet reports the change done.
+        WhenThen(Function() Ctl(Of Button)(Shown(Of frmSetup)(), "UpdateDoorSensorCmd").Enabled,
+                 Sub()
+                     Dim F As frmSetup = Shown(Of frmSetup)()
+                     Ctl(Of TextBox)(F, "Line1").Text = "HELLO"
+                     Ctl(Of CheckBox)(F, "CardReader_CB").Checked = True
+                     Click(F, "UpdateCmd")
+                 End Sub)
+        WhenThen(Function() Shown(Of frmSetup)() IsNot Nothing, Sub() Click(Shown(Of frmSetup)(), "CloseCmd"))
+        Run(SCM_ControlMgr.KW_FunctionType.SETUP)
+        Assert.Empty(Application.OpenForms.OfType(Of frmSetup))
+
+        LogOn(7, 1234)
+        WhenThen(Function() Shown(Of frmSetup)() IsNot Nothing,
+                 Sub()
+                     sSecond = SetupShows(Shown(Of frmSetup)())
+                     Click(Shown(Of frmSetup)(), "CloseCmd")
+                 End Sub)
+        Run(SCM_ControlMgr.KW_FunctionType.SETUP)
+        Assert.Equal(SERIAL & "|" & Today.ToString("yyyy-MM-dd") & "|KEYWATCHER|False|Box #1<Disabled>,Box #2<Disabled>", sFirst)
+        Assert.Equal(SERIAL & "|2027-03-04|HELLO|TrueCR_T3|Box #1<Disabled>,Box #2<Enabled>", sSecond)
+        Assert.Empty(oDialogs.Messages)
+    End Sub
+
+
+    <Fact>
+    Public Sub LiveKeyReports_InUseInventoryKeyAndAlarmStatus_HandedOnAsCollections()
+        StartCabinet()
+        NewMgr()
+        Run(SCM_ControlMgr.KW_FunctionType.LIVEKEY_INUSE_REPORT)
+        Assert.Equal({"2 1 8"}, oLiveKeyCol.Cast(Of LiveKeyInfo).Select(Function(k) k.mKeyNo & " " & k.mBoxNo & " " & k.mUserID_1).ToArray)
+        Run(SCM_ControlMgr.KW_FunctionType.LIVEKEY_INVENTORY_REPORT)
+        Assert.Equal({"1 1 1", "3 2 1"}, oLiveKeyCol.Cast(Of LiveKeyInfo).Select(Function(k) k.mKeyNo & " " & k.mBoxNo & " " & k.mSlotNo).ToArray)
+        Run(SCM_ControlMgr.KW_FunctionType.LIVEKEY_AND_ALARM_REPORT)
+        ' Each key (in, or out and by whom) then each alarm.
+        Assert.Equal({"1 in 0", "2 out 8", "3 in 0", "alarm 7 key 2", "alarm 3 key 3", "alarm 14 key 0"},
+                     oLiveKeyCol.Cast(Of LiveKey_n_AlarmPacket).Select(Function(k) If(k.mAlarmRecordFlag, "alarm " & k.mAlarmID & " key " & k.mKeyNo,
+                                                                                      k.mKeyNo & If(k.mKeyIN_Flag, " in ", " out ") & k.mUserID_1)).ToArray)
+        Assert.Empty(Application.OpenForms.OfType(Of frmLiveKeyPleaseWait))
+        Assert.Empty(oDialogs.Messages)
+    End Sub
+
+
+    ''' <summary>A session of the test's own with the cabinet, as the cabinet's keypad user or the PC would have one.</summary>
+    Private Sub CabinetSession(ByVal Session As Action(Of SCM, Func(Of KWMsg)))
+        Dim oSCM As New SCM
+        Dim KW As New KWParams With {.mSerial = SERIAL, .mConnectionType = KWConnectionModeType.LAN, .mIpAddress = "127.0.0.1", .mIPRemotePort = mPort}
+        Assert.Equal(1, oSCM.ConnectKW(KW, New KeyProParams))
+        Session(oSCM, Function()
+                          Dim Until As Date = Now.AddSeconds(5)
+                          Do Until oSCM.mValidMsgFlag Or Now > Until
+                              Threading.Thread.Sleep(2)
+                          Loop
+                          oSCM.mValidMsgFlag = False
+                          Return oSCM.mRx_Msg
+                      End Function)
+        oSCM.Disconnect()
+    End Sub
+
+    Private Function DBRows(ByVal sSQL As String) As String()
+        Dim oRead As New KW_DB_Mgr
+        Assert.True(oRead.DBini(sConfigPath, "KW1"))
+        Return oRead.GetReportData(sSQL, True).Rows.Cast(Of DataRow).Select(Function(r) String.Join("|", r.ItemArray)).ToArray
+    End Function
+
+    <Fact>
+    Public Sub CollectTransactions_ByHand_RowsStored_LastIndexKept_AlarmMailed()
+        StartCabinet()
+        ' At the cabinet: user 7 logs on and cancels alarm 1.
+        CabinetSession(Sub(oSCM, Reply)
+                           oSCM.LogOn(7, 1234)
+                           Reply()
+                           Dim Msg As New KWMsg With {.mCommand = KWMsg.Cmds.AUX_CANCEL_ALARM_LIST_REQ, .mMsgSize = 2}
+                           Msg(1) = 1
+                           oSCM.Send_KW_Msg(Msg, True)
+                           Reply()
+                           oSCM.LogOff()
+                           Reply()
+                       End Sub)
+        Dim aMail As New List(Of String)
+        Dim sHost As String = "127.0." & New Random().Next(1, 250) & "." & New Random().Next(2, 250)
+        Dim oSink As TcpListener = CType(GetType(ReportTests).GetMethod("SmtpSink", BindingFlags.NonPublic Or BindingFlags.Static).Invoke(Nothing, New Object() {sHost, aMail}), TcpListener)
+        Try
+            Kpi("AutomatedAlert", "EmailAlert", "TRUE")
+            Kpi("AutomatedAlert", "AllAlarmMode", "TRUE")
+            Kpi("AutomatedAlert", "SMTPServer", sHost)
+            Kpi("AutomatedAlert", "Notify_1", "guard@site.test")
+            Call New IniMgr(sIniFile).SetKeyValue("AutomatedAlert", "SenderID", "keypro@site.test")
+            NewMgr()
+            Run(SCM_ControlMgr.KW_FunctionType.DOWNLOAD_TRANSACTIONS)
+            Assert.Equal({"1|1|7", "2|128|7"}, DBRows("SELECT KWTransactionNo, EventCode, User1ID FROM Transactions ORDER BY KWTransactionNo"))
+            Assert.Equal("2", KpiValue("Transaction", "LastIndex"))
+            Assert.Empty(oDialogs.Messages)
+            Dim Until As Date = Now.AddSeconds(5)
+            Do Until aMail.Count > 0 Or Now > Until
+                Application.DoEvents()
+            Loop
+            Assert.Single(aMail)
+            Assert.Matches("(?i)RCPT TO: ?<guard@site.test>", aMail(0))
+            Assert.Contains(SERIAL, aMail(0))
+        Finally
+            oSink.Stop()
+        End Try
+
+        ' Nothing new: the user is told, the rows and the last index stay.
+        Run(SCM_ControlMgr.KW_FunctionType.DOWNLOAD_TRANSACTIONS)
+        Assert.Equal({Text("2546")}, oDialogs.Messages)
+        Assert.Equal(2, DBRows("SELECT KWTransactionNo FROM Transactions").Length)
+        Assert.Equal("2", KpiValue("Transaction", "LastIndex"))
+    End Sub
+
+
+    ''' <summary>A text of the program's string table.</summary>
+    Private Shared Function Text(ByVal sTag As String) As String
+        Return New Resources.ResourceManager("KeyPro.KeyPro", GetType(SCM_ControlMgr).Assembly).GetString(sTag)
+    End Function
+
+
+    <Fact>
+    Public Sub CollectTransactions_CabinetOfAnotherSerial_FailsKeepingTheLastIndex()
+        StartCabinet()
+        Kpi("KW_Info", "KW_SN", "111111")
+        Kpi("Transaction", "LastIndex", "5")
+        NewMgr()
+        Run(SCM_ControlMgr.KW_FunctionType.DOWNLOAD_TRANSACTIONS)
+        Assert.Equal({Text("0954")}, oDialogs.Messages)
+        Assert.Equal("5", KpiValue("Transaction", "LastIndex"))
+        Assert.Empty(DBRows("SELECT KWTransactionNo FROM Transactions"))
+    End Sub
+
+
+    ''' <summary>A minute of the scheduler's timer (its Tick handler called, as the timer calls it).</summary>
+    Private Sub SchedulerMinute()
+        Dim oSched As Object = Ctl(Of Object)(oMgr, "oKW_Scheduler")
+        oSched.GetType.GetMethod("MainTmr_Tick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(oSched, New Object() {Nothing, EventArgs.Empty})
+    End Sub
+
+    Private Sub CabinetLogOn()
+        CabinetSession(Sub(oSCM, Reply)
+                           oSCM.LogOn(7, 1234)
+                           Reply()
+                           oSCM.LogOff()
+                           Reply()
+                       End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub CollectTransactions_ByTheScheduler_NotWhileTheMainWindowsBoxPausesIt()
+        StartCabinet()
+        ' This PC polls KW1 online (every minute).
+        Kpi("KW_Info", "PollingPCID", "4711")
+        Kpi("SCHEDULER", "Enabled", "TRUE")
+        Kpi("SCHEDULER", "Interval", "2,0,0,0,0,0,1")
+        NewMgr()
+        CabinetLogOn()
+        SchedulerMinute()
+        Assert.Equal({"1|1"}, DBRows("SELECT KWTransactionNo, EventCode FROM Transactions"))
+        Assert.Equal("1", KpiValue("Transaction", "LastIndex"))
+
+        oMgr.DisableTransactionCollecting(True)
+        CabinetLogOn()
+        SchedulerMinute()
+        Assert.Single(DBRows("SELECT KWTransactionNo FROM Transactions"))
+        oMgr.DisableTransactionCollecting(False)
+        SchedulerMinute()
+        Assert.Equal({"1|1", "2|1"}, DBRows("SELECT KWTransactionNo, EventCode FROM Transactions ORDER BY KWTransactionNo"))
+        Assert.Equal("2", KpiValue("Transaction", "LastIndex"))
+        Assert.Empty(oDialogs.Messages)
+        Assert.Empty(Application.OpenForms.OfType(Of frmTransStats))
+    End Sub
+
+
+    ''' <summary>The stand-in's data as PCDatabase lists it.</summary>
+    Private ReadOnly aCabinetDB As String() = {"7|Ann|Smith|1", "8|Bob|Jones|2", "1|Van|1|1", "2|Truck|1|2", "3|Boat|2|1", "1|Fleet", "1|1", "1|2", "1|Day|8|17"}
+
+    Private Function PCDatabase() As String()
+        Return DBRows("SELECT UserID, UserFName, UserLName, UserAccessLevel FROM Users ORDER BY UserID").Concat(
+               DBRows("SELECT KeyNo, KeyName, SlaveID, SlotID FROM Keys ORDER BY KeyNo")).Concat(
+               DBRows("SELECT GrpNo, GrpName FROM Groups ORDER BY GrpNo")).Concat(
+               DBRows("SELECT GrpNo, KeyNo FROM GroupKeyLists ORDER BY GrpNo, KeyNo")).Concat(
+               DBRows("SELECT TZNo, TZName, StartHr, EndHr FROM TimeZones ORDER BY TZNo")).ToArray
+    End Function
+
+    <Fact>
+    Public Sub UploadDB_TheCabinetsDatabaseIntoThePC()
+        StartCabinet()
+        NewMgr()
+        LogOn(7, 1234)
+        Run(SCM_ControlMgr.KW_FunctionType.UPLOAD_DB)
+        Assert.Equal(aCabinetDB, PCDatabase())
+        Assert.Empty(oDialogs.Messages)
+    End Sub
+
+
+    ''' <summary>Key 3 renamed and key 4 added on the PC, as the database window's key editor saves them.</summary>
+    Private Sub EditKeysOnThePC()
+        For Each K In {Tuple.Create(3, "Ship", 1, KW_DB_Mgr.DBModType.Update), Tuple.Create(4, "Cart", 2, KW_DB_Mgr.DBModType.AddNew)}
+            Dim oKey As New DB_Key_Record With {.mKeyNo = K.Item1, .mKeyName = K.Item2, .mKeyName2 = ""}
+            oKey.oLearnedKeyInfoBU.SlaveID = 2
+            oKey.oLearnedKeyInfoBU.SlotID = K.Item3
+            oDB.KeyModifyRecord(oKey, K.Item4)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub DownloadDB_ThePCsDatabaseIntoTheCabinet()
+        StartCabinet()
+        NewMgr()
+        LogOn(7, 1234)
+        Run(SCM_ControlMgr.KW_FunctionType.UPLOAD_DB)
+        EditKeysOnThePC()
+        LogOn(7, 1234)
+        Run(SCM_ControlMgr.KW_FunctionType.DOWNLOAD_DB)
+        Assert.Empty(oDialogs.Messages)
+        ' What the cabinet holds now, read back.
+        LogOn(7, 1234)
+        Run(SCM_ControlMgr.KW_FunctionType.UPLOAD_DB)
+        Assert.Equal(aCabinetDB.Take(4).Concat({"3|Ship|2|1", "4|Cart|2|2"}).Concat(aCabinetDB.Skip(5)), PCDatabase())
+    End Sub
+
+
+#Region "Error paths"
+    <Fact>
+    Public Sub Alarms_KeypadInUse_CabinetBusy()
+        StartCabinet(aCabinet.Concat({"keypad 8"}).ToArray)
+        NewMgr()
+        LogOn(7, 1234)
+        Run(SCM_ControlMgr.KW_FunctionType.ALARM)
+        Assert.Equal({Text("0955")}, oDialogs.Messages)
+        Assert.Empty(Application.OpenForms.OfType(Of frmAlarmView).Where(Function(f) f.Visible))
+    End Sub
+
+    <Fact>
+    Public Sub UploadDB_CabinetOfAnotherSerial_NothingStored()
+        StartCabinet()
+        Kpi("KW_Info", "KW_SN", "111111")
+        NewMgr()
+        LogOn(7, 1234)
+        Run(SCM_ControlMgr.KW_FunctionType.UPLOAD_DB)
+        Assert.Equal({Text("0961")}, oDialogs.Messages)
+        Assert.Empty(PCDatabase())
+    End Sub
+
+    <Fact>
+    Public Sub DownloadDB_NoL1UserOnThePC_Refused_LinkClosed()
+        StartCabinet()
+        NewMgr()
+        Dim oStats As New List(Of SCM.ConnStats)
+        AddHandler oMgr.CommStatus, Sub(N As SCM.ConnStats, S As String) oStats.Add(N)
+        oDone.Clear()
+        oMgr.SCM_FunctionStart("KW1", SCM_ControlMgr.KW_FunctionType.DOWNLOAD_DB)
+        Assert.Equal({Text("2525")}, oDialogs.Messages)
+        Assert.Equal(SCM.ConnStats.NotConnected, oStats.Last)
+        Assert.False(oMgr.mActiveFunctionFlag)
+    End Sub
+
+    <Fact>
+    Public Sub DownloadDB_CabinetStopsAnswering_EndsAtTheFirstRecordNotTaken()
+        ' Enough keys that the download is still sending them when the cabinet stops.
+        StartCabinet(aCabinet.Concat(Enumerable.Range(10, 40).Select(Function(k) "key " & k & " K" & k & " 3 " & k)).ToArray)
+        NewMgr()
+        LogOn(7, 1234)
+        Run(SCM_ControlMgr.KW_FunctionType.UPLOAD_DB)
+        Dim Watcher As Threading.Tasks.Task = Threading.Tasks.Task.Run(
+            Sub()
+                Do Until CabinetLog().Contains("UPD_KEY_DB_RECORD")
+                    Threading.Thread.Sleep(1)
+                Loop
+                Process.Start("kill", "-STOP " & oCabinet.Id).WaitForExit()
+            End Sub)
+        LogOn(7, 1234)
+        Dim Started As Date = Now
+        Run(SCM_ControlMgr.KW_FunctionType.DOWNLOAD_DB)
+        Assert.Equal({Text("0954")}, oDialogs.Messages)
+        ' One reply timeout (4 s), not one for each key left.
+        Assert.InRange((Now - Started).TotalSeconds, 3, 10)
+        Assert.Empty(Application.OpenForms.OfType(Of frmSCM_DBStatus).Where(Function(f) f.Visible))
+    End Sub
+#End Region
+
+
+    ''' <summary>
+    ''' At the cabinet: key 1 renamed Bus (its record's CRC no longer the PC's), and the database
+    ''' signatures changed with it, as an edit at the cabinet leaves them.
+    ''' </summary>
+    Private Sub EditKeyAtTheCabinet()
+        CabinetSession(Sub(oSCM, Reply)
+                           oSCM.LogOn(7, 1234)
+                           Reply()
+                           Dim Msg As New KWMsg With {.mCommand = KWMsg.Cmds.AUX_UPD_KEY_DB_RECORD, .mMsgSize = 48}
+                           Dim Rec As Byte() = {1, 0, 1, 0, 1, AscW("B"c), AscW("u"c), AscW("s"c)}
+                           For i As Integer = 0 To Rec.Length - 1
+                               Msg(i) = Rec(i)
+                           Next
+                           Msg(3 + 36) = 1 : Msg(3 + 37) = 1 : Msg(3 + 40) = &H12 : Msg(3 + 41) = &H34
+                           oSCM.Send_KW_Msg(Msg, True)
+                           Reply()
+                           Msg = New KWMsg With {.mCommand = KWMsg.Cmds.AUX_SET_DB_FLAG_SIGS, .mMsgSize = 11}
+                           For i As Integer = 1 To 10
+                               Msg(i) = CByte(i)
+                           Next
+                           oSCM.Send_KW_Msg(Msg, True)
+                           Reply()
+                           oSCM.LogOff()
+                           Reply()
+                       End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub SyncDB_BothWaysByChecksums()
+        StartCabinet()
+        NewMgr()
+        LogOn(7, 1234)
+        Run(SCM_ControlMgr.KW_FunctionType.UPLOAD_DB)
+        EditKeysOnThePC()
+        EditKeyAtTheCabinet()
+        LogOn(7, 1234)
+        Run(SCM_ControlMgr.KW_FunctionType.SYSNC_DB)
+        Assert.Empty(oDialogs.Messages)
+        Dim aSynced As String() = aCabinetDB.Take(2).Concat({"1|Bus|1|1", "2|Truck|1|2", "3|Ship|2|1", "4|Cart|2|2"}).Concat(aCabinetDB.Skip(5)).ToArray
+        Assert.Equal(aSynced, PCDatabase())
+        ' The cabinet holds the same, read back.
+        LogOn(7, 1234)
+        Run(SCM_ControlMgr.KW_FunctionType.UPLOAD_DB)
+        Assert.Equal(aSynced, PCDatabase())
+    End Sub
+
+
+    <Fact>
+    Public Sub SyncAllCabinets_OneSynced_ABusyOneTriedThreeTimes()
+        StartCabinet()
+        NewMgr()
+        LogOn(7, 1234)
+        Run(SCM_ControlMgr.KW_FunctionType.UPLOAD_DB)
+        EditKeysOnThePC()
+        ' KW2: another cabinet, its keypad in use the whole time.
+        IO.File.Copy(IO.Path.Combine(sConfigPath, "KW1.mdb"), IO.Path.Combine(sConfigPath, "KW2.mdb"))
+        Kpi("KW_Info", "KW_Name", "KW2", "KW2")
+        Kpi("KW_Info", "KW_SN", "222222", "KW2")
+        Kpi("KW_Info", "ConnectType", CStr(CInt(KWConnectionModeType.LAN)), "KW2")
+        Kpi("LAN", "IPAdr", "127.0.0.1", "KW2")
+        StartCabinet({"serial 222222", "user 7 1234 1 Ann Smith", "keypad 8"}, "KW2")
+
+        oDone.Clear()
+        oMgr.SCM_SyncKWSystem()
+        LogOn(7, 1234)
+        mDeadline = Now.AddSeconds(20)
+        WaitDone()
+        Assert.Empty(oDialogs.Messages)
+        Assert.Equal(2, Regex.Matches(CabinetLog(), "KW1 FD UPD_KEY_DB_RECORD").Count)
+        Assert.Equal(aCabinetDB.Take(4).Concat({"3|Ship|2|1", "4|Cart|2|2"}).Concat(aCabinetDB.Skip(5)), PCDatabase())
+        Assert.Equal(3, Regex.Matches(CabinetLog(), "KW2 FD LOGON\(4\) -> ERR").Count)
+        Dim oStats As frmSyncAllStats = oSeenForms.OfType(Of frmSyncAllStats).Single
+        Assert.False(oStats.Visible)
+        Assert.Equal({"KW2>1st", "KW2>2nd", "KW2>3rd"}, Ctl(Of ListBox)(oStats, "ListBox1").Items.Cast(Of String).Select(Function(t) t.Split({">"c}, 2)(1).Trim).ToArray)
+    End Sub
+
+
+    <Fact>
+    Public Sub Setup_CabinetStopsAnsweringWhilePolled_NotResponding()
+        StartCabinet()
+        NewMgr()
+        LogOn(7, 1234)
+        WhenThen(Function() Shown(Of frmSetup)() IsNot Nothing,
+                 Sub()
+                     Dim F As frmSetup = Shown(Of frmSetup)()
+                     Ctl(Of TextBox)(F, "BoxIDTXT").Text = "1"
+                     Ctl(Of RadioButton)(F, "Door_Enable_Rad").Checked = True
+                     Click(F, "UpdateDoorSensorCmd")
+                     ' The cabinet has taken the change and stops before the status poll.
+                     Process.Start("kill", "-STOP " & oCabinet.Id).WaitForExit()
+                 End Sub)
+        Run(SCM_ControlMgr.KW_FunctionType.SETUP)
+        Assert.Equal({Text("0956")}, oDialogs.Messages)
+        Assert.Empty(Application.OpenForms.OfType(Of frmSetup))
+    End Sub
+
+End Class

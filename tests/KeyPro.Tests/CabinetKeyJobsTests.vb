@@ -1,0 +1,558 @@
+Imports System.Diagnostics
+Imports System.Net
+Imports System.Net.Sockets
+Imports System.Reflection
+Imports System.Threading
+Imports KeyPro
+Imports KS = MelvaRen.MelvaRen.KPKeyStatus
+
+''' <summary>
+''' The KeyWatcher stand-in (stubs/KeyWatcher) run as its own process on a free port of 127.0.0.1
+''' with the given data file lines, and asked about its state over the protocol. Log holds the lines
+''' it writes: each command it answered ("FD LOGOFF(0) -> LOGOFF_REPLY [0]").
+''' </summary>
+Public Class CabinetProcess
+    Implements IDisposable
+
+    Public ReadOnly Port As Integer
+    Public ReadOnly Serial As String
+    Public ReadOnly Log As New List(Of String)
+    Private ReadOnly oProc As Process
+    Private ReadOnly sDataFile As String = IO.Path.GetTempFileName()
+
+    Public Sub New(ByVal ParamArray sLines() As String)
+        Dim L As New TcpListener(IPAddress.Loopback, 0)
+        L.Start()
+        Port = CType(L.LocalEndpoint, IPEndPoint).Port
+        L.Stop()
+        Serial = sLines.First(Function(s) s.StartsWith("serial ")).Substring(7)
+        IO.File.WriteAllLines(sDataFile, sLines)
+        Dim sExe As String = IO.Path.Combine(IO.Path.GetDirectoryName(GetType(CabinetProcess).Assembly.Location), "KeyWatcher.exe")
+        oProc = Process.Start(New ProcessStartInfo(Process.GetCurrentProcess().MainModule.FileName, """" & sExe & """ " & Port & " """ & sDataFile & """") With
+                              {.UseShellExecute = False, .RedirectStandardOutput = True})
+        Dim oListening As New ManualResetEvent(False)
+        AddHandler oProc.OutputDataReceived, Sub(o, e)
+                                                 If e.Data Is Nothing Then Return
+                                                 SyncLock Log
+                                                     Log.Add(e.Data)
+                                                 End SyncLock
+                                                 If e.Data.Contains("listening") Then oListening.Set()
+                                             End Sub
+        oProc.BeginOutputReadLine()
+        Assert.True(oListening.WaitOne(10000), "the stand-in did not start")
+    End Sub
+
+    ''' <summary>The commands it answered (the log's lines with " -> ").</summary>
+    Public Function Commands() As String()
+        SyncLock Log
+            Return Log.Where(Function(l) l.Contains(" -> ")).ToArray
+        End SyncLock
+    End Function
+
+    ''' <summary>The cabinet stops answering.</summary>
+    Public Sub Halt()
+        If Not oProc.HasExited Then oProc.Kill()
+        oProc.WaitForExit()
+    End Sub
+
+    ''' <summary>Back-door replies to the requests, in one session.</summary>
+    Private Function Ask(ByVal oRequests As IEnumerable(Of KWMsg)) As List(Of KWMsg)
+        Dim oSCM As New SCM
+        Dim oReplies As New List(Of KWMsg)
+        Assert.NotEqual(0, oSCM.ConnectKW(New KWParams With {.mSerial = Serial, .mConnectionType = KWConnectionModeType.LAN, .mIpAddress = "127.0.0.1", .mIPRemotePort = Port}, New KeyProParams))
+        oSCM.BackDoor_LogOn()
+        For Each oMsg As KWMsg In {Nothing}.Concat(oRequests)
+            If oMsg IsNot Nothing Then oSCM.Send_KW_Msg(oMsg, True)
+            Dim Until As Date = Now.AddSeconds(5)
+            Do Until oSCM.mValidMsgFlag Or Now > Until
+                Thread.Sleep(2)
+            Loop
+            Assert.True(oSCM.mValidMsgFlag, "no reply from the stand-in")
+            oSCM.mValidMsgFlag = False
+            oReplies.Add(oSCM.mRx_Msg)
+        Next
+        oSCM.Disconnect()
+        Return oReplies.Skip(1).ToList
+    End Function
+
+    Private Shared Function Msg(ByVal eCmd As KWMsg.Cmds, ByVal ParamArray yData() As Byte) As KWMsg
+        Dim oMsg As New KWMsg With {.mCommand = eCmd, .mMsgSize = yData.Length}
+        For i As Integer = 0 To yData.Length - 1
+            oMsg(i) = yData(i)
+        Next
+        Return oMsg
+    End Function
+
+    ''' <summary>The keys out of the cabinet and who took each (the live in-use list).</summary>
+    Public Function KeysOut() As Dictionary(Of Integer, Integer)
+        Dim oOut As New Dictionary(Of Integer, Integer)
+        Dim oReplies As List(Of KWMsg) = Ask({Msg(KWMsg.Cmds.AUX_LIVE_KEY_START)}.Concat(Enumerable.Range(0, 5).Select(Function(i) Msg(KWMsg.Cmds.AUX_KEY_KEY_IN_USE_GET))))
+        For Each oReply As KWMsg In oReplies.Skip(1).TakeWhile(Function(r) r(0) = 0)
+            For i As Integer = 0 To oReply(1) - 1
+                oOut(oReply(4 + 21 * i) * 256 + oReply(5 + 21 * i)) = oReply(11 + 21 * i) * 256 + oReply(12 + 21 * i)
+            Next
+        Next
+        Return oOut
+    End Function
+
+    ''' <summary>The cabinet's transaction log: event code, user, key and note ID of each record.</summary>
+    Public Function Transactions() As List(Of Integer())
+        Dim iSN As Long = CLng(Serial)
+        Dim oReplies As List(Of KWMsg) = Ask({Msg(KWMsg.Cmds.AUX_REQ_TRANSACTION_DL_START, CByte(iSN >> 24), CByte((iSN >> 16) And 255), CByte((iSN >> 8) And 255), CByte(iSN And 255))}.Concat(Enumerable.Range(0, 40).Select(Function(i) Msg(KWMsg.Cmds.AUX_GET_TRANSACTION))))
+        Return oReplies.Skip(1).TakeWhile(Function(r) r(0) = 0).Select(Function(r) New Integer() {r(1), r(10) * 256 + r(11), r(12) * 256 + r(13), r(14) * 256 + r(15)}).ToList
+    End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Halt()
+        If Environment.GetEnvironmentVariable("KPTRACE") IsNot Nothing Then Console.Error.WriteLine(String.Join(vbLf, Log))
+        IO.File.Delete(sDataFile)
+    End Sub
+End Class
+
+''' <summary>
+''' A cabinet job as a user works it: the main window's KeyWatcher Functions window (frmKW_Functions,
+''' joined to SCM_ControlMgr by frmMain) on cabinet KW1, configured for LAN at 127.0.0.1 and the
+''' stand-in's port, with a fresh copy of the template database. The user's steps are taken when the
+''' program waits for input (Application.Idle, in whatever modal loop is running); message boxes are
+''' answered OK and their texts kept.
+''' </summary>
+Public Class KeyJob
+    Implements IDisposable
+
+    Public ReadOnly Cabinet As CabinetProcess
+    Public ReadOnly DB As New KW_DB_Mgr
+    Public ReadOnly Main As New frmMain
+    Public ReadOnly Messages As New List(Of String)
+    Public ReadOnly Functions As New frmKW_Functions
+    Private ReadOnly oSteps As New Queue(Of Func(Of Action))
+    Private ReadOnly oSeen As New HashSet(Of Form)
+    Private oLoop As ApplicationContext
+    Private ReadOnly oPoster As New Control
+    Private WithEvents oTimer As New Windows.Forms.Timer With {.Interval = 20}
+    Private mDone As Integer
+    Private mUntil As Date
+    Private mError As Exception
+
+    Public Sub New(ByVal oFix As DatabaseWindowFixture, ByVal oSeed As Action(Of KW_DB_Mgr), ByVal ParamArray sCabinet() As String)
+        Cabinet = New CabinetProcess(sCabinet)
+        Dim oKpi As New IniMgr(IO.Path.Combine(oFix.ConfigPath, "KW1.kpi"))
+        oKpi.SetKeyValue("KW_Info", "KW_SN", Cabinet.Serial)
+        oKpi.SetKeyValue("KW_Info", "ConnectType", CStr(CInt(KWConnectionModeType.LAN)))
+        oKpi.SetKeyValue("LAN", "IPAdr", "127.0.0.1")
+        oKpi.SetKeyValue("LAN", "RemotePort", CStr(Cabinet.Port))
+        IO.File.Copy(IO.Path.Combine(IO.Path.GetDirectoryName(GetType(frmMain).Assembly.Location), "TemplateDB.mdb"), IO.Path.Combine(oFix.ConfigPath, "KW1.mdb"), True)
+        DB.init(oFix.ConfigPath)
+        Assert.True(DB.DBini("KW1"))
+        If oSeed IsNot Nothing Then oSeed(DB)
+        ' As frmMain's KeyPro_Init and KWFunctions_Cmd_Click do.
+        Main.oSCM_Control_Mgr = New SCM_ControlMgr
+        Main.oSCM_Control_Mgr.Init(DB, False, KeyProParams.KW_Flavor.KW)
+        AddHandler Main.oSCM_Control_Mgr.KWFunctionComplete, Sub(f) Interlocked.Exchange(mDone, 1)
+        Main.frmKWFunctions = Functions
+        Functions.Init("KW1", Nothing)
+        oPoster.Handle.ToInt32()
+        AddHandler Application.Idle, AddressOf OnIdle
+    End Sub
+
+    ''' <summary>The next step of the user: it gives its action once it can act.</summary>
+    Public Sub Then_(ByVal fStep As Func(Of Action))
+        oSteps.Enqueue(fStep)
+    End Sub
+
+    ''' <summary>A step on the next visible window of type T not met before.</summary>
+    Public Sub OnForm(Of T As Form)(ByVal aAct As Action(Of T))
+        Then_(Function()
+                  Dim oForm As T = Application.OpenForms.OfType(Of T).FirstOrDefault(Function(f) f.Visible And Not oSeen.Contains(f))
+                  If oForm Is Nothing Then Return Nothing
+                  oSeen.Add(oForm)
+                  Return Sub() aAct(oForm)
+              End Function)
+    End Sub
+
+    ''' <summary>The user logs on at the cabinet logon window.</summary>
+    Public Sub Logon(ByVal iUID As Integer, ByVal iPIN As Integer)
+        OnForm(Of frmLogin)(Sub(f)
+                                Ctl(Of TextBox)(f, "UID_txt").Text = CStr(iUID)
+                                Ctl(Of TextBox)(f, "UPIN_txt").Text = CStr(iPIN)
+                                Ctl(Of Button)(f, "OK_Cmd").PerformClick()
+                            End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' Clicks a button of the KeyWatcher Functions window, then works the queued steps until the job
+    ''' ends (KWFunctionComplete), no window is modal and every step is taken.
+    ''' </summary>
+    Public Sub Run(ByVal sButton As String, Optional ByVal iSeconds As Integer = 20)
+        Dim oUser As List(Of Func(Of Action)) = oSteps.ToList
+        oSteps.Clear()
+        Then_(Function() Sub() Ctl(Of Button)(Functions, sButton).PerformClick())
+        oUser.ForEach(AddressOf oSteps.Enqueue)
+        mUntil = Now.AddSeconds(iSeconds)
+        mDone = 0
+        oLoop = New ApplicationContext
+        oTimer.Start()
+        Application.Run(oLoop)
+        oTimer.Stop()
+        If mError IsNot Nothing Then Throw New Exception("a step failed", mError)
+        Assert.True(mDone = 1, "the job did not end; steps left: " & oSteps.Count & "; messages: " & String.Join(" | ", Messages))
+        Assert.Empty(oSteps)
+        Assert.False(Main.oSCM_Control_Mgr.mActiveFunctionFlag)
+        ' The job's windows are gone and the KeyWatcher Functions window takes input again.
+        Assert.Empty(Application.OpenForms.Cast(Of Form).Where(Function(f) f IsNot Functions))
+        Assert.True(Functions.Enabled)
+    End Sub
+
+    Private Sub OnIdle(ByVal sender As Object, ByVal e As EventArgs)
+        For Each oForm As Form In Application.OpenForms.Cast(Of Form).ToList()
+            If oForm.GetType().Name = "MessageBoxForm" AndAlso oForm.Visible AndAlso oSeen.Add(oForm) Then
+                Messages.Add(CStr(oForm.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(oForm)))
+                oForm.DialogResult = DialogResult.OK
+                ' Mono's message box is never disposed: its finalizer would detach it from its owner
+                ' (the logon window) once both are garbage and crash the test run, so it is detached now.
+                oForm.Owner = Nothing
+            End If
+        Next
+        If oSteps.Count = 0 Or mError IsNot Nothing Then Return
+        Try
+            Dim aAct As Action = oSteps.Peek()()
+            ' Posted, not run here: it may open a modal loop, in which the user acts on.
+            If aAct IsNot Nothing Then
+                oSteps.Dequeue()
+                oPoster.BeginInvoke(Sub()
+                                        Try
+                                            aAct()
+                                        Catch ex As Exception
+                                            mError = ex
+                                        End Try
+                                    End Sub)
+            End If
+        Catch ex As Exception
+            mError = ex
+        End Try
+    End Sub
+
+    Private Sub oTimer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles oTimer.Tick
+        Dim bModal As Boolean = Application.OpenForms.Cast(Of Form).Any(Function(f) f.Modal)
+        If (mDone = 1 Or mError IsNot Nothing) And Not bModal Then oLoop.ExitThread()
+        If Now > mUntil Then
+            ' Stuck: every window is closed, so the modal loops on the stack end.
+            mUntil = Date.MaxValue
+            mError = If(mError, New TimeoutException("steps left: " & oSteps.Count & "; messages: " & String.Join(" | ", Messages)))
+            CloseAll()
+        End If
+    End Sub
+
+    Private Shared Sub CloseAll()
+        For Each oForm As Form In Application.OpenForms.Cast(Of Form).ToList()
+            Dim oFlag As FieldInfo = oForm.GetType().GetField("mParentShutdownRequest")
+            If oFlag IsNot Nothing Then oFlag.SetValue(oForm, True)
+            oForm.Close()
+        Next
+    End Sub
+
+    Public Shared Function Ctl(Of T)(ByVal oOwner As Object, ByVal sName As String) As T
+        Return DbWindow.Ctl(Of T)(oOwner, sName)
+    End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        RemoveHandler Application.Idle, AddressOf OnIdle
+        oTimer.Dispose()
+        CloseAll()
+        Application.DoEvents()
+        DB.cnnClose()
+        Cabinet.Dispose()
+    End Sub
+End Class
+
+''' <summary>
+''' The cabinet's key jobs from the KeyWatcher Functions window against the stand-in: remove keys,
+''' return keys, remove a group's keys, release a location; their error paths.
+''' </summary>
+Public Class CabinetKeyJobsTests
+    Implements IClassFixture(Of DatabaseWindowFixture)
+
+    Private ReadOnly oFix As DatabaseWindowFixture
+
+    Public Sub New(ByVal iFix As DatabaseWindowFixture)
+        oFix = iFix
+    End Sub
+
+    Private Shared Sub SeedKeys(ByVal oDB As KW_DB_Mgr, ByVal ParamArray sNames() As String)
+        For i As Integer = 1 To sNames.Length
+            oDB.StoreKey(New DB_Key_Record With {.mKeyNo = i, .mKeyName = sNames(i - 1), .mKeyName2 = ""}, True)
+        Next
+    End Sub
+
+    ''' <summary>The key of this number in the key list of the window, picked as a user clicks it.</summary>
+    Private Shared Sub PickKey(ByVal f As frmRemoveReturnKeyMain, ByVal iKeyNo As Integer)
+        Dim oList As ComboBox = KeyJob.Ctl(Of ComboBox)(f, "Key_List")
+        oList.SelectedItem = oList.Items.Cast(Of KeyList_KW).Single(Function(k) k.mKeyNo = iKeyNo)
+        DbWindow.Raise(oList, "OnClick", EventArgs.Empty)
+    End Sub
+
+    ''' <summary>Key number, status and out-by user of each slot in use on the window's first slot display.</summary>
+    Private Shared Function Slots(ByVal f As frmRemoveReturnKeyMain) As String()
+        Dim m As MelvaRen.MelvaRen = KeyJob.Ctl(Of MelvaRen.MelvaRen)(f, "MelvaRen1")
+        Return Enumerable.Range(0, 10).Where(Function(i) m.KeySlotNo(i) > 0).Select(Function(i) Slot(m.KeySlotNo(i), m.KeySlotStatus(i), m.KeyOutByArray(i))).ToArray
+    End Function
+
+    Private Shared Function Slot(ByVal iKeyNo As Integer, ByVal eStatus As MelvaRen.MelvaRen.KPKeyStatus, ByVal iOutBy As Integer) As String
+        Return iKeyNo & " " & CInt(eStatus) & " " & iOutBy
+    End Function
+
+    <Fact>
+    Public Sub RemoveKeys_OneUser_KeysReleasedAndShownOut()
+        Dim f As frmRemoveReturnKeyMain = Nothing
+        Dim sChosen() As String = Nothing
+        Using j As New KeyJob(oFix, Sub(db) SeedKeys(db, "Van", "Truck", "Car"),
+                              "serial 2345", "user 7 1234 1 Ann Smith", "user 8 4321 1 Bob Jones",
+                              "key 1 Van 1 1", "key 2 Truck 1 2", "key 3 Car 1 3 out 8")
+            j.Logon(7, 1234)
+            j.OnForm(Of frmRemoveReturnKeyMain)(Sub(w)
+                                                    f = w
+                                                    PickKey(w, 1)
+                                                    PickKey(w, 2)
+                                                    PickKey(w, 3)
+                                                    sChosen = Slots(w)
+                                                    KeyJob.Ctl(Of Button)(w, "OK_Cmd").PerformClick()
+                                                End Sub)
+            j.Run("RemoveKeyCmd")
+            Assert.StartsWith("FD LOGOFF(0) -> ", j.Cabinet.Commands().Last)
+            ' Keys 1 and 2 chosen (in), key 3 shown out by user 8.
+            Assert.Equal({Slot(1, KS.KeySlotKeyIn, 0), Slot(2, KS.KeySlotKeyIn, 0), Slot(3, KS.KeySlotKeyOut, 8)}, sChosen)
+            Assert.Equal({Slot(1, KS.KeySlotKeyOut, 7), Slot(2, KS.KeySlotKeyOut, 7), Slot(3, KS.KeySlotKeyOut, 8)}, Slots(f))
+            Assert.Equal(New Dictionary(Of Integer, Integer) From {{1, 7}, {2, 7}, {3, 8}}, j.Cabinet.KeysOut())
+            Assert.Empty(j.Messages)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub RemoveKeys_DualAndTripleKeys_SecondAndThirdUserLogOn()
+        Dim f As frmRemoveReturnKeyMain = Nothing
+        Using j As New KeyJob(oFix, Sub(db) SeedKeys(db, "Safe", "Vault"),
+                              "serial 2345", "user 7 1234 1 Ann Smith", "user 8 4321 1 Bob Jones", "user 9 5555 1 Cy Brown",
+                              "key 1 Safe 1 1 dual", "key 2 Vault 1 2 trip")
+            j.Logon(7, 1234)
+            j.OnForm(Of frmRemoveReturnKeyMain)(Sub(w)
+                                                    f = w
+                                                    PickKey(w, 1)
+                                                    PickKey(w, 2)
+                                                    KeyJob.Ctl(Of Button)(w, "OK_Cmd").PerformClick()
+                                                End Sub)
+            j.Logon(8, 4321)
+            j.Logon(9, 5555)
+            j.Run("RemoveKeyCmd")
+            Assert.Equal({Slot(1, KS.KeySlotKeyOut, 7), Slot(2, KS.KeySlotKeyOut, 7)}, Slots(f))
+            Assert.Equal(New Dictionary(Of Integer, Integer) From {{1, 7}, {2, 7}}, j.Cabinet.KeysOut())
+            ' Logged as dual (32, 33) and triple (34, 35, 36) removals by users 7, 8 and 9.
+            Assert.Equal({"32 7 1", "33 8 1", "34 7 2", "35 8 2", "36 9 2"}, j.Cabinet.Transactions().Where(Function(t) t(0) >= 32).Select(Function(t) t(0) & " " & t(1) & " " & t(2)).ToArray)
+        End Using
+    End Sub
+
+    ''' <summary>Picks the row of the list in the auto/manual return window (key count or box) and clicks OK.</summary>
+    Private Shared Sub AutoManOK(ByVal f As frm_AutoManKeyReturn, ByVal sCombo As String, ByVal iIndex As Integer)
+        KeyJob.Ctl(Of ComboBox)(f, sCombo).SelectedIndex = iIndex
+        KeyJob.Ctl(Of Button)(f, "OK_Cmd").PerformClick()
+    End Sub
+
+    Private Shared Function Returned(ByVal f As frm_AutoManKeyReturn) As String()
+        Return KeyJob.Ctl(Of ListView)(f, "KeyReturnListView").Items.Cast(Of ListViewItem).Select(Function(i) i.Text).ToArray
+    End Function
+
+    <Fact>
+    Public Sub ReturnKeys_AutoMode_TheCountOfKeysGoesBack()
+        Dim f As frm_AutoManKeyReturn = Nothing
+        Using j As New KeyJob(oFix, Sub(db) SeedKeys(db, "Van", "Truck", "Car"),
+                              "serial 2345", "user 7 1234 1 Ann Smith", "option 3 1",
+                              "key 1 Van 1 1 out 7", "key 2 Truck 1 2 out 7", "key 3 Car 2 1 out 7")
+            j.Logon(7, 1234)
+            j.OnForm(Of frm_AutoManKeyReturn)(Sub(w)
+                                                  f = w
+                                                  AutoManOK(w, "KeyCt_Cbo", 1)
+                                              End Sub)
+            j.Run("ReturnKeyCmd")
+            Assert.Equal(2, Returned(f).Length)
+            Assert.Equal(1, j.Cabinet.KeysOut().Count)
+            Assert.Empty(j.Messages)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ReturnKeys_ManualMode_TheKeysOfTheBoxGoBack()
+        Dim f As frm_AutoManKeyReturn = Nothing
+        Using j As New KeyJob(oFix, Sub(db) SeedKeys(db, "Van", "Truck", "Car"),
+                              "serial 2345", "user 7 1234 1 Ann Smith", "option 3 0",
+                              "key 1 Van 1 1 out 7", "key 2 Truck 2 1 out 7", "key 3 Car 2 2 out 7")
+            j.Logon(7, 1234)
+            j.OnForm(Of frm_AutoManKeyReturn)(Sub(w)
+                                                  f = w
+                                                  Assert.Equal(2, KeyJob.Ctl(Of ComboBox)(w, "VBox_cbo").Items.Count)
+                                                  AutoManOK(w, "VBox_cbo", 1)
+                                              End Sub)
+            j.Run("ReturnKeyCmd")
+            Assert.Equal(2, Returned(f).Length)
+            Assert.Equal(New Dictionary(Of Integer, Integer) From {{1, 7}}, j.Cabinet.KeysOut())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ReturnKeys_NonRandomMode_TheChosenKeysGoBack()
+        Dim f As frmRemoveReturnKeyMain = Nothing
+        Dim sChosen() As String = Nothing
+        Using j As New KeyJob(oFix, Sub(db) SeedKeys(db, "Van", "Truck", "Car"),
+                              "serial 2345", "user 7 1234 1 Ann Smith", "option 3 2",
+                              "key 1 Van 1 1 out 7", "key 2 Truck 1 2 out 7", "key 3 Car 1 3")
+            j.Logon(7, 1234)
+            j.OnForm(Of frmRemoveReturnKeyMain)(Sub(w)
+                                                    f = w
+                                                    PickKey(w, 1)
+                                                    PickKey(w, 3)
+                                                    sChosen = Slots(w)
+                                                    KeyJob.Ctl(Of Button)(w, "OK_Cmd").PerformClick()
+                                                End Sub)
+            j.Run("ReturnKeyCmd")
+            ' Key 1 may go back, key 3 is in.
+            Assert.Equal({Slot(1, KS.KeySlotOut_OKReturn, 0), Slot(3, KS.KeySlotKeyIn, 0)}, sChosen)
+            Assert.Equal(Slot(1, KS.KeySlotKeyIn, 0), Slots(f)(0))
+            Assert.Equal(New Dictionary(Of Integer, Integer) From {{2, 7}}, j.Cabinet.KeysOut())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ReturnKeysWithNotes_ViolationShown_NoteWithReasonAndUserStoredAndSent()
+        Dim sChosen() As String = Nothing
+        Dim sReasons() As String = Nothing, sUsers() As String = Nothing
+        Using j As New KeyJob(oFix, Sub(db)
+                                        SeedKeys(db, "Van", "Truck")
+                                        db.AddStaticPack(New DB_StaticVar With {.mStaticVarID = DB_StaticVar.StaticVarTypes.KeyReturnReasons, .mS1 = "Late shift", .mN5 = 1})
+                                        db.UpdateKeyAuthorization(New Object() {1, "Dan", "Boss", "555", 2})
+                                    End Sub,
+                              "serial 2345", "user 7 1234 1 Ann Smith",
+                              "key 1 Van 1 1 out 7", "key 2 Truck 1 2 out 7 due -30")
+            j.Logon(7, 1234)
+            j.OnForm(Of frmRemoveReturnKeyMain)(Sub(w)
+                                                    PickKey(w, 2)
+                                                    sChosen = Slots(w)
+                                                    KeyJob.Ctl(Of Button)(KeyJob.Ctl(Of MelvaRen.MelvaRen)(w, "MelvaRen1"), "Note_Cmd1").PerformClick()
+                                                End Sub)
+            j.OnForm(Of frmApt_Note)(Sub(n)
+                                         sReasons = KeyJob.Ctl(Of ComboBox)(n, "KeyRemovalReason_Cbo").Items.Cast(Of Object).Select(Function(i) CStr(i)).ToArray
+                                         sUsers = KeyJob.Ctl(Of ComboBox)(n, "AptUser_lb").Items.Cast(Of Object).Select(Function(i) CStr(i)).ToArray
+                                         KeyJob.Ctl(Of ComboBox)(n, "KeyRemovalReason_Cbo").SelectedIndex = 1
+                                         KeyJob.Ctl(Of ComboBox)(n, "AptUser_lb").SelectedIndex = 1
+                                         KeyJob.Ctl(Of RichTextBox)(n, "Comment_rt").Text = "Traffic"
+                                         KeyJob.Ctl(Of Button)(n, "OK_Cmd").PerformClick()
+                                     End Sub)
+            j.Then_(Function() Sub() KeyJob.Ctl(Of Button)(Application.OpenForms.OfType(Of frmRemoveReturnKeyMain).Single, "OK_Cmd").PerformClick())
+            KeyJob.Ctl(Of CheckBox)(j.Functions, "Notes_CB").Checked = True
+            j.Run("ReturnKeyCmd")
+            ' Key 2 comes back past due: the return violation is shown.
+            Assert.Equal({Slot(2, KS.KeySlotOut_OKReturn_RVWarning, 0)}, sChosen)
+            Assert.Equal("Late shift", sReasons(1))
+            Assert.Equal("Dan Boss 555", sUsers(1))
+            Dim oNote As DataRow = j.DB.GetReportData("SELECT * FROM KW_Static WHERE StaticVarID=1", True).Rows(0)
+            Assert.Equal({"Late shift", "Dan Boss 555", "Traffic"}, {oNote("S1"), oNote("S2"), oNote("S3")})
+            ' The note's ID goes to the cabinet with the key and into its log.
+            Assert.Equal({17, 7, 2, CInt(oNote("N5"))}, j.Cabinet.Transactions().Last)
+            Assert.Equal(New Dictionary(Of Integer, Integer) From {{1, 7}}, j.Cabinet.KeysOut())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub RemoveGroup_TheGroupsKeysReleasedAndListed_OneLogoff()
+        Dim f As frmRemoveGrp = Nothing
+        Using j As New KeyJob(oFix, Sub(db)
+                                        SeedKeys(db, "Van", "Truck", "Car")
+                                        Dim oGrp As New DB_Group_Record With {.mGrpNo = 3, .mGrpName = "Night"}
+                                        oGrp.mGrpKeyList(0) = 1
+                                        oGrp.mGrpKeyList(1) = 2
+                                        db.StoreGroup(oGrp, True)
+                                    End Sub,
+                              "serial 2345", "user 7 1234 1 Ann Smith",
+                              "key 1 Van 1 1", "key 2 Truck 1 2", "key 3 Car 1 3", "group 3 Night 1 2")
+            j.Logon(7, 1234)
+            j.OnForm(Of frmRemoveGrp)(Sub(w)
+                                          f = w
+                                          KeyJob.Ctl(Of ComboBox)(w, "GrpListCombo").SelectedIndex = 0
+                                          KeyJob.Ctl(Of Button)(w, "OK_Cmd").PerformClick()
+                                      End Sub)
+            j.Run("RemoveGrpCmd")
+            Assert.Equal(1, j.Cabinet.Commands().Count(Function(c) c.StartsWith("FD LOGOFF")))
+            Assert.Equal(2, KeyJob.Ctl(Of ListBox)(f, "KeyRemovalList").Items.Count)
+            Assert.Equal(New Dictionary(Of Integer, Integer) From {{1, 7}, {2, 7}}, j.Cabinet.KeysOut())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ReleaseLocation_TheKeyInTheBoxAndSlotIsReleased()
+        Using j As New KeyJob(oFix, Nothing,
+                              "serial 2345", "user 7 1234 1 Ann Smith", "key 1 Van 1 1", "key 2 Truck 2 5")
+            j.Logon(7, 1234)
+            j.OnForm(Of frmRelLocation)(Sub(w)
+                                            KeyJob.Ctl(Of ComboBox)(w, "MaxVboxCmbo").SelectedIndex = 1
+                                            KeyJob.Ctl(Of TextBox)(w, "Slot_txt").Text = "5"
+                                            KeyJob.Ctl(Of Button)(w, "OK_Cmd").PerformClick()
+                                        End Sub)
+            j.Run("Rel_Loc_Cmd")
+            Assert.Equal(New Dictionary(Of Integer, Integer) From {{2, 7}}, j.Cabinet.KeysOut())
+            Assert.Empty(j.Messages)
+        End Using
+    End Sub
+
+    ''' <summary>The message a job's end shows, from the string table.</summary>
+    Private Shared Function Text(ByVal sID As String) As String
+        Return New Resources.ResourceManager("KeyPro.KeyPro", GetType(frmMain).Assembly).GetString(sID)
+    End Function
+
+    <Fact>
+    Public Sub WrongLogon_EachJobEndsWithInvalidLogon()
+        Using j As New KeyJob(oFix, Sub(db) SeedKeys(db, "Van"), "serial 2345", "user 7 1234 1 Ann Smith", "key 1 Van 1 1")
+            For Each sButton As String In {"RemoveKeyCmd", "ReturnKeyCmd", "RemoveGrpCmd", "Rel_Loc_Cmd"}
+                j.Logon(7, 9999)
+                j.Run(sButton)
+            Next
+            Assert.Equal(Enumerable.Repeat(Text("0957"), 4), j.Messages)
+            Assert.Empty(j.Cabinet.KeysOut())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub CabinetBusy_EachJobEndsWithSystemBusy()
+        Using j As New KeyJob(oFix, Sub(db) SeedKeys(db, "Van"), "serial 2345", "user 7 1234 1 Ann Smith", "key 1 Van 1 1", "keypad 5")
+            For Each sButton As String In {"RemoveKeyCmd", "ReturnKeyCmd", "RemoveGrpCmd", "Rel_Loc_Cmd"}
+                j.Logon(7, 1234)
+                j.Run(sButton)
+            Next
+            Assert.Equal(Enumerable.Repeat(Text("0955"), 4), j.Messages)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub CabinetStopsAnswering_RemoveKeys_EndsNotResponding()
+        Using j As New KeyJob(oFix, Sub(db) SeedKeys(db, "Van"), "serial 2345", "user 7 1234 1 Ann Smith", "key 1 Van 1 1")
+            j.Logon(7, 1234)
+            j.OnForm(Of frmRemoveReturnKeyMain)(Sub(w)
+                                                    j.Cabinet.Halt()
+                                                    PickKey(w, 1)
+                                                End Sub)
+            j.Run("RemoveKeyCmd")
+            Assert.Equal({Text("0956")}, j.Messages)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub CabinetStopsAnswering_ReturnKeysWithNotes_TimeoutReachesTheBot()
+        Using j As New KeyJob(oFix, Sub(db) SeedKeys(db, "Van"), "serial 2345", "user 7 1234 1 Ann Smith", "key 1 Van 1 1 out 7")
+            j.Logon(7, 1234)
+            j.OnForm(Of frmRemoveReturnKeyMain)(Sub(w)
+                                                    PickKey(w, 1)
+                                                    j.Cabinet.Halt()
+                                                    KeyJob.Ctl(Of Button)(w, "OK_Cmd").PerformClick()
+                                                End Sub)
+            KeyJob.Ctl(Of CheckBox)(j.Functions, "Notes_CB").Checked = True
+            j.Run("ReturnKeyCmd")
+            Assert.Equal({Text("0954")}, j.Messages)
+        End Using
+    End Sub
+
+End Class
