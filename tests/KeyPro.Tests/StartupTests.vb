@@ -293,6 +293,8 @@ Friend Class UiScript
     Public ReadOnly MainState As New Dictionary(Of String, String)
     Private mError As Exception
     Private mMain As frmMain
+    ''' <summary>Set once the main window's Load (the start-up, with its first-run windows) is over.</summary>
+    Private mMainLoaded As Boolean
 
     Public Sub Add(ByVal sFormClass As String, ByVal oAction As Action(Of Form))
         mSteps.Enqueue(New KeyValuePair(Of String, Action(Of Form))(sFormClass, oAction))
@@ -303,7 +305,12 @@ Friend Class UiScript
         t.SetApartmentState(ApartmentState.STA)
         t.IsBackground = True
         t.Start()
-        If Not t.Join(60000) Then Throw New TimeoutException("KeyPro's windows did not finish")
+        If Not t.Join(45000) Then
+            ' Its windows are closed, so that the thread ends and leaves nothing to the next test.
+            If mMain IsNot Nothing Then mMain.BeginInvoke(New MethodInvoker(AddressOf Application.ExitThread))
+            t.Join(5000)
+            Throw New TimeoutException("KeyPro's windows did not finish")
+        End If
         If mError IsNot Nothing Then Throw New Exception("KeyPro failed: " & mError.ToString(), mError)
         If mSteps.Count > 0 Then Throw New Exception("Window never shown: " & mSteps.Peek().Key)
     End Sub
@@ -317,7 +324,7 @@ Friend Class UiScript
                                     If oWatch.Elapsed.TotalSeconds > 30 Then
                                         oTimer.Stop()
                                         mError = New TimeoutException("stuck at " & String.Join(", ", OpenForms().Select(Function(f) f.GetType().Name)))
-                                        Application.Exit()
+                                        Application.ExitThread()
                                         Return
                                     End If
                                     Try
@@ -325,12 +332,14 @@ Friend Class UiScript
                                     Catch ex As Exception
                                         oTimer.Stop()
                                         mError = ex
-                                        Application.Exit()
+                                        Application.ExitThread()
                                     End Try
                                 End Sub
         oTimer.Start()
         Try
             mMain = New frmMain
+            ' Added after frmMain's own Load handler, so it runs when that is done.
+            AddHandler mMain.Load, Sub() mMainLoaded = True
             Application.Run(mMain)
         Catch ex As Exception
             If mError Is Nothing Then mError = ex
@@ -345,16 +354,17 @@ Friend Class UiScript
 
     Private Sub OnError(ByVal sender As Object, ByVal e As ThreadExceptionEventArgs)
         If mError Is Nothing Then mError = e.Exception
-        Application.Exit()
+        Application.ExitThread()
     End Sub
 
+    ''' <summary>The open windows of this UI thread (Application.OpenForms holds those of every thread).</summary>
     Private Shared Function OpenForms() As Form()
-        Return Application.OpenForms.Cast(Of Form).ToArray()
+        Return Application.OpenForms.Cast(Of Form).Where(Function(f) Not f.InvokeRequired).ToArray()
     End Function
 
     Private Sub OnTick()
         For Each f As Form In OpenForms().Reverse()
-            If Not f.Visible Then Continue For
+            If Not f.Visible OrElse (f Is mMain And Not mMainLoaded) Then Continue For
             If f.GetType().Name = "MessageBoxForm" Then
                 If mHandled.Add(f) Then
                     Messages.Add(MessageText(f))
@@ -375,7 +385,7 @@ Friend Class UiScript
                                                         oAction.Invoke(f)
                                                     Catch ex As Exception
                                                         If mError Is Nothing Then mError = ex
-                                                        Application.Exit()
+                                                        Application.ExitThread()
                                                     Finally
                                                         mBusy.Remove(f)
                                                     End Try
@@ -385,7 +395,7 @@ Friend Class UiScript
             ' Only the window on top is worked.
             If f.Modal OrElse Not TypeOf f Is frmMain Then Return
         Next
-        If mSteps.Count = 0 AndAlso mBusy.Count = 0 AndAlso mMain IsNot Nothing AndAlso mMain.Visible AndAlso mMain.WindowState = FormWindowState.Normal AndAlso OpenForms().Length = 1 Then
+        If mSteps.Count = 0 AndAlso mBusy.Count = 0 AndAlso mMainLoaded AndAlso mMain.Visible AndAlso mMain.WindowState = FormWindowState.Normal AndAlso OpenForms().Length = 1 Then
             For Each sName As String In New String() {"KWSelectorCmbo", "LogOn_Off_Cmd"}
                 MainState(sName) = mMain.Controls.Find(sName, True)(0).Text
             Next

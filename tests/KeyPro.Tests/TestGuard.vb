@@ -1,0 +1,78 @@
+Imports System.Reflection
+Imports System.Threading
+
+<Assembly: TestGuard>
+
+''' <summary>
+''' Every test of the assembly starts with no window of an earlier test left open and ends within a
+''' time limit: a test still running after LIMIT_S seconds is failed and its windows are closed (a
+''' modal window left open would block its thread for ever); a test that still does not end within
+''' as long again ends the run (with a thread dump in the log), so a run never hangs.
+''' </summary>
+<AttributeUsage(AttributeTargets.Assembly Or AttributeTargets.Class Or AttributeTargets.Method)>
+Public Class TestGuard
+    Inherits Xunit.Sdk.BeforeAfterTestAttribute
+
+    Private Const LIMIT_S As Integer = 60
+    Private Shared oWatch As Timer
+    Private Shared mName As String
+    Private Shared mOverdue As Integer
+
+    Public Overrides Sub Before(ByVal oTest As MethodInfo)
+        CloseForms(True)
+        mName = oTest.DeclaringType.Name & "." & oTest.Name
+        Interlocked.Exchange(mOverdue, 0)
+        oWatch = New Timer(AddressOf OnOverdue, Nothing, LIMIT_S * 1000, 5000)
+    End Sub
+
+    Public Overrides Sub After(ByVal oTest As MethodInfo)
+        oWatch.Dispose()
+        If mOverdue > 0 Then Throw New TimeoutException(mName & " ran over " & LIMIT_S & " s; its windows were closed")
+    End Sub
+
+    ''' <summary>
+    ''' Every 5 s past the limit: the open windows are closed on their own threads; past twice the
+    ''' limit the run ends.
+    ''' </summary>
+    Private Shared Sub OnOverdue(ByVal o As Object)
+        Dim n As Integer = Interlocked.Increment(mOverdue)
+        If n = 1 Then Console.WriteLine("TestGuard: {0} still running after {1} s; windows: {2}", mName, LIMIT_S,
+                                        String.Join(", ", Forms().Select(Function(f) f.GetType().Name & If(f.Modal, " (modal)", ""))))
+        If n * 5 > LIMIT_S Then
+            Process.Start("kill", "-QUIT " & Process.GetCurrentProcess().Id).WaitForExit()
+            Thread.Sleep(2000)
+            Console.WriteLine("TestGuard: {0} hangs; the test run is ended", mName)
+            Process.GetCurrentProcess().Kill()
+        End If
+        CloseForms(False)
+    End Sub
+
+    Private Shared Function Forms() As Form()
+        Try
+            Return Application.OpenForms.Cast(Of Form).ToArray()
+        Catch ex As InvalidOperationException
+            Return New Form() {}
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' Closes every open window on the thread that made it (modal ones by their dialog result);
+    ''' at the start of a test they are also disposed, as nothing of an earlier test may use them.
+    ''' </summary>
+    Private Shared Sub CloseForms(ByVal bDispose As Boolean)
+        For Each f As Form In Forms().Reverse()
+            Dim oClose As MethodInvoker = Sub()
+                                              Try
+                                                  If f.Modal Then f.DialogResult = DialogResult.Cancel Else f.Close()
+                                                  If bDispose Then f.Dispose()
+                                              Catch ex As Exception
+                                              End Try
+                                          End Sub
+            Try
+                If f.InvokeRequired Then f.BeginInvoke(oClose) Else oClose()
+            Catch ex As Exception
+            End Try
+        Next
+        If bDispose Then Application.DoEvents()
+    End Sub
+End Class
