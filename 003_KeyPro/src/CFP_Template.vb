@@ -145,7 +145,7 @@ Class CFP_Template
 
   Public Function GetFP_LongData(ByVal DataPtr As FPTemplateDataPointers) As Long
     '*** Desc : Gets the Long Data By Shifting to respective positions
-    '           (MSB To LSB)
+    '           Low word first (LSB To MSB), as SetFP_LongData stores it
     Dim buInv As Long
     Dim muInv As Long
     Dim luInv As Long
@@ -156,9 +156,9 @@ Class CFP_Template
     luInv = CInt(mUserFPTemplate(DataPtr + 2))
     uuInv = CInt(mUserFPTemplate(DataPtr + 3))
 
-    ' The byte at DataPtr is the most significant, so bytes 01 02 03 04 give &H01020304. Long
+    ' The byte at DataPtr is the least significant, so bytes 04 03 02 01 give &H01020304. Long
     ' arithmetic keeps the result in 0 to &HFFFFFFFF without overflow.
-    Return ((buInv * &H1000000) + (muInv * &H10000) + (luInv * &H100) + uuInv)
+    Return ((uuInv * &H1000000) + (luInv * &H10000) + (muInv * &H100) + buInv)
   End Function
 
   Private Function GetKW2_LongData(ByVal DataPtr As OLD_TemplateDataPointers) As Long
