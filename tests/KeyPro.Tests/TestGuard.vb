@@ -17,10 +17,13 @@ Public Class TestGuard
     Private Shared oWatch As Timer
     Private Shared mName As String
     Private Shared mOverdue As Integer
+    ''' <summary>Mono's Application.RemoveForm: takes a window that does not close out of Application.OpenForms.</summary>
+    Private Shared ReadOnly oRemoveForm As MethodInfo = GetType(Application).GetMethod("RemoveForm", BindingFlags.NonPublic Or BindingFlags.Static)
 
     Public Overrides Sub Before(ByVal oTest As MethodInfo)
         CloseForms(True)
         mName = oTest.DeclaringType.Name & "." & oTest.Name
+        If Environment.GetEnvironmentVariable("KP_TEST_TRACE") IsNot Nothing Then Console.WriteLine("{0:HH:mm:ss.fff} {1}", Now, mName)
         Interlocked.Exchange(mOverdue, 0)
         oWatch = New Timer(AddressOf OnOverdue, Nothing, LIMIT_S * 1000, 5000)
     End Sub
@@ -56,15 +59,37 @@ Public Class TestGuard
     End Function
 
     ''' <summary>
-    ''' Closes every open window on the thread that made it (modal ones by their dialog result);
-    ''' at the start of a test they are also disposed, as nothing of an earlier test may use them.
+    ''' Closes every open window on the thread that made it, as its owner does: the windows that
+    ''' refuse a user's close are told first that their owner shuts them (mParentShutdownRequest,
+    ''' mCloseFlag); modal ones end by their dialog result. At the start of a test they are also
+    ''' hidden and disposed, so that no window of an earlier test is found or used by the next.
     ''' </summary>
-    Private Shared Sub CloseForms(ByVal bDispose As Boolean)
-        For Each f As Form In Forms().Reverse()
+    Private Shared Sub CloseForms(ByVal bStart As Boolean)
+        Dim aLeft As Form() = Forms()
+        If aLeft.Length > 0 AndAlso Environment.GetEnvironmentVariable("KP_TEST_TRACE") IsNot Nothing Then
+            Console.WriteLine("TestGuard: left open: " & String.Join(", ", aLeft.Select(Function(f) f.GetType().Name)))
+        End If
+        For Each f As Form In aLeft.Reverse()
             Dim oClose As MethodInvoker = Sub()
                                               Try
-                                                  If f.Modal Then f.DialogResult = DialogResult.Cancel Else f.Close()
-                                                  If bDispose Then f.Dispose()
+                                                  For Each sFlag As String In {"mParentShutdownRequest", "mCloseFlag"}
+                                                      Dim oFlag As FieldInfo = f.GetType().GetField(sFlag)
+                                                      If oFlag IsNot Nothing AndAlso oFlag.FieldType Is GetType(Boolean) Then oFlag.SetValue(f, True)
+                                                  Next
+                                                  If f.Modal Then
+                                                      f.DialogResult = DialogResult.Cancel
+                                                  Else
+                                                      ' Mono ignores the close of a disabled window.
+                                                      f.Enabled = True
+                                                      f.Close()
+                                                  End If
+                                                  If bStart Then
+                                                      ' Hidden and, if need be, taken out of OpenForms: a window may refuse its close
+                                                      ' (a Remove Key window left by a cabinet job, whose Dispose does nothing).
+                                                      f.Visible = False
+                                                      f.Dispose()
+                                                      If Forms().Contains(f) Then oRemoveForm?.Invoke(Nothing, {f})
+                                                  End If
                                               Catch ex As Exception
                                               End Try
                                           End Sub
@@ -73,6 +98,6 @@ Public Class TestGuard
             Catch ex As Exception
             End Try
         Next
-        If bDispose Then Application.DoEvents()
+        If bStart Then Application.DoEvents()
     End Sub
 End Class
