@@ -9,14 +9,14 @@ Imports KS = MelvaRen.MelvaRen.KPKeyStatus
 ''' <summary>
 ''' The KeyWatcher stand-in (stubs/KeyWatcher) run as its own process on a free port of 127.0.0.1
 ''' with the given data file lines, and asked about its state over the protocol. Log holds the lines
-''' it writes: each command it answered ("FD LOGOFF(0) -> LOGOFF_REPLY [0]").
+''' it writes: each command it answered with the reply's command and first bytes ("FD LOGOFF(0) -> 4 [0]").
 ''' </summary>
 Public Class CabinetProcess
     Implements IDisposable
 
     Public ReadOnly Port As Integer
     Public ReadOnly Serial As String
-    Public ReadOnly Log As New List(Of String)
+    Private ReadOnly Log As New List(Of String)
     Private ReadOnly oProc As Process
     Private ReadOnly sDataFile As String = IO.Path.GetTempFileName()
 
@@ -104,7 +104,6 @@ Public Class CabinetProcess
 
     Public Sub Dispose() Implements IDisposable.Dispose
         Halt()
-        If Environment.GetEnvironmentVariable("KPTRACE") IsNot Nothing Then Console.Error.WriteLine(String.Join(vbLf, Log))
         IO.File.Delete(sDataFile)
     End Sub
 End Class
@@ -193,7 +192,7 @@ Public Class KeyJob
         oTimer.Start()
         Application.Run(oLoop)
         oTimer.Stop()
-        If mError IsNot Nothing Then Throw New Exception("a step failed", mError)
+        If mError IsNot Nothing Then Throw New Exception("a step failed; the cabinet answered: " & String.Join(" | ", Cabinet.Commands()), mError)
         Assert.True(mDone = 1, "the job did not end; steps left: " & oSteps.Count & "; messages: " & String.Join(" | ", Messages))
         Assert.Empty(oSteps)
         Assert.False(Main.oSCM_Control_Mgr.mActiveFunctionFlag)
@@ -287,7 +286,7 @@ Public Class CabinetKeyJobsTests
     Private Shared Sub PickKey(ByVal f As frmRemoveReturnKeyMain, ByVal iKeyNo As Integer)
         Dim oList As ComboBox = KeyJob.Ctl(Of ComboBox)(f, "Key_List")
         oList.SelectedItem = oList.Items.Cast(Of KeyList_KW).Single(Function(k) k.mKeyNo = iKeyNo)
-        DbWindow.Raise(oList, "OnClick", EventArgs.Empty)
+        DbWindow.Raise(oList, "OnSelectionChangeCommitted", EventArgs.Empty)
     End Sub
 
     ''' <summary>Key number, status and out-by user of each slot in use on the window's first slot display.</summary>
@@ -371,8 +370,9 @@ Public Class CabinetKeyJobsTests
                                                   AutoManOK(w, "KeyCt_Cbo", 1)
                                               End Sub)
             j.Run("ReturnKeyCmd")
-            Assert.Equal(2, Returned(f).Length)
-            Assert.Equal(1, j.Cabinet.KeysOut().Count)
+            ' Each key put back is listed with its box.
+            Assert.Equal({Text("2569") & ">1 " & Text("0584") & "1", Text("2569") & ">2 " & Text("0584") & "1"}, Returned(f))
+            Assert.Equal(New Dictionary(Of Integer, Integer) From {{3, 7}}, j.Cabinet.KeysOut())
             Assert.Empty(j.Messages)
         End Using
     End Sub
@@ -528,12 +528,13 @@ Public Class CabinetKeyJobsTests
     End Sub
 
     <Fact>
-    Public Sub CabinetStopsAnswering_RemoveKeys_EndsNotResponding()
+    Public Sub CabinetStopsAnswering_RemoveKeysWhileReleasing_PollingEndsNotResponding()
         Using j As New KeyJob(oFix, Sub(db) SeedKeys(db, "Van"), "serial 2345", "user 7 1234 1 Ann Smith", "key 1 Van 1 1")
             j.Logon(7, 1234)
             j.OnForm(Of frmRemoveReturnKeyMain)(Sub(w)
-                                                    j.Cabinet.Halt()
                                                     PickKey(w, 1)
+                                                    KeyJob.Ctl(Of Button)(w, "OK_Cmd").PerformClick()
+                                                    j.Cabinet.Halt()
                                                 End Sub)
             j.Run("RemoveKeyCmd")
             Assert.Equal({Text("0956")}, j.Messages)
