@@ -372,13 +372,13 @@ Partial Public Class frmSetup
 		
 		Dim tmpStr As String
 		
-		' KW_Time receives the full date and time text, and UpdateTimeDateCmd_Click later parses
-		' that whole string with CDate.
+		' KW_Time takes the date and time as a value (Mono's picker parses Text only in its own
+		' time format), and UpdateTimeDateCmd_Click reads its time back.
 		tmpStr = CStr(Now())
 		
 		KWDayCalander.SetDate(CDate(tmpStr))
 		
-		KW_Time.Text = tmpStr
+		KW_Time.Value = CDate(tmpStr)
 		
 		Me.Show()
 		

@@ -326,6 +326,7 @@ Public Class CabinetAdminJobsTests
                  Sub()
                      Dim F As frmSetup = Shown(Of frmSetup)()
                      sFirst = SetupShows(F)
+                     Click(F, "SyncWithPC_Cmd")
                      Ctl(Of MonthCalendar)(F, "KWDayCalander").SetDate(New Date(2027, 3, 4))
                      Ctl(Of DateTimePicker)(F, "KW_Time").Value = New Date(2027, 3, 4, 10, 20, 30)
                      ' Each click returns once the cabinet has answered.
