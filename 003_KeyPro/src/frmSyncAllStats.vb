@@ -14,6 +14,7 @@ Public Class frmSyncAllStats
         oAnimationTmr = New Timers.Timer
         ' 150 ms per frame; a full 25-frame cycle takes about 3.75 s.
         oAnimationTmr.Interval = 150
+        oAnimationTmr.SynchronizingObject = Me      ' frames drawn on this window's thread (Mono)
         oAnimationTmr.Enabled = False
         AddHandler oAnimationTmr.Elapsed, AddressOf oAnimationTmr_OnTimer
     End Sub
