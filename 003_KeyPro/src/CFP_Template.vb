@@ -50,11 +50,6 @@ Class CFP_Template
     YOffset_Ptr = 62
     Index_Ptr = 63
     FingerData_Ptr = 64
-    noiselvl0_Ptr = NoiseLevel_Ptr
-    corramb0_Ptr = CoreStatus_Ptr
-    ihcor0_Ptr = IHCore_Ptr
-    ivcore0_Ptr = IVCore_Ptr
-    inphase0_Ptr = FingerData_Ptr
   End Enum
 #End Region
 

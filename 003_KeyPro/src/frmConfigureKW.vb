@@ -344,15 +344,12 @@ Public Class frmConfigureKW
 		End If
 
         If chkEnableTransactionScheduler.Checked Then
-            ' SetPollingPCID is keyed by KW_Info.mKWName, so a new cabinet needs its name there
-            ' before claiming polling.
-            If mNewKWFlag Then oKWConfigMgr.KW_Info.mKWName = txtName.Text
             If mKW_LockState = LockState.LOCKED_BY_THIS_PC  Or mKW_LockState = LockState.UNLOCKED_NOT_POLLED  Or mKW_LockState = LockState.UNLOCKED_NOT_POLLED  Or mKW_LockState = LockState.UNLOCKED_NOT_POLLED  Or mKW_LockState = LockState.UNLOCKED_POLLED_BY_THIS_PC Then
-                oKWConfigMgr.SetPollingPCID(oKWConfigMgr.KW_Info.mKWName, oKWConfigMgr.KeyPro_Info.mPCID)
+                oKWConfigMgr.SetPollingPCID(iKWConfig.mKWName, oKWConfigMgr.KeyPro_Info.mPCID)
             ElseIf mKW_LockState = LockState.UNLOCKED_POLLED_BY_OTHER_PC And (Locked_CB.Checked) Then
                 ' When another PC polls but has not locked the cabinet, this PC takes over polling
                 ' only if the user ticks the lock box.
-                oKWConfigMgr.SetPollingPCID(oKWConfigMgr.KW_Info.mKWName, oKWConfigMgr.KeyPro_Info.mPCID)
+                oKWConfigMgr.SetPollingPCID(iKWConfig.mKWName, oKWConfigMgr.KeyPro_Info.mPCID)
             End If
         End If
 
@@ -569,6 +566,7 @@ Public Class frmConfigureKW
                 ' the saved encoding. Reordering those items changes what existing saved values
                 ' mean.
                 KWConfig.oTransSchedulerInfo.mPeriodicType = ddwnPeriod.SelectedIndex
+                KWConfig.oTransSchedulerInfo.mPeriodicMinRate = KWConfig.GetPeriodidRate()
             ElseIf radDaily.Checked Then
                 KWConfig.oTransSchedulerInfo.mFreq = KWSchedulerParams.TransGatheringFreq.DAILY
                 KWConfig.oTransSchedulerInfo.mHour = dtpTime.Value.Hour

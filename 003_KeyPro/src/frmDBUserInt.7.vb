@@ -60,8 +60,8 @@ Partial Public Class frmDBUserInt
 
     ''' <summary>
     ''' Resource keys come from the "KeyPro.KeyPro" resources in this assembly. UserTab needs at
-    ''' least four tab pages and lvwRest at least six columns, or the index calls throw. Tab page 1
-    ''' and lvwRest column 4 keep their designer text.
+    ''' least four tab pages and lvwRest at least six columns, or the index calls throw. lvwRest
+    ''' column 4 keeps its designer text.
     ''' </summary>
     Private Sub Globalize()
         Dim ciResources As New System.Resources.ResourceManager("KeyPro.KeyPro", GetType(frmDBUserInt).Module.Assembly)
@@ -108,6 +108,7 @@ Partial Public Class frmDBUserInt
             CmdUpdate.Text = .GetString("1052", CultureInfo.CurrentCulture)
 
             UserTab.TabPages(0).Text = .GetString("1053", CultureInfo.CurrentCulture)
+            UserTab.TabPages(1).Text = .GetString("1055", CultureInfo.CurrentCulture)
             UserTab.TabPages(2).Text = .GetString("1054", CultureInfo.CurrentCulture)
             UserTab.TabPages(3).Text = .GetString("3200", CultureInfo.CurrentCulture)
 

@@ -9,15 +9,12 @@ Namespace Global.Microsoft.Office.Interop.Outlook
     End Enum
 
     Public Enum OlMailRecipientType
-        olOriginator = 0
         olTo = 1
-        olCC = 2
-        olBCC = 3
     End Enum
 
     Public Class Application
         Public Function GetNamespace(ByVal Type As String) As [NameSpace]
-            Return New [NameSpace](Type)
+            Return New [NameSpace]
         End Function
 
         Public Function CreateItem(ByVal ItemType As OlItemType) As Object
@@ -26,10 +23,6 @@ Namespace Global.Microsoft.Office.Interop.Outlook
     End Class
 
     Public Class [NameSpace]
-        Public ReadOnly Type As String
-        Public Sub New(ByVal sType As String)
-            Type = sType
-        End Sub
     End Class
 
     Public Class Recipient

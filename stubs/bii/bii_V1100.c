@@ -1,8 +1,8 @@
 /*
  * Stand-in for the fingerprint reader's driver library bii_V1100.dll (a serial-port reader that
- * enrols, stores and verifies fingerprint templates). It exports the BII_* entry points that
- * 003_KeyPro/src/modPublic.vb declares, with the same arguments and structures, and does the
- * reader's work here:
+ * enrols, stores and verifies fingerprint templates). It exports the BII_* entry points of
+ * 003_KeyPro/src/modPublic.vb that KeyPro calls, with the same arguments and structures, and does
+ * the reader's work here:
  *   - the templates the reader holds are kept in bii_templates.dat beside this library
  *     (a 4-byte global threshold, then BII_Template records);
  *   - the finger lying on the sensor is named by the first line of bii_finger.txt beside this
@@ -26,7 +26,6 @@ typedef struct {
     uint8_t noise_level[17], corramb[2], ihcor[2], ivcore[2], temp_xoffset, temp_yoffset, index;
     uint8_t inphase[284];
 } BII_Template;
-typedef struct { int64_t nx_pix, ny_pix, bits_per_pixel, p_image; } BII_Raw;
 
 #define MAX_TEMPLATES 4000
 #define SENSOR_ROWS 256
@@ -34,7 +33,7 @@ typedef struct { int64_t nx_pix, ny_pix, bits_per_pixel, p_image; } BII_Raw;
 
 static BII_Template store[MAX_TEMPLATES];
 static int32_t count, thresh = 60, port;
-static int pending;                 /* enrolment started: 1 to store, 2 to hand back */
+static int pending;                 /* enrolment started */
 static BII_Template enrolling;
 static uint8_t image[SENSOR_ROWS * SENSOR_COLS];
 
@@ -145,7 +144,6 @@ int32_t BII_Close_PC_Comm(void)
 }
 
 int32_t BII_Purge_Port(int32_t Tx_Rx_Flag) { return port ? 1 : -1; }
-int32_t BII_Set_Current_NetID(int32_t Netid) { return port ? 1 : -1; }
 
 int32_t BII_Set_PC_Baud_Rate(int32_t BaudRate)
 {
@@ -154,52 +152,36 @@ int32_t BII_Set_PC_Baud_Rate(int32_t BaudRate)
     return 1;
 }
 
-static int32_t start_enroll(int32_t id, int transfer)
+int32_t BII_Start_FPREnroll(int64_t TemplateID, int32_t Async)
 {
     if (!port) return -1;
     uint64_t finger = finger_on_sensor();
     if (!finger) return -16;
+    int32_t id = (int32_t)TemplateID;
     int index = 0;
-    while (!transfer && index < 256 && find(id, index) >= 0) index++;
+    while (index < 256 && find(id, index) >= 0) index++;
     if (count >= MAX_TEMPLATES || index > 255) return -6;
     memset(&enrolling, 0, sizeof enrolling);
     enrolling.id = id; enrolling.employee_id = id; enrolling.index = (uint8_t)index;
     enrolling.sensor_version = 1; enrolling.template_version = 1; enrolling.security_thresh = (uint8_t)thresh;
     features(finger, &enrolling);
     capture(finger);
-    pending = transfer ? 2 : 1;
+    pending = 1;
     return 2;
 }
 
 /* Quality and Content of the last capture */
-static int32_t finish_enroll(int kind, int32_t *Quality, int32_t *Content)
+int32_t BII_Finish_FPREnroll(int32_t *Quality, int32_t *Content, int32_t Async)
 {
     int ridge = 0;
     if (!port) return -1;
-    if (pending != kind) return -7;
+    if (!pending) return -7;
     pending = 0;
     for (int i = 0; i < SENSOR_ROWS * SENSOR_COLS; i++) ridge += image[i] == 0x30;
     *Content = ridge * 100 / (SENSOR_ROWS * SENSOR_COLS);     /* share of the sensor the ridges cover */
     *Quality = 100 - 2 * (*Content > 50 ? *Content - 50 : 50 - *Content);
-    return 1;
-}
-
-int32_t BII_Start_FPREnroll(int64_t TemplateID, int32_t Async) { return start_enroll((int32_t)TemplateID, 0); }
-int32_t BII_Start_FPREnroll_Transfer(int32_t TemplateID) { return start_enroll(TemplateID, 1); }
-
-int32_t BII_Finish_FPREnroll(int32_t *Quality, int32_t *Content, int32_t Async)
-{
-    int32_t r = finish_enroll(1, Quality, Content);
-    if (r != 1) return r;
     store[count++] = enrolling;
     return save();
-}
-
-int32_t BII_Finish_FPREnroll_Transfer(BII_Template *FPTemplate, int32_t *Quality, int32_t *Content)
-{
-    int32_t r = finish_enroll(2, Quality, Content);
-    if (r == 1) *FPTemplate = enrolling;
-    return r;
 }
 
 int32_t BII_Get_Num_Templates(void) { return port ? count : -1; }
@@ -213,14 +195,6 @@ int32_t BII_Get_Template_Admin_List(BII_AdminList *AdminTemplateList, int32_t Op
         AdminTemplateList[i].Index = store[i].index;
         AdminTemplateList[i].AdminLevel = store[i].Admin_Level;
     }
-    return 1;
-}
-
-/* the ID of each stored template, in store order */
-int32_t BII_Get_Template_List(int32_t *TemplateListPtr)
-{
-    if (!port) return -1;
-    for (int i = 0; i < count; i++) TemplateListPtr[i] = store[i].id;
     return 1;
 }
 
@@ -299,34 +273,4 @@ int32_t BII_Set_Global_Thresh(int32_t Thresh, int32_t Async)
     if (Thresh < 0 || Thresh > 100) return -3;
     thresh = Thresh;
     return save();
-}
-
-/* a window of the sensor image, 8 bits a pixel; p_image points at the library's own buffer */
-int32_t BII_Capture_Raw_Image(BII_Raw *Image, int32_t startr, int32_t startc, int32_t nr, int32_t nc)
-{
-    static uint8_t window[SENSOR_ROWS * SENSOR_COLS];
-    if (!port) return -1;
-    if (startr < 0 || startc < 0 || nr < 1 || nc < 1 || startr + nr > SENSOR_ROWS || startc + nc > SENSOR_COLS) return -3;
-    uint64_t finger = finger_on_sensor();
-    if (!finger) return -16;
-    capture(finger);
-    for (int r = 0; r < nr; r++) memcpy(&window[r * nc], &image[(startr + r) * SENSOR_COLS + startc], nc);
-    Image->nx_pix = nc; Image->ny_pix = nr; Image->bits_per_pixel = 8;
-    Image->p_image = (int64_t)(intptr_t)window;
-    return 1;
-}
-
-/* the whole sensor image at half size */
-int32_t BII_Capture_DownSampled_Image(BII_Raw *s)
-{
-    static uint8_t small[SENSOR_ROWS / 2 * SENSOR_COLS / 2];
-    if (!port) return -1;
-    uint64_t finger = finger_on_sensor();
-    if (!finger) return -16;
-    capture(finger);
-    for (int r = 0; r < SENSOR_ROWS / 2; r++)
-        for (int c = 0; c < SENSOR_COLS / 2; c++) small[r * SENSOR_COLS / 2 + c] = image[2 * r * SENSOR_COLS + 2 * c];
-    s->nx_pix = SENSOR_COLS / 2; s->ny_pix = SENSOR_ROWS / 2; s->bits_per_pixel = 8;
-    s->p_image = (int64_t)(intptr_t)small;
-    return 1;
 }

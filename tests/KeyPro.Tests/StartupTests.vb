@@ -198,6 +198,39 @@ Public Class StartupTests
         End With
     End Sub
 
+    ''' <summary>
+    ''' A cabinet this PC polls, renamed and set to collect every 2 hours: the renamed .kpi keeps
+    ''' this PC as its poller, and the scheduler gets the 120-minute rate at once.
+    ''' </summary>
+    <Fact>
+    Public Sub CabinetRenamedAndRescheduled_KeepsThisPCPolling_AtThePeriodsRate()
+        FirstRun("Garage")
+        Dim s As New UiScript
+        Dim iRate As Integer = -1
+        s.Add("frmMain", Sub(f) Click(f, "KWConfig_Cmd"))
+        s.Add("frmConfigureKW", Sub(f)
+                                    Ctl(f, "txtName").Text = "Carport"
+                                    CType(Ctl(f, "chkEnableTransactionScheduler"), CheckBox).Checked = True
+                                    CType(Ctl(f, "radPeriodically"), RadioButton).Checked = True
+                                    CType(Ctl(f, "ddwnPeriod"), ComboBox).SelectedIndex = KWSchedulerParams.PeriodicTypes.Hour_2
+                                    Click(f, "btnOK")
+                                End Sub)
+        s.Add("frmMain", Sub(f)
+                             Dim oFlags As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+                             Dim oSched As Object = GetType(SCM_ControlMgr).GetField("_oKW_Scheduler", oFlags).GetValue(CType(f, frmMain).oSCM_Control_Mgr)
+                             Dim aTable As MWSched.KWSched.KW_QuedObj() = GetType(MWSched.KWSched).GetField("Sched_Table", oFlags).GetValue(oSched)
+                             iRate = aTable.First(Function(q) q IsNot Nothing AndAlso q.mKW = "Carport").mOnlineInterval
+                         End Sub)
+        s.Run()
+
+        Assert.Equal(120, iRate)
+        Assert.False(File.Exists(Path.Combine(mDB, "Garage.kpi")))
+        Dim oCfg As New KeyPro_ConfigMgr
+        oCfg.Init()
+        Assert.True(oCfg.LoadKW_Config_Params("Carport"))
+        Assert.Equal(oCfg.KeyPro_Info.mPCID, CLng(oCfg.KW_Info.mPollingPC_ID))
+    End Sub
+
     <Fact>
     Public Sub CabinetList_LeavesOutAnExcludedCabinet_EnrollmentStationFirst()
         FirstRun("Lobby")
