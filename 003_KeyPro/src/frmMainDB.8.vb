@@ -774,23 +774,26 @@ Partial Public Class frmMainDB
         End With
     End Sub
 
-    ''' <summary>
-    ''' New empties the boxes (and LbID) for a new entry. Save writes the entry shown; a new one
-    ''' takes the next free ID. Delete removes the entry shown.
-    ''' </summary>
-    Private Sub ButKeyAuthNew_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButKeyAuthNew.Click, ButKeyAuthSave.Click, ButKeyAuthDelete.Click
+    'Empties the boxes (and LbID) for a new entry
+    Private Sub ButKeyAuthNew_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButKeyAuthNew.Click
+        LoadAuthorzatinInfo(mTrim(txtKeyNo.Text))
+    End Sub
+
+    Private Sub ButKeyAuthSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButKeyAuthSave.Click
         Dim iDr(4) As Object
-        If sender Is ButKeyAuthSave Then
-            If LbID.Text = "" Then LbID.Text = CStr(Val(oDBMgrPtr.ExcuteScalar("SELECT Max(ID) FROM KeyAuthorizations")) + 1)
-            iDr(0) = CInt(LbID.Text)
-            iDr(1) = Trim(txtKeyAuthFName.Text)
-            iDr(2) = Trim(txtKeyAuthLName.Text)
-            iDr(3) = Trim(txtKeyAuthPhone.Text)
-            iDr(4) = CInt(Val(txtKeyNo.Text))
-            oDBMgrPtr.UpdateKeyAuthorization(iDr)
-        ElseIf sender Is ButKeyAuthDelete And LbID.Text <> "" Then
-            oDBMgrPtr.DeleteTableData(KW_DB_Mgr.KWDBType.KeyAuthorization, "ID=" & CInt(LbID.Text))
-        End If
+        If LbID.Text = "" Then LbID.Text = CStr(Val(oDBMgrPtr.ExcuteScalar("SELECT Max(ID) FROM KeyAuthorizations")) + 1)
+        iDr(0) = CInt(LbID.Text)
+        iDr(1) = Trim(txtKeyAuthFName.Text)
+        iDr(2) = Trim(txtKeyAuthLName.Text)
+        iDr(3) = Trim(txtKeyAuthPhone.Text)
+        iDr(4) = CInt(Val(txtKeyNo.Text))
+        oDBMgrPtr.UpdateKeyAuthorization(iDr)
+        LoadAuthorzatinInfo(mTrim(txtKeyNo.Text))
+    End Sub
+
+    Private Sub ButKeyAuthDelete_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButKeyAuthDelete.Click
+        If LbID.Text = "" Then Exit Sub
+        oDBMgrPtr.DeleteTableData(KW_DB_Mgr.KWDBType.KeyAuthorization, "ID=" & CInt(LbID.Text))
         LoadAuthorzatinInfo(mTrim(txtKeyNo.Text))
     End Sub
 
@@ -812,25 +815,27 @@ Partial Public Class frmMainDB
         LvwReason.ListViewItemSorter = Nothing
     End Sub
 
-    ''' <summary>
-    ''' Add stores the text as a new reason with the next number; Update rewrites the selected
-    ''' reason's text; Delete removes the selected reason.
-    ''' </summary>
-    Private Sub ButReasonAdd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButReasonAdd.Click, ButReasonUpdate.Click, ButReasonDelete.Click
+    Private Sub ButReasonAdd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButReasonAdd.Click
+        SaveReason(oDBMgrPtr.GetStaticNextReasonID())
+    End Sub
+
+    Private Sub ButReasonUpdate_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButReasonUpdate.Click
+        SaveReason(CInt(CmbReasonNo.Text))
+    End Sub
+
+    Private Sub ButReasonDelete_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButReasonDelete.Click
+        oDBMgrPtr.DeleteTableData(KW_DB_Mgr.KWDBType.StaticDB, "StaticVarID=2 AND N5=" & CInt(CmbReasonNo.Text))
+        LoadReasonListView()
+    End Sub
+
+    'Stores the text as reason ReasonNo; UpdateStaticPack adds the row when the number is new
+    Private Sub SaveReason(ByVal ReasonNo As Long)
         Dim oReason As New DB_StaticVar
+        If Trim(txtreason.Text) = "" Then Exit Sub
         oReason.mStaticVarID = DB_StaticVar.StaticVarTypes.UserDefinedNotes
         oReason.mS1 = Trim(txtreason.Text)
-        If sender Is ButReasonDelete Then
-            oDBMgrPtr.DeleteTableData(KW_DB_Mgr.KWDBType.StaticDB, "StaticVarID=" & CInt(oReason.mStaticVarID) & " AND N5=" & CInt(CmbReasonNo.Text))
-        ElseIf oReason.mS1 = "" Then
-            Exit Sub
-        ElseIf sender Is ButReasonAdd Then
-            oReason.mN5 = oDBMgrPtr.GetStaticNextReasonID()
-            oDBMgrPtr.AddStaticPack(oReason)
-        Else
-            oReason.mN5 = CInt(CmbReasonNo.Text)
-            oDBMgrPtr.UpdateStaticPack(oReason)
-        End If
+        oReason.mN5 = ReasonNo
+        oDBMgrPtr.UpdateStaticPack(oReason)
         LoadReasonListView()
     End Sub
 

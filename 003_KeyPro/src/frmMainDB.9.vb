@@ -125,13 +125,13 @@ Partial Public Class frmMainDB
         lvwGroups.Sort()
         lvwGroups.ListViewItemSorter = Nothing
     End Sub
-    ''' <summary>
-    ''' "&lt;" moves the checked available keys (right list) into the group (left list), "&gt;" moves
-    ''' the checked keys of the group back.
-    ''' </summary>
-    Private Sub CmdLeft_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CmdLeft.Click, cmdRight.Click
-        Dim oFrom As System.Windows.Forms.ListView = If(sender Is CmdLeft, lvwAvKeys, lvwKeyList)
-        Dim oTo As System.Windows.Forms.ListView = If(sender Is CmdLeft, lvwKeyList, lvwAvKeys)
+    Private Sub CmdLeft_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles CmdLeft.Click
+        Call MoveCheckedKeys(lvwAvKeys, lvwKeyList)
+    End Sub
+    Private Sub cmdRight_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdRight.Click
+        Call MoveCheckedKeys(lvwKeyList, lvwAvKeys)
+    End Sub
+    Private Sub MoveCheckedKeys(ByVal oFrom As System.Windows.Forms.ListView, ByVal oTo As System.Windows.Forms.ListView)
         Dim ListItm As System.Windows.Forms.ListViewItem
         Do While oFrom.CheckedItems.Count > 0
             ListItm = oFrom.CheckedItems(0)
