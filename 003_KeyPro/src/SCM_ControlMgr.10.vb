@@ -523,9 +523,7 @@ Partial Public Class SCM_ControlMgr
         ''' <summary>
         ''' Shared by all three login forms. Stores the ID and PIN for user 1, 2 or 3 by mLoginMode (a
         ''' negative PIN asks for the fingerprint logon) and asks the cabinet, still in back door, whether
-        ''' this user may go on: user 1 by AUX_CONFIRM_USER_PIN, users 2 and 3 by
-        ''' AUX_QUERY_MU_LOGIN_4_KEYLIST with their keys. WaitOnMsg parses the reply and picks the next
-        ''' state; then the bot resumes.
+        ''' this user may go on.
         ''' </summary>
         Private Sub KWLogin_Login(ByVal UID As Integer, ByVal PIN As Integer)
 
@@ -571,8 +569,8 @@ Partial Public Class SCM_ControlMgr
         ''' </summary>
         Private Sub BuildUserQueryPacket(ByVal Cmd As KWMsg.Cmds, ByVal LoginNo As Integer, ByVal UID As Integer, ByVal PIN As Integer, ByVal KeyList() As Integer)
 
-            Dim nIndex As Integer
-            Dim nPos As Integer = 6
+            Dim i As Integer
+            Dim mKeyCount As Integer = 0
 
             ComPacket.Reset()
             ComPacket.mCommand = Cmd
@@ -581,27 +579,24 @@ Partial Public Class SCM_ControlMgr
             PutCRCWord(1, UID)
             PutCRCWord(3, PIN)
             If KeyList IsNot Nothing Then
-                For nIndex = 0 To UBound(KeyList)
-                    If KeyList(nIndex) > 0 Then
-                        ComPacket.mData(nPos) = SCM_Glbl.gf_GetHighByte(KeyList(nIndex))
-                        ComPacket.mData(nPos + 1) = SCM_Glbl.gf_GetLowByte(KeyList(nIndex))
-                        nPos += 2
+                For i = 0 To UBound(KeyList)
+                    If KeyList(i) > 0 Then
+                        ComPacket.mData(6 + mKeyCount * 2) = gf_GetHighByte(KeyList(i))
+                        ComPacket.mData(7 + mKeyCount * 2) = gf_GetLowByte(KeyList(i))
+                        mKeyCount += 1
                     End If
                 Next
             End If
-            ComPacket.mData(5) = SCM_Glbl.gf_GetLowByte((nPos - 6) \ 2)
-            ComPacket.mMsgSize = nPos
+            ComPacket.mData(5) = gf_GetLowByte(mKeyCount)
+            ComPacket.mMsgSize = (mKeyCount * 2) + 6
 
         End Sub
 
-        ''' <summary>
-        ''' Puts Encryptor_CRC of the two bytes of a UID or PIN at nPos, high byte first.
-        ''' </summary>
-        Private Sub PutCRCWord(ByVal nPos As Integer, ByVal nValue As Integer)
+        Private Sub PutCRCWord(ByVal Pos As Integer, ByVal Value As Integer)
 
-            Dim nCRC As Integer = Encryptor_CRC(Chr(SCM_Glbl.gf_GetHighByte(nValue)) & Chr(SCM_Glbl.gf_GetLowByte(nValue)))
-            ComPacket.mData(nPos) = SCM_Glbl.gf_GetHighByte(nCRC)
-            ComPacket.mData(nPos + 1) = SCM_Glbl.gf_GetLowByte(nCRC)
+            Dim mCRC As Integer = Encryptor_CRC(Chr(gf_GetHighByte(Value)) & Chr(gf_GetLowByte(Value)))
+            ComPacket.mData(Pos) = gf_GetHighByte(mCRC)
+            ComPacket.mData(Pos + 1) = gf_GetLowByte(mCRC)
 
         End Sub
 

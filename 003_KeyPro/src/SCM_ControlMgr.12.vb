@@ -688,9 +688,7 @@ Partial Public Class SCM_ControlMgr
 
         ''' <summary>
         ''' Stores the ID and PIN for user 1, 2 or 3 by mLoginMode (a negative PIN asks for the
-        ''' fingerprint logon) and asks the cabinet, still in back door, whether this user may go on:
-        ''' user 1 by AUX_CONFIRM_USER_PIN, users 2 and 3 by AUX_QUERY_MU_LOGIN_4_KEYLIST with their keys.
-        ''' WaitOnMsg parses the reply and picks the next state; then the bot resumes.
+        ''' fingerprint logon) and asks the cabinet, still in back door, whether this user may go on.
         ''' </summary>
         Private Sub frm_KWLogin_Login(ByVal UID As Integer, ByVal PIN As Integer) Handles frm_KWLogin.Login
             If PIN < 0 Then PIN = oFP_Mgr.DoFingerPrintLogon(UID, CLng(Val(oKWConfigMgr.KW_Info.mSerial)))
@@ -725,34 +723,35 @@ Partial Public Class SCM_ControlMgr
 
         ''' <summary>
         ''' Back-door user query: byte 0 the login number (1-3), 1-2 the UID and 3-4 the PIN (each sent as
-        ''' Encryptor_CRC of its two bytes, as in the multi-user login), 5 the key count, then the keys,
-        ''' high byte first. The reply has the status in byte 0 and from byte 5 one record per key:
-        ''' key (2) and status (1 = allowed).
+        ''' Encryptor_CRC of its two bytes), 5 the key count, then the keys, high byte first. The reply
+        ''' has the status in byte 0 and from byte 5 one record per key: key (2) and status (1 = allowed).
         ''' </summary>
         Private Sub BuildUserQueryPacket(ByVal Cmd As KWMsg.Cmds, ByVal LoginNo As Integer, ByVal UID As Integer, ByVal PIN As Integer, ByVal KeyList() As Integer)
-            Dim I As Integer
-            Dim J As Integer = 6
+            Dim i As Integer
+            Dim mKeyCount As Integer = 0
             ComPacket.Reset()
             ComPacket.mCommand = Cmd
             ComPacket.mComMode = KWMsg.ComModeType.BackDoor
-            ComPacket.Data(0) = LoginNo
-            mtempInt = Encryptor_CRC(Chr(gf_GetHighByte(UID)) & Chr(gf_GetLowByte(UID)))
-            ComPacket.Data(1) = gf_GetHighByte(mtempInt)
-            ComPacket.Data(2) = gf_GetLowByte(mtempInt)
-            mtempInt = Encryptor_CRC(Chr(gf_GetHighByte(PIN)) & Chr(gf_GetLowByte(PIN)))
-            ComPacket.Data(3) = gf_GetHighByte(mtempInt)
-            ComPacket.Data(4) = gf_GetLowByte(mtempInt)
+            ComPacket.mData(0) = CByte(LoginNo)
+            PutCRCWord(1, UID)
+            PutCRCWord(3, PIN)
             If KeyList IsNot Nothing Then
-                For I = 0 To UBound(KeyList)
-                    If KeyList(I) > 0 Then
-                        ComPacket.Data(J) = gf_GetHighByte(KeyList(I))
-                        ComPacket.Data(J + 1) = gf_GetLowByte(KeyList(I))
-                        J += 2
+                For i = 0 To UBound(KeyList)
+                    If KeyList(i) > 0 Then
+                        ComPacket.mData(6 + mKeyCount * 2) = gf_GetHighByte(KeyList(i))
+                        ComPacket.mData(7 + mKeyCount * 2) = gf_GetLowByte(KeyList(i))
+                        mKeyCount += 1
                     End If
                 Next
             End If
-            ComPacket.Data(5) = gf_GetLowByte((J - 6) \ 2)
-            ComPacket.mMsgSize = J
+            ComPacket.mData(5) = gf_GetLowByte(mKeyCount)
+            ComPacket.mMsgSize = (mKeyCount * 2) + 6
+        End Sub
+
+        Private Sub PutCRCWord(ByVal Pos As Integer, ByVal Value As Integer)
+            Dim mCRC As Integer = Encryptor_CRC(Chr(gf_GetHighByte(Value)) & Chr(gf_GetLowByte(Value)))
+            ComPacket.mData(Pos) = gf_GetHighByte(mCRC)
+            ComPacket.mData(Pos + 1) = gf_GetLowByte(mCRC)
         End Sub
 
         ''' <summary>
