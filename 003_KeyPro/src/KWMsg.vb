@@ -519,7 +519,7 @@ Public Class KWMsg
         End Set
     End Property
 
-    ' ----- The names the data bytes had in earlier revisions; all are views of MsgData.
+    ' ----- The names the bots and packets also use for the data bytes; all are views of MsgData.
     Property Data(ByVal index As Integer) As Byte
         Get
             Return MsgData(index)

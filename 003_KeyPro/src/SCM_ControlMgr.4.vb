@@ -201,7 +201,7 @@ Partial Public Class SCM_ControlMgr
                         mBotExitCode = KW_BotEventType.FunctionComplete
                         oSCMptr.LogOff()
                         ' Logoff success and failure both lead to BotExit, so the exit code set
-                        ' earlier is kept.
+                        ' above is kept.
                         WaitOnMsg(KWMsg.Cmds.AUX_LOGOFF_REPLY, FuncSt.BotExit, FuncSt.BotExit, OptProc.NoOp)
 
                     Case FuncSt.LogonResponceError

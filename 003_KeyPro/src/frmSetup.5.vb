@@ -565,7 +565,6 @@ Partial Public Class frmSetup
 	
 	Private Sub KWDayCalander_DateChanged(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DateRangeEventArgs) Handles KWDayCalander.DateChanged
 		'Assign the current selection to the start date.  Force back to original
-		'date.  Does not matter if a range is selected
 		' Only when a range is selected: Mono raises DateChanged even for the same date.
         If KWDayCalander.SelectionEnd <> KWDayCalander.SelectionStart Then KWDayCalander.SetDate(KWDayCalander.SelectionStart)
 
