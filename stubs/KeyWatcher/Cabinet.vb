@@ -418,8 +418,8 @@ Public Module Cabinet
 
     ''' <summary>
     ''' Opens the slots of the keys (key no -> note ID) the user (with users 2 and 3 for dual and triple
-    ''' keys) may take: each taken key is logged with its note and reported by the next status polls. Byte 1 = 72 with the count
-    ''' when some of the keys could not be given out.
+    ''' keys) may take: each taken key is logged with its note and reported by the next status polls. Byte 1 = 72 with the number
+    ''' of the first key that could not be given out.
     ''' </summary>
     Function ReleaseKeys(ByVal KeyList As Dictionary(Of Integer, Integer)) As Byte()
         Dim Refused As Integer
@@ -428,11 +428,11 @@ Public Module Cabinet
                 KeyTrans({EV_REMOVE, 32, 34}(MultiUser(K)), K, KeyList(K))
                 mOutBy(K) = mUser : mOutSince(K) = Clock()
                 mEvents.Enqueue(KeyEvent(K))
-            Else
-                Refused += 1
+            ElseIf Refused = 0 Then
+                Refused = K
             End If
         Next
-        Return If(Refused > 0, New Byte() {0, 72, CByte(Refused)}, New Byte() {0, 0})
+        Return If(Refused > 0, New Byte() {0, 72, CByte(Refused And 255)}, New Byte() {0, 0})
     End Function
 
     ''' <summary>A key out being returned: 11 (returned past due) after its due time, else 0, 3 or 4 by its users.</summary>

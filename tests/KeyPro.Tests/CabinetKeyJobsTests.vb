@@ -469,7 +469,7 @@ Public Class CabinetKeyJobsTests
                                         db.StoreGroup(oGrp, True)
                                     End Sub,
                               "serial 2345", "user 7 1234 1 Ann Smith",
-                              "key 1 Van 1 1", "key 2 Truck 1 2", "key 3 Car 1 3", "group 3 Night 1 2")
+                              "key 1 Van 1 1", "key 2 Truck 1 2", "key 3 Car 1 3 dual", "group 3 Night 1 2 3")
             j.Logon(7, 1234)
             j.OnForm(Of frmRemoveGrp)(Sub(w)
                                           f = w
@@ -480,6 +480,8 @@ Public Class CabinetKeyJobsTests
             Assert.Equal(1, j.Cabinet.Commands().Count(Function(c) c.StartsWith("FD LOGOFF")))
             Assert.Equal(2, KeyJob.Ctl(Of ListBox)(f, "KeyRemovalList").Items.Count)
             Assert.Equal(New Dictionary(Of Integer, Integer) From {{1, 7}, {2, 7}}, j.Cabinet.KeysOut())
+            ' The dual key 3 needs a second user: the message names it.
+            Assert.Equal({Text("2666") & " <3> " & Text("2667")}, j.Messages)
         End Using
     End Sub
 
