@@ -437,9 +437,9 @@ Partial Public Class SCM_ControlMgr
                         mSCM_SytemSyncEnabled = True
                         ListEndPtr = oSystemSync_QueMgr.mTotalQueCt - 1
 
-                    Case SystemSyncState.State4
+                    Case SystemSyncState.State4, SystemSyncState.StateComplete
                         ' An end index of -1 makes the For loop below run zero times, so State4
-                        ' only moves on to StateComplete.
+                        ' only moves on to StateComplete, and StateComplete only ends the loop.
                         ListEndPtr = -1
 
                 End Select
