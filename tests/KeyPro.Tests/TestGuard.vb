@@ -23,7 +23,6 @@ Public Class TestGuard
     Public Overrides Sub Before(ByVal oTest As MethodInfo)
         CloseForms(True)
         mName = oTest.DeclaringType.Name & "." & oTest.Name
-        If Environment.GetEnvironmentVariable("KP_TEST_TRACE") IsNot Nothing Then Console.WriteLine("{0:HH:mm:ss.fff} {1}", Now, mName)
         Interlocked.Exchange(mOverdue, 0)
         oWatch = New Timer(AddressOf OnOverdue, Nothing, LIMIT_S * 1000, 5000)
     End Sub
@@ -64,12 +63,8 @@ Public Class TestGuard
     ''' mCloseFlag); modal ones end by their dialog result. At the start of a test they are also
     ''' hidden and disposed, so that no window of an earlier test is found or used by the next.
     ''' </summary>
-    Private Shared Sub CloseForms(ByVal bStart As Boolean)
-        Dim aLeft As Form() = Forms()
-        If aLeft.Length > 0 AndAlso Environment.GetEnvironmentVariable("KP_TEST_TRACE") IsNot Nothing Then
-            Console.WriteLine("TestGuard: left open: " & String.Join(", ", aLeft.Select(Function(f) f.GetType().Name)))
-        End If
-        For Each f As Form In aLeft.Reverse()
+    Friend Shared Sub CloseForms(ByVal bStart As Boolean)
+        For Each f As Form In Forms().Reverse()
             Dim oClose As MethodInvoker = Sub()
                                               Try
                                                   For Each sFlag As String In {"mParentShutdownRequest", "mCloseFlag"}
