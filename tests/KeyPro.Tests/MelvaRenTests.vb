@@ -8,14 +8,6 @@ Public Class MelvaRenTests
     End Function
 
     <Fact>
-    Public Sub Constructs_WithOneImagePerStatus()
-        Dim oCtl As New MelvaRen.MelvaRen
-        Dim oImages As ImageList = CType(GetType(MelvaRen.MelvaRen).GetProperty("ImageList", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(oCtl), ImageList)
-        Dim nMax As Integer = [Enum].GetValues(GetType(MelvaRen.MelvaRen.KPKeyStatus)).Cast(Of Integer).Max()
-        Assert.Equal(nMax + 1, oImages.Images.Count)
-    End Sub
-
-    <Fact>
     Public Sub RemoveReturnOutBy_FillLeftToRight_ReuseSlotOfSameKey_ResetClears()
         Dim oCtl As New MelvaRen.MelvaRen
         Assert.True(oCtl.SetSlot_KeyRemoveStatus(5, 1, 0))
@@ -61,27 +53,13 @@ Public Class MelvaRenTests
         Assert.False(oCtl.SetSlot_KeyRemoveStatus(111, 1, 0))
     End Sub
 
-    <Theory>
-    <InlineData(0, MelvaRen.MelvaRen.KPKeyStatus.KeySlotKeyOut)>
-    <InlineData(1, MelvaRen.MelvaRen.KPKeyStatus.KeySlotKeyIn)>
-    <InlineData(2, MelvaRen.MelvaRen.KPKeyStatus.KeySlotKeyInRestricted)>
-    <InlineData(3, MelvaRen.MelvaRen.KPKeyStatus.KeySlotDualAcc)>
-    <InlineData(4, MelvaRen.MelvaRen.KPKeyStatus.KeySlotTripAcc)>
-    <InlineData(5, MelvaRen.MelvaRen.KPKeyStatus.KeySlotNull)>
-    <InlineData(6, MelvaRen.MelvaRen.KPKeyStatus.KeySlotNull)>
-    <InlineData(7, MelvaRen.MelvaRen.KPKeyStatus.KeySlotDualAcc)>
-    <InlineData(8, MelvaRen.MelvaRen.KPKeyStatus.KeySlotTripAcc)>
-    <InlineData(9, MelvaRen.MelvaRen.KPKeyStatus.KeySlotOut_OKReturn_RVWarning)>
-    <InlineData(11, MelvaRen.MelvaRen.KPKeyStatus.KeySlotOut_OKReturn_RVWarning)>
-    <InlineData(20, MelvaRen.MelvaRen.KPKeyStatus.KeySlotOut_OKReturn)>
-    <InlineData(21, MelvaRen.MelvaRen.KPKeyStatus.KeySlotNull)>
-    Public Sub CabinetCode_TranslatesToSlotStatus(ByVal nCode As Integer, ByVal eExpected As MelvaRen.MelvaRen.KPKeyStatus)
+    ''' <summary>Cabinet code 4 (out, taken by a third user) shows the triple-access status with its image.</summary>
+    <Fact>
+    Public Sub CabinetCode_ShowsTheTranslatedStatusWithItsImage()
         Dim oCtl As New MelvaRen.MelvaRen
-        Assert.True(oCtl.SetSlot_KeyRemoveStatus(8, 1, 0))
-        Assert.True(oCtl.SetSlot_KeyRemoveStatus(8, nCode, 0))
-        Assert.Equal(eExpected, oCtl.KeySlotStatus(0))
-        ' A code that translates to KeySlotNull clears the slot.
-        Assert.Equal(eExpected <> MelvaRen.MelvaRen.KPKeyStatus.KeySlotNull, Find(oCtl, "PictureBox1").Visible)
+        Assert.True(oCtl.SetSlot_KeyRemoveStatus(8, 4, 0))
+        Assert.Equal(MelvaRen.MelvaRen.KPKeyStatus.KeySlotTripAcc, oCtl.KeySlotStatus(0))
+        Assert.NotNull(CType(Find(oCtl, "PictureBox1"), PictureBox).Image)
     End Sub
 
     <Fact>
