@@ -1,17 +1,13 @@
 Imports System.Data
-Imports System.Diagnostics
-Imports System.Linq
-Imports System.Net
-Imports System.Net.Sockets
 Imports System.Reflection
 Imports System.Text.RegularExpressions
 Imports KeyPro
 
 ''' <summary>
 ''' The cabinet's administration and data jobs run as the program runs them: SCM_ControlMgr (set up
-''' as frmMain sets it up) starts each job for cabinet KW1, configured for LAN at 127.0.0.1 and the
-''' port of a KeyWatcher stand-in started for each test (stubs/KeyWatcher, its own process, so each
-''' test has a fresh cabinet). The windows the jobs open are answered from a timer as a user would.
+''' as frmMain sets it up) starts each job for cabinet KW1, pointed at a KeyWatcher stand-in started
+''' for each test, so each test has a fresh cabinet. The windows the jobs open are answered as a
+''' user would (DialogAnswerer).
 ''' </summary>
 Public Class CabinetAdminJobsTests
     Implements IDisposable
@@ -20,22 +16,13 @@ Public Class CabinetAdminJobsTests
     Private ReadOnly sConfigPath As String
     Private ReadOnly sIniFile As String
     Private ReadOnly yOldIni As Byte()
-    Private oCabinet As Process
-    Private ReadOnly oCabinets As New List(Of Process)
-    Private ReadOnly oLog As New Text.StringBuilder
-    Private mPort As Integer
+    Private oCabinet As CabinetProcess
+    Private ReadOnly oCabinets As New Dictionary(Of String, CabinetProcess)
     Private oMgr As SCM_ControlMgr
     Private oDB As KW_DB_Mgr
     Private ReadOnly oDone As New List(Of SCM_ControlMgr.KW_FunctionType)
     Private oLiveKeyCol As Collection
     Private ReadOnly oDialogs As New DialogAnswerer
-    Private ReadOnly oSteps As New Queue(Of Tuple(Of Func(Of Boolean), Action))
-    Private ReadOnly oErrors As New List(Of Exception)
-    Private WithEvents oStepTimer As New Timer With {.Interval = 20}
-    Private ReadOnly oInvoker As New Form
-    Private mDeadline As Date
-    Private mActing As Boolean
-    Private ReadOnly oSeenForms As New HashSet(Of Form)
 
     ''' <summary>The cabinet's data (stubs/KeyWatcher data file lines).</summary>
     Private ReadOnly aCabinet As String() = {
@@ -65,14 +52,9 @@ Public Class CabinetAdminJobsTests
         oIni.SetKeyValue("Key-Pro", "DBArchivePath", sConfigPath)
         oIni.SetKeyValue("Key-Pro", "PCID", "4711")
         Kpi("KW_Info", "KW_Name", "KW1")
-        Kpi("KW_Info", "KW_SN", SERIAL)
-        Kpi("KW_Info", "ConnectType", CStr(CInt(KWConnectionModeType.LAN)))
-        Kpi("LAN", "IPAdr", "127.0.0.1")
         Kpi("KW_Info", "MaxCommErrCt", "10")
         IO.File.Copy(IO.Path.Combine(IO.Path.GetDirectoryName(GetType(SCM_ControlMgr).Assembly.Location), "TemplateDB.mdb"),
                      IO.Path.Combine(sConfigPath, "KW1.mdb"))
-        Dim h As IntPtr = oInvoker.Handle
-        oStepTimer.Start()
     End Sub
 
     Private Sub Kpi(ByVal sSection As String, ByVal sKey As String, ByVal sValue As String, Optional ByVal sKW As String = "KW1")
@@ -84,39 +66,16 @@ Public Class CabinetAdminJobsTests
         Return New IniMgr(IO.Path.Combine(sConfigPath, "KW1.kpi")).GetKeyValue(sSection, sKey, "")
     End Function
 
-    ''' <summary>Starts a stand-in with the cabinet's data on a free port and points the cabinet (KW1) at it.</summary>
+    ''' <summary>Starts a stand-in with the cabinet's data and points the cabinet (KW1) at it.</summary>
     Private Sub StartCabinet(Optional ByVal aData As String() = Nothing, Optional ByVal sKW As String = "KW1")
-        Dim L As New TcpListener(IPAddress.Loopback, 0)
-        L.Start()
-        Dim Port As Integer = CType(L.LocalEndpoint, IPEndPoint).Port
-        L.Stop()
-        Dim sData As String = IO.Path.Combine(sConfigPath, sKW & ".txt")
-        IO.File.WriteAllLines(sData, If(aData, aCabinet))
-        Dim sExe As String = IO.Path.Combine(IO.Path.GetDirectoryName(GetType(CabinetAdminJobsTests).Assembly.Location), "KeyWatcher.exe")
-        Dim oProcess As New Process
-        oProcess.StartInfo = New ProcessStartInfo("mono", """" & sExe & """ " & Port & " """ & sData & """") With {
-            .UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True}
-        AddHandler oProcess.OutputDataReceived, Sub(s, e)
-                                                    SyncLock oLog
-                                                        oLog.AppendLine(sKW & " " & e.Data)
-                                                    End SyncLock
-                                                End Sub
-        oProcess.Start()
-        oCabinets.Add(oProcess)
-        oProcess.BeginOutputReadLine()
-        Dim Until As Date = Now.AddSeconds(10)
-        Do Until CabinetLog().Contains(sKW & " KeyWatcher stand-in")
-            Assert.True(Now < Until, "the stand-in did not start")
-            Threading.Thread.Sleep(20)
-        Loop
-        Kpi("LAN", "RemotePort", CStr(Port), sKW)
-        If sKW = "KW1" Then oCabinet = oProcess : mPort = Port
+        oCabinets(sKW) = New CabinetProcess(If(aData, aCabinet))
+        oCabinets(sKW).PointAt(IO.Path.Combine(sConfigPath, sKW & ".kpi"))
+        If sKW = "KW1" Then oCabinet = oCabinets(sKW)
     End Sub
 
+    ''' <summary>The commands the cabinets answered, each led by its cabinet's name.</summary>
     Private Function CabinetLog() As String
-        SyncLock oLog
-            Return oLog.ToString
-        End SyncLock
+        Return String.Join(vbLf, oCabinets.SelectMany(Function(c) c.Value.Commands().Select(Function(l) c.Key & " " & l)))
     End Function
 
     ''' <summary>The controller as frmMain sets it up: the database manager on the cabinet folder, then Init.</summary>
@@ -130,38 +89,9 @@ Public Class CabinetAdminJobsTests
     End Sub
 
 #Region "The user's side"
-    ''' <summary>When Cond holds, Act runs from the message loop (so a job it starts runs there, not in the timer).</summary>
+    ''' <summary>When Cond holds, Act runs (see DialogAnswerer).</summary>
     Private Sub WhenThen(ByVal Cond As Func(Of Boolean), ByVal Act As Action)
-        oSteps.Enqueue(Tuple.Create(Cond, Act))
-    End Sub
-
-    Private Sub oStepTimer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles oStepTimer.Tick
-        oSeenForms.UnionWith(Application.OpenForms.Cast(Of Form))
-        ' A job that hangs in a window of its own is ended by closing every window, so the test fails, not hangs.
-        If mDeadline <> Date.MinValue AndAlso Now > mDeadline Then
-            mDeadline = Date.MinValue
-            oErrors.Add(New TimeoutException("the job did not end; steps left " & oSteps.Count & "; windows " &
-                        String.Join(",", Application.OpenForms.Cast(Of Form).Where(Function(f) f.Visible).Select(Function(f) f.Name)) & vbLf & CabinetLog()))
-            oSteps.Clear()
-            CloseAll()
-        End If
-        Try
-            ' One step at a time: a user's click returns once the job has dealt with it.
-            If Not mActing AndAlso oSteps.Count > 0 AndAlso oSteps.Peek.Item1.Invoke() Then
-                Dim Act As Action = oSteps.Dequeue.Item2
-                mActing = True
-                oInvoker.BeginInvoke(New MethodInvoker(Sub()
-                                                           Try
-                                                               Act()
-                                                           Catch ex As Exception
-                                                               oErrors.Add(ex)
-                                                           End Try
-                                                           mActing = False
-                                                       End Sub))
-            End If
-        Catch ex As Exception
-            oErrors.Add(ex)
-        End Try
+        oDialogs.WhenThen(Cond, Act)
     End Sub
 
     Private Shared Function Shown(Of T As Form)() As T
@@ -185,76 +115,40 @@ Public Class CabinetAdminJobsTests
 
     ''' <summary>The cabinet logon window: user ID and PIN typed, OK.</summary>
     Private Sub LogOn(ByVal UID As Integer, ByVal PIN As Integer)
-        ' The user types once the window is up (its Load pumps messages before the modal loop runs).
-        Dim Seen As Date = Date.MaxValue
-        WhenThen(Function()
-                     If Shown(Of frmLogin)() Is Nothing Then Return False
-                     If Seen = Date.MaxValue Then Seen = Now
-                     Return Now > Seen.AddMilliseconds(200)
-                 End Function,
-                 Sub()
-                     Dim F As frmLogin = Shown(Of frmLogin)()
-                     Ctl(Of TextBox)(F, "UID_txt").Text = CStr(UID)
-                     Ctl(Of TextBox)(F, "UPIN_txt").Text = CStr(PIN)
-                     Click(F, "OK_Cmd")
-                 End Sub)
+        oDialogs.OnForm(Of frmLogin)(Sub(F)
+                                         Ctl(Of TextBox)(F, "UID_txt").Text = CStr(UID)
+                                         Ctl(Of TextBox)(F, "UPIN_txt").Text = CStr(PIN)
+                                         Click(F, "OK_Cmd")
+                                     End Sub)
     End Sub
 
     ''' <summary>Starts the job as its window does and waits until the controller reports it complete.</summary>
-    Private Sub Run(ByVal KWFunction As SCM_ControlMgr.KW_FunctionType, Optional ByVal Seconds As Integer = 20)
+    Private Sub Run(ByVal KWFunction As SCM_ControlMgr.KW_FunctionType)
         oDone.Clear()
-        mDeadline = Now.AddSeconds(Seconds)
-        oMgr.SCM_FunctionStart("KW1", KWFunction)
-        WaitDone()
+        WaitDone(Sub() oMgr.SCM_FunctionStart("KW1", KWFunction))
     End Sub
 
-    Private Sub WaitDone()
-        Do Until (oDone.Count > 0 And oSteps.Count = 0 And Not mActing) Or oErrors.Count > 0
-            Application.DoEvents()
-            Threading.Thread.Sleep(5)
-        Loop
-        mDeadline = Date.MinValue
-        Assert.Empty(oErrors)
+    Private Sub WaitDone(Optional ByVal aStart As Action = Nothing)
+        oDialogs.Run(aStart, Function() oDone.Count > 0)
         Assert.False(oMgr.mActiveFunctionFlag)
-    End Sub
-
-    Private Shared Sub CloseAll()
-        For Each oForm As Form In Application.OpenForms.Cast(Of Form).ToList()
-            For Each sFlag As String In {"mParentShutdownRequest", "mCloseFlag"}
-                Dim F As FieldInfo = oForm.GetType.GetField(sFlag)
-                If F IsNot Nothing Then F.SetValue(oForm, True)
-            Next
-            oForm.Close()
-        Next
     End Sub
 #End Region
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        For Each oProcess As Process In oCabinets
-            If Not oProcess.HasExited Then oProcess.Kill()
-        Next
-        oStepTimer.Dispose()
         ' The controller's scheduler and retry timer stop with the test.
         If oMgr IsNot Nothing Then
             Ctl(Of Object)(oMgr, "oKW_Scheduler").Enabled(False)
             Ctl(Of Timers.Timer)(oMgr, "oQueTimer").Enabled = False
         End If
-        oDialogs.Dispose()
-        CloseAll()
-        ' Every window of the test is disposed, none left to the finalizer (see DialogAnswerer).
-        For Each oForm As Form In oSeenForms
-            oForm.Dispose()
-        Next
-        oInvoker.Dispose()
-        Application.DoEvents()
-        For Each oProcess As Process In oCabinets
-            oProcess.WaitForExit(2000)
+        For Each oProcess As CabinetProcess In oCabinets.Values
+            oProcess.Dispose()
         Next
         If yOldIni Is Nothing Then IO.File.Delete(sIniFile) Else IO.File.WriteAllBytes(sIniFile, yOldIni)
         Try
             IO.Directory.Delete(sConfigPath, True)
         Catch ex As IO.IOException
         End Try
+        oDialogs.Dispose()
     End Sub
 
     <Fact>
@@ -384,7 +278,7 @@ Public Class CabinetAdminJobsTests
     ''' <summary>A session of the test's own with the cabinet, as the cabinet's keypad user or the PC would have one.</summary>
     Private Sub CabinetSession(ByVal Session As Action(Of SCM, Func(Of KWMsg)))
         Dim oSCM As New SCM
-        Dim KW As New KWParams With {.mSerial = SERIAL, .mConnectionType = KWConnectionModeType.LAN, .mIpAddress = "127.0.0.1", .mIPRemotePort = mPort}
+        Dim KW As New KWParams With {.mSerial = SERIAL, .mConnectionType = KWConnectionModeType.LAN, .mIpAddress = "127.0.0.1", .mIPRemotePort = oCabinet.Port}
         Assert.Equal(1, oSCM.ConnectKW(KW, New KeyProParams))
         Session(oSCM, Function()
                           Dim Until As Date = Now.AddSeconds(5)
@@ -417,13 +311,10 @@ Public Class CabinetAdminJobsTests
                            oSCM.LogOff()
                            Reply()
                        End Sub)
-        Dim aMail As New List(Of String)
-        Dim sHost As String = "127.0." & New Random().Next(1, 250) & "." & New Random().Next(2, 250)
-        Dim oSink As TcpListener = CType(GetType(ReportTests).GetMethod("SmtpSink", BindingFlags.NonPublic Or BindingFlags.Static).Invoke(Nothing, New Object() {sHost, aMail}), TcpListener)
-        Try
+        Using oSink As New SmtpSink
             Kpi("AutomatedAlert", "EmailAlert", "TRUE")
             Kpi("AutomatedAlert", "AllAlarmMode", "TRUE")
-            Kpi("AutomatedAlert", "SMTPServer", sHost)
+            Kpi("AutomatedAlert", "SMTPServer", oSink.Host)
             Kpi("AutomatedAlert", "Notify_1", "guard@site.test")
             Call New IniMgr(sIniFile).SetKeyValue("AutomatedAlert", "SenderID", "keypro@site.test")
             NewMgr()
@@ -432,15 +323,13 @@ Public Class CabinetAdminJobsTests
             Assert.Equal("2", KpiValue("Transaction", "LastIndex"))
             Assert.Empty(oDialogs.Messages)
             Dim Until As Date = Now.AddSeconds(5)
-            Do Until aMail.Count > 0 Or Now > Until
+            Do Until oSink.Mails.Count > 0 Or Now > Until
                 Application.DoEvents()
             Loop
-            Assert.Single(aMail)
-            Assert.Matches("(?i)RCPT TO: ?<guard@site.test>", aMail(0))
-            Assert.Contains(SERIAL, aMail(0))
-        Finally
-            oSink.Stop()
-        End Try
+            Assert.Single(oSink.Mails)
+            Assert.Matches("(?i)RCPT TO: ?<guard@site.test>", oSink.Mails(0))
+            Assert.Contains(SERIAL, oSink.Mails(0))
+        End Using
 
         ' Nothing new: the user is told, the rows and the last index stay.
         Run(SCM_ControlMgr.KW_FunctionType.DOWNLOAD_TRANSACTIONS)
@@ -448,12 +337,6 @@ Public Class CabinetAdminJobsTests
         Assert.Equal(2, DBRows("SELECT KWTransactionNo FROM Transactions").Length)
         Assert.Equal("2", KpiValue("Transaction", "LastIndex"))
     End Sub
-
-
-    ''' <summary>A text of the program's string table.</summary>
-    Private Shared Function Text(ByVal sTag As String) As String
-        Return New Resources.ResourceManager("KeyPro.KeyPro", GetType(SCM_ControlMgr).Assembly).GetString(sTag)
-    End Function
 
 
     <Fact>
@@ -606,7 +489,7 @@ Public Class CabinetAdminJobsTests
                 Do Until CabinetLog().Contains("UPD_KEY_DB_RECORD")
                     Threading.Thread.Sleep(1)
                 Loop
-                Process.Start("kill", "-STOP " & oCabinet.Id).WaitForExit()
+                oCabinet.Halt()
             End Sub)
         LogOn(7, 1234)
         Dim Started As Date = Now
@@ -676,21 +559,17 @@ Public Class CabinetAdminJobsTests
         ' KW2: another cabinet, its keypad in use the whole time.
         IO.File.Copy(IO.Path.Combine(sConfigPath, "KW1.mdb"), IO.Path.Combine(sConfigPath, "KW2.mdb"))
         Kpi("KW_Info", "KW_Name", "KW2", "KW2")
-        Kpi("KW_Info", "KW_SN", "222222", "KW2")
-        Kpi("KW_Info", "ConnectType", CStr(CInt(KWConnectionModeType.LAN)), "KW2")
-        Kpi("LAN", "IPAdr", "127.0.0.1", "KW2")
         StartCabinet({"serial 222222", "user 7 1234 1 Ann Smith", "keypad 8"}, "KW2")
 
         oDone.Clear()
         oMgr.SCM_SyncKWSystem()
         LogOn(7, 1234)
-        mDeadline = Now.AddSeconds(20)
         WaitDone()
         Assert.Empty(oDialogs.Messages)
         Assert.Equal(2, Regex.Matches(CabinetLog(), "KW1 FD UPD_KEY_DB_RECORD").Count)
         Assert.Equal(aCabinetDB.Take(4).Concat({"3|Ship|2|1", "4|Cart|2|2"}).Concat(aCabinetDB.Skip(5)), PCDatabase())
         Assert.Equal(3, Regex.Matches(CabinetLog(), "KW2 FD LOGON\(4\) -> ERR").Count)
-        Dim oStats As frmSyncAllStats = oSeenForms.OfType(Of frmSyncAllStats).Single
+        Dim oStats As frmSyncAllStats = oDialogs.Seen.OfType(Of frmSyncAllStats).Single
         Assert.False(oStats.Visible)
         Assert.Equal({"KW2>1st", "KW2>2nd", "KW2>3rd"}, Ctl(Of ListBox)(oStats, "ListBox1").Items.Cast(Of String).Select(Function(t) t.Split({">"c}, 2)(1).Trim).ToArray)
     End Sub
@@ -708,7 +587,7 @@ Public Class CabinetAdminJobsTests
                      Ctl(Of RadioButton)(F, "Door_Enable_Rad").Checked = True
                      Click(F, "UpdateDoorSensorCmd")
                      ' The cabinet has taken the change and stops before the status poll.
-                     Process.Start("kill", "-STOP " & oCabinet.Id).WaitForExit()
+                     oCabinet.Halt()
                  End Sub)
         Run(SCM_ControlMgr.KW_FunctionType.SETUP)
         Assert.Equal({Text("0956")}, oDialogs.Messages)

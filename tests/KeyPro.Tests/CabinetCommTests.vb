@@ -1,31 +1,20 @@
-Imports System.IO
-Imports System.Linq
-Imports System.Net
-Imports System.Net.Sockets
 Imports System.Threading
 Imports KeyPro
 
 ''' <summary>
-''' SCM, KeyPro's communicator, against the KeyWatcher stand-in (stubs/KeyWatcher, its listener hosted
-''' on a thread here) over LAN on a free port of 127.0.0.1.
+''' SCM, KeyPro's communicator, against the KeyWatcher stand-in (stubs/KeyWatcher) over LAN on a free
+''' port of 127.0.0.1.
 ''' </summary>
 Public Class CabinetCommTests
-    Private Shared ReadOnly mPort As Integer = StartCabinet()
+    Implements IDisposable
+
+    Private ReadOnly oCabinet As New CabinetProcess("serial 654321", "user 7 1234 1 Ann Smith", "key 1 Van 1 1")
     Private mStats As New List(Of SCM.ConnStats)
     Private mTimeOuts As Integer
 
-    Private Shared Function StartCabinet() As Integer
-        Dim L As New TcpListener(IPAddress.Loopback, 0)
-        L.Start()
-        Dim Port As Integer = CType(L.LocalEndpoint, IPEndPoint).Port
-        L.Stop()
-        Dim DataFile As String = Path.GetTempFileName()
-        File.WriteAllLines(DataFile, {"serial 654321", "user 7 1234 1 Ann Smith", "key 1 Van 1 1"})
-        Dim T As New Thread(Sub() KeyWatcher.Cabinet.Main(New String() {CStr(Port), DataFile}))
-        T.IsBackground = True
-        T.Start()
-        Return Port
-    End Function
+    Public Sub Dispose() Implements IDisposable.Dispose
+        oCabinet.Dispose()
+    End Sub
 
     ''' <summary>A communicator connected to the stand-in as the cabinet with the given serial number.</summary>
     Private Function Connect(ByVal Serial As String) As SCM
@@ -36,12 +25,8 @@ Public Class CabinetCommTests
         KW.mSerial = Serial
         KW.mConnectionType = KWConnectionModeType.LAN
         KW.mIpAddress = "127.0.0.1"
-        KW.mIPRemotePort = mPort
-        Dim Until As Date = Now.AddSeconds(5)
-        Do Until oSCM.ConnectKW(KW, New KeyProParams) <> 0
-            Assert.True(Now < Until, "no stand-in on port " & mPort)
-            Thread.Sleep(50)
-        Loop
+        KW.mIPRemotePort = oCabinet.Port
+        Assert.Equal(1, oSCM.ConnectKW(KW, New KeyProParams))
         Return oSCM
     End Function
 

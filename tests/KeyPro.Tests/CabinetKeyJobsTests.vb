@@ -1,144 +1,23 @@
-Imports System.Diagnostics
-Imports System.Net
-Imports System.Net.Sockets
-Imports System.Reflection
-Imports System.Threading
 Imports KeyPro
 Imports KS = MelvaRen.MelvaRen.KPKeyStatus
 
 ''' <summary>
-''' The KeyWatcher stand-in (stubs/KeyWatcher) run as its own process on a free port of 127.0.0.1
-''' with the given data file lines, and asked about its state over the protocol. Log holds the lines
-''' it writes: each command it answered with the reply's command and first bytes ("FD LOGOFF(0) -> 4 [0]").
-''' </summary>
-Public Class CabinetProcess
-    Implements IDisposable
-
-    Public ReadOnly Port As Integer
-    Public ReadOnly Serial As String
-    Private ReadOnly Log As New List(Of String)
-    Private ReadOnly oProc As Process
-    Private ReadOnly sDataFile As String = IO.Path.GetTempFileName()
-
-    Public Sub New(ByVal ParamArray sLines() As String)
-        Dim L As New TcpListener(IPAddress.Loopback, 0)
-        L.Start()
-        Port = CType(L.LocalEndpoint, IPEndPoint).Port
-        L.Stop()
-        Serial = sLines.First(Function(s) s.StartsWith("serial ")).Substring(7)
-        IO.File.WriteAllLines(sDataFile, sLines)
-        Dim sExe As String = IO.Path.Combine(IO.Path.GetDirectoryName(GetType(CabinetProcess).Assembly.Location), "KeyWatcher.exe")
-        oProc = Process.Start(New ProcessStartInfo(Process.GetCurrentProcess().MainModule.FileName, """" & sExe & """ " & Port & " """ & sDataFile & """") With
-                              {.UseShellExecute = False, .RedirectStandardOutput = True})
-        Dim oListening As New ManualResetEvent(False)
-        AddHandler oProc.OutputDataReceived, Sub(o, e)
-                                                 If e.Data Is Nothing Then Return
-                                                 SyncLock Log
-                                                     Log.Add(e.Data)
-                                                 End SyncLock
-                                                 If e.Data.Contains("listening") Then oListening.Set()
-                                             End Sub
-        oProc.BeginOutputReadLine()
-        Assert.True(oListening.WaitOne(10000), "the stand-in did not start")
-    End Sub
-
-    ''' <summary>The commands it answered (the log's lines with " -> ").</summary>
-    Public Function Commands() As String()
-        SyncLock Log
-            Return Log.Where(Function(l) l.Contains(" -> ")).ToArray
-        End SyncLock
-    End Function
-
-    ''' <summary>The cabinet stops answering.</summary>
-    Public Sub Halt()
-        If Not oProc.HasExited Then oProc.Kill()
-        oProc.WaitForExit()
-    End Sub
-
-    ''' <summary>Back-door replies to the requests, in one session.</summary>
-    Private Function Ask(ByVal oRequests As IEnumerable(Of KWMsg)) As List(Of KWMsg)
-        Dim oSCM As New SCM
-        Dim oReplies As New List(Of KWMsg)
-        Assert.NotEqual(0, oSCM.ConnectKW(New KWParams With {.mSerial = Serial, .mConnectionType = KWConnectionModeType.LAN, .mIpAddress = "127.0.0.1", .mIPRemotePort = Port}, New KeyProParams))
-        oSCM.BackDoor_LogOn()
-        For Each oMsg As KWMsg In {Nothing}.Concat(oRequests)
-            If oMsg IsNot Nothing Then oSCM.Send_KW_Msg(oMsg, True)
-            Dim Until As Date = Now.AddSeconds(5)
-            Do Until oSCM.mValidMsgFlag Or Now > Until
-                Thread.Sleep(2)
-            Loop
-            Assert.True(oSCM.mValidMsgFlag, "no reply from the stand-in")
-            oSCM.mValidMsgFlag = False
-            oReplies.Add(oSCM.mRx_Msg)
-        Next
-        oSCM.Disconnect()
-        Return oReplies.Skip(1).ToList
-    End Function
-
-    Private Shared Function Msg(ByVal eCmd As KWMsg.Cmds, ByVal ParamArray yData() As Byte) As KWMsg
-        Dim oMsg As New KWMsg With {.mCommand = eCmd, .mMsgSize = yData.Length}
-        For i As Integer = 0 To yData.Length - 1
-            oMsg(i) = yData(i)
-        Next
-        Return oMsg
-    End Function
-
-    ''' <summary>The keys out of the cabinet and who took each (the live in-use list).</summary>
-    Public Function KeysOut() As Dictionary(Of Integer, Integer)
-        Dim oOut As New Dictionary(Of Integer, Integer)
-        Dim oReplies As List(Of KWMsg) = Ask({Msg(KWMsg.Cmds.AUX_LIVE_KEY_START)}.Concat(Enumerable.Range(0, 5).Select(Function(i) Msg(KWMsg.Cmds.AUX_KEY_KEY_IN_USE_GET))))
-        For Each oReply As KWMsg In oReplies.Skip(1).TakeWhile(Function(r) r(0) = 0)
-            For i As Integer = 0 To oReply(1) - 1
-                oOut(oReply(4 + 21 * i) * 256 + oReply(5 + 21 * i)) = oReply(11 + 21 * i) * 256 + oReply(12 + 21 * i)
-            Next
-        Next
-        Return oOut
-    End Function
-
-    ''' <summary>The cabinet's transaction log: event code, user, key and note ID of each record.</summary>
-    Public Function Transactions() As List(Of Integer())
-        Dim iSN As Long = CLng(Serial)
-        Dim oReplies As List(Of KWMsg) = Ask({Msg(KWMsg.Cmds.AUX_REQ_TRANSACTION_DL_START, CByte(iSN >> 24), CByte((iSN >> 16) And 255), CByte((iSN >> 8) And 255), CByte(iSN And 255))}.Concat(Enumerable.Range(0, 40).Select(Function(i) Msg(KWMsg.Cmds.AUX_GET_TRANSACTION))))
-        Return oReplies.Skip(1).TakeWhile(Function(r) r(0) = 0).Select(Function(r) New Integer() {r(1), r(10) * 256 + r(11), r(12) * 256 + r(13), r(14) * 256 + r(15)}).ToList
-    End Function
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        Halt()
-        IO.File.Delete(sDataFile)
-    End Sub
-End Class
-
-''' <summary>
 ''' A cabinet job as a user works it: the main window's KeyWatcher Functions window (frmKW_Functions,
-''' joined to SCM_ControlMgr by frmMain) on cabinet KW1, configured for LAN at 127.0.0.1 and the
-''' stand-in's port, with a fresh copy of the template database. The user's steps are taken when the
-''' program waits for input (Application.Idle, in whatever modal loop is running); message boxes are
-''' answered OK and their texts kept.
+''' joined to SCM_ControlMgr by frmMain) on cabinet KW1, pointed at a KeyWatcher stand-in, with a
+''' fresh copy of the template database; the user's steps and message boxes as DialogAnswerer takes them.
 ''' </summary>
 Public Class KeyJob
-    Implements IDisposable
+    Inherits DialogAnswerer
 
     Public ReadOnly Cabinet As CabinetProcess
     Public ReadOnly DB As New KW_DB_Mgr
     Public ReadOnly Main As New frmMain
-    Public ReadOnly Messages As New List(Of String)
     Public ReadOnly Functions As New frmKW_Functions
-    Private ReadOnly oSteps As New Queue(Of Func(Of Action))
-    Private ReadOnly oSeen As New HashSet(Of Form)
-    Private oLoop As ApplicationContext
-    Private ReadOnly oPoster As New Control
-    Private WithEvents oTimer As New Windows.Forms.Timer With {.Interval = 20}
-    Private mDone As Integer
-    Private mUntil As Date
-    Private mError As Exception
+    Private mDone As Boolean
 
     Public Sub New(ByVal oFix As DatabaseWindowFixture, ByVal oSeed As Action(Of KW_DB_Mgr), ByVal ParamArray sCabinet() As String)
         Cabinet = New CabinetProcess(sCabinet)
-        Dim oKpi As New IniMgr(IO.Path.Combine(oFix.ConfigPath, "KW1.kpi"))
-        oKpi.SetKeyValue("KW_Info", "KW_SN", Cabinet.Serial)
-        oKpi.SetKeyValue("KW_Info", "ConnectType", CStr(CInt(KWConnectionModeType.LAN)))
-        oKpi.SetKeyValue("LAN", "IPAdr", "127.0.0.1")
-        oKpi.SetKeyValue("LAN", "RemotePort", CStr(Cabinet.Port))
+        Cabinet.PointAt(IO.Path.Combine(oFix.ConfigPath, "KW1.kpi"))
         IO.File.Copy(IO.Path.Combine(IO.Path.GetDirectoryName(GetType(frmMain).Assembly.Location), "TemplateDB.mdb"), IO.Path.Combine(oFix.ConfigPath, "KW1.mdb"), True)
         DB.init(oFix.ConfigPath)
         Assert.True(DB.DBini("KW1"))
@@ -146,26 +25,9 @@ Public Class KeyJob
         ' As frmMain's KeyPro_Init and KWFunctions_Cmd_Click do.
         Main.oSCM_Control_Mgr = New SCM_ControlMgr
         Main.oSCM_Control_Mgr.Init(DB, False, KeyProParams.KW_Flavor.KW)
-        AddHandler Main.oSCM_Control_Mgr.KWFunctionComplete, Sub(f) Interlocked.Exchange(mDone, 1)
+        AddHandler Main.oSCM_Control_Mgr.KWFunctionComplete, Sub(f) mDone = True
         Main.frmKWFunctions = Functions
         Functions.Init("KW1", Nothing)
-        oPoster.Handle.ToInt32()
-        AddHandler Application.Idle, AddressOf OnIdle
-    End Sub
-
-    ''' <summary>The next step of the user: it gives its action once it can act.</summary>
-    Public Sub Then_(ByVal fStep As Func(Of Action))
-        oSteps.Enqueue(fStep)
-    End Sub
-
-    ''' <summary>A step on the next visible window of type T not met before.</summary>
-    Public Sub OnForm(Of T As Form)(ByVal aAct As Action(Of T))
-        Then_(Function()
-                  Dim oForm As T = Application.OpenForms.OfType(Of T).FirstOrDefault(Function(f) f.Visible And Not oSeen.Contains(f))
-                  If oForm Is Nothing Then Return Nothing
-                  oSeen.Add(oForm)
-                  Return Sub() aAct(oForm)
-              End Function)
     End Sub
 
     ''' <summary>The user logs on at the cabinet logon window.</summary>
@@ -177,89 +39,27 @@ Public Class KeyJob
                             End Sub)
     End Sub
 
-    ''' <summary>
-    ''' Clicks a button of the KeyWatcher Functions window, then works the queued steps until the job
-    ''' ends (KWFunctionComplete), no window is modal and every step is taken.
-    ''' </summary>
-    Public Sub Run(ByVal sButton As String, Optional ByVal iSeconds As Integer = 20)
-        Dim oUser As List(Of Func(Of Action)) = oSteps.ToList
-        oSteps.Clear()
-        Then_(Function() Sub() Ctl(Of Button)(Functions, sButton).PerformClick())
-        oUser.ForEach(AddressOf oSteps.Enqueue)
-        mUntil = Now.AddSeconds(iSeconds)
-        mDone = 0
-        oLoop = New ApplicationContext
-        oTimer.Start()
-        Application.Run(oLoop)
-        oTimer.Stop()
-        If mError IsNot Nothing Then Throw New Exception("a step failed; the cabinet answered: " & String.Join(" | ", Cabinet.Commands()), mError)
-        Assert.True(mDone = 1, "the job did not end; steps left: " & oSteps.Count & "; messages: " & String.Join(" | ", Messages))
-        Assert.Empty(oSteps)
+    ''' <summary>Clicks a button of the KeyWatcher Functions window and works the queued steps until the job ends.</summary>
+    Public Overloads Sub Run(ByVal sButton As String)
+        mDone = False
+        Run(Sub() Ctl(Of Button)(Functions, sButton).PerformClick(), Function() mDone)
         Assert.False(Main.oSCM_Control_Mgr.mActiveFunctionFlag)
         ' The job's windows are gone and the KeyWatcher Functions window takes input again.
         Assert.Empty(Application.OpenForms.Cast(Of Form).Where(Function(f) f IsNot Functions))
         Assert.True(Functions.Enabled)
     End Sub
 
-    Private Sub OnIdle(ByVal sender As Object, ByVal e As EventArgs)
-        For Each oForm As Form In Application.OpenForms.Cast(Of Form).ToList()
-            If oForm.GetType().Name = "MessageBoxForm" AndAlso oForm.Visible AndAlso oSeen.Add(oForm) Then
-                Messages.Add(CStr(oForm.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(oForm)))
-                oForm.DialogResult = DialogResult.OK
-                ' Mono's message box is never disposed: its finalizer would detach it from its owner
-                ' (the logon window) once both are garbage and crash the test run, so it is detached now.
-                oForm.Owner = Nothing
-            End If
-        Next
-        If oSteps.Count = 0 Or mError IsNot Nothing Then Return
-        Try
-            Dim aAct As Action = oSteps.Peek()()
-            ' Posted, not run here: it may open a modal loop, in which the user acts on.
-            If aAct IsNot Nothing Then
-                oSteps.Dequeue()
-                oPoster.BeginInvoke(Sub()
-                                        Try
-                                            aAct()
-                                        Catch ex As Exception
-                                            mError = ex
-                                        End Try
-                                    End Sub)
-            End If
-        Catch ex As Exception
-            mError = ex
-        End Try
-    End Sub
-
-    Private Sub oTimer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles oTimer.Tick
-        Dim bModal As Boolean = Application.OpenForms.Cast(Of Form).Any(Function(f) f.Modal)
-        If (mDone = 1 Or mError IsNot Nothing) And Not bModal Then oLoop.ExitThread()
-        If Now > mUntil Then
-            ' Stuck: every window is closed, so the modal loops on the stack end.
-            mUntil = Date.MaxValue
-            mError = If(mError, New TimeoutException("steps left: " & oSteps.Count & "; messages: " & String.Join(" | ", Messages)))
-            CloseAll()
-        End If
-    End Sub
-
-    Private Shared Sub CloseAll()
-        For Each oForm As Form In Application.OpenForms.Cast(Of Form).ToList()
-            Dim oFlag As FieldInfo = oForm.GetType().GetField("mParentShutdownRequest")
-            If oFlag IsNot Nothing Then oFlag.SetValue(oForm, True)
-            oForm.Close()
-        Next
-    End Sub
-
     Public Shared Function Ctl(Of T)(ByVal oOwner As Object, ByVal sName As String) As T
         Return DbWindow.Ctl(Of T)(oOwner, sName)
     End Function
 
-    Public Sub Dispose() Implements IDisposable.Dispose
-        RemoveHandler Application.Idle, AddressOf OnIdle
-        oTimer.Dispose()
-        CloseAll()
-        Application.DoEvents()
-        DB.cnnClose()
-        Cabinet.Dispose()
+    Public Overrides Sub Dispose()
+        Try
+            MyBase.Dispose()
+        Finally
+            DB.cnnClose()
+            Cabinet.Dispose()
+        End Try
     End Sub
 End Class
 
@@ -498,11 +298,6 @@ Public Class CabinetKeyJobsTests
             Assert.Empty(j.Messages)
         End Using
     End Sub
-
-    ''' <summary>The message a job's end shows, from the string table.</summary>
-    Private Shared Function Text(ByVal sID As String) As String
-        Return New Resources.ResourceManager("KeyPro.KeyPro", GetType(frmMain).Assembly).GetString(sID)
-    End Function
 
     <Fact>
     Public Sub WrongLogon_EachJobEndsWithInvalidLogon()

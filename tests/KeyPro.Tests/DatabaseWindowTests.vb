@@ -51,51 +51,6 @@ Public Class DatabaseWindowFixture
 End Class
 
 ''' <summary>
-''' Answers the modal windows the program opens (message boxes and other dialogs) from a timer on
-''' the test's own thread, the thread whose message loop the modal window runs.
-''' </summary>
-Public Class DialogAnswerer
-    Implements IDisposable
-
-    ''' <summary>Texts of the message boxes shown, in order.</summary>
-    Public ReadOnly Messages As New List(Of String)
-    ''' <summary>Answers for the next message boxes; Yes when none is queued.</summary>
-    Public ReadOnly Answers As New Queue(Of DialogResult)
-    ''' <summary>Called for any other modal window; it must close it.</summary>
-    Public OnDialog As Action(Of Form)
-    Private ReadOnly oSeen As New HashSet(Of Form)
-    Private WithEvents oTimer As New Windows.Forms.Timer With {.Interval = 20}
-
-    Public Sub New()
-        oTimer.Start()
-    End Sub
-
-    Private Sub oTimer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles oTimer.Tick
-        For Each oForm As Form In Application.OpenForms.Cast(Of Form).ToList()
-            If Not oForm.Modal OrElse Not oForm.Visible OrElse oSeen.Contains(oForm) Then Continue For
-            oSeen.Add(oForm)
-            If oForm.GetType().Name = "MessageBoxForm" Then
-                Messages.Add(CStr(oForm.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(oForm)))
-                oForm.DialogResult = If(Answers.Count > 0, Answers.Dequeue(), DialogResult.Yes)
-            ElseIf OnDialog IsNot Nothing Then
-                OnDialog(oForm)
-            End If
-        Next
-    End Sub
-
-    ''' <summary>
-    ''' The dialogs answered are disposed too: Mono lets a form left to the finalizer lay out its
-    ''' owner (or owned form), whose font may be finalized already, and that ends the process.
-    ''' </summary>
-    Public Sub Dispose() Implements IDisposable.Dispose
-        oTimer.Dispose()
-        For Each oForm As Form In oSeen
-            oForm.Dispose()
-        Next
-    End Sub
-End Class
-
-''' <summary>
 ''' The database window as frmMain opens it (KW_DB_Mgr.init on the cabinet folder, frmMainDB.Init
 ''' with the cabinet's name) on fresh copies of TemplateDB.mdb for KW1 and KW2.
 ''' </summary>
@@ -331,15 +286,17 @@ Public Class DatabaseWindowTests
     <Fact>
     Public Sub Users_SavedAndDeletedOnSeveralCabinets()
         Using w As New DbWindow(oFix)
-            ' The cabinet selector: every cabinet ticked, then OK.
-            w.Dialogs.OnDialog = Sub(oDialog)
-                                     Dim oList As ListView = DbWindow.Ctl(Of ListView)(oDialog, "lvwDatabaseName")
-                                     Assert.Equal({"KW1", "KW2"}, oList.Items.Cast(Of ListViewItem).Select(Function(i) i.Text).OrderBy(Function(t) t).ToArray())
-                                     For Each oItem As ListViewItem In oList.Items
-                                         oItem.Checked = True
-                                     Next
-                                     DbWindow.ClickOn(oDialog, "OK_Cmd")
-                                 End Sub
+            ' The cabinet selector, for the save and the delete: every cabinet ticked, then OK.
+            For n As Integer = 1 To 2
+                w.Dialogs.OnForm(Of frmMultipleKWSelector)(Sub(oDialog)
+                                                               Dim oList As ListView = DbWindow.Ctl(Of ListView)(oDialog, "lvwDatabaseName")
+                                                               Assert.Equal({"KW1", "KW2"}, oList.Items.Cast(Of ListViewItem).Select(Function(i) i.Text).OrderBy(Function(t) t).ToArray())
+                                                               For Each oItem As ListViewItem In oList.Items
+                                                                   oItem.Checked = True
+                                                               Next
+                                                               DbWindow.ClickOn(oDialog, "OK_Cmd")
+                                                           End Sub)
+            Next
             w.Click("CmdAdd")
             Dim u As frmDBUserInt = DbWindow.Open(Of frmDBUserInt)()
             DbWindow.Txt(u, "txtFName").Text = "Both"
@@ -703,14 +660,9 @@ Public Class DatabaseWindowTests
             ' Returned 14:50, less than 30 minutes before the next booking goes out.
             Reserve(w, dDay.AddHours(11), dDay.AddHours(14).AddMinutes(50))
             Assert.Equal(3, w.Rows("SELECT * FROM Reservations").Count)
-            Assert.Equal(ModPublicString("3734"), w.Dialogs.Messages.Last())
+            Assert.Equal(Text("3734").TrimEnd(), w.Dialogs.Messages.Last())
         End Using
     End Sub
-
-    ''' <summary>A user text from the program's string table, as gf_Get_GlobalString gives it.</summary>
-    Private Shared Function ModPublicString(ByVal sTag As String) As String
-        Return New Resources.ResourceManager("KeyPro.KeyPro", GetType(frmMainDB).Assembly).GetString(sTag).TrimEnd()
-    End Function
 
     ''' <summary>
     ''' Types the path into the open-file dialog's "File name:" box and presses Open.
@@ -731,7 +683,7 @@ Public Class DatabaseWindowTests
             "13,Ivy,Import,,9,,,,,,,,,,",
             "x,not,a user"})
         Using w As New DbWindow(oFix, Sub(oDB) SeedUser(oDB, 13, "Old"))
-            w.Dialogs.OnDialog = Sub(oDialog) ChooseFile(oDialog, sFile)
+            w.Dialogs.OnForm(Of Form)(Sub(oDialog) ChooseFile(oDialog, sFile))
             w.Ctl(Of MenuItem)("MenuImport").PerformClick()
             Dim oRow As DataRow = w.Rows("SELECT * FROM Users_Mod WHERE UserID=12")(0)
             Assert.Equal({"Ian", "Import"}, {oRow("UserFName"), oRow("UserLName")})
@@ -757,7 +709,7 @@ Public Class DatabaseWindowTests
                                                   .mBiometricAccessFlag = True, .mBiometric_PC_AccessFlag = True, .mUserStartDate = #1/1/1900#, .mUserEndDate = #1/1/1900#}, True)
                                           Next
                                       End Sub)
-            w.Dialogs.OnDialog = Sub(oDialog) ChooseFile(oDialog, sFile)
+            w.Dialogs.OnForm(Of Form)(Sub(oDialog) ChooseFile(oDialog, sFile))
             w.Ctl(Of MenuItem)("MenuItem3").PerformClick()
             Dim f As KPImportMain = DbWindow.Open(Of KPImportMain)()
             DbWindow.Ctl(Of ListBox)(f, "KW_Combo").SelectedItem = "KW1"

@@ -1,6 +1,4 @@
 Imports System.IO
-Imports System.Net
-Imports System.Net.Sockets
 Imports System.Threading
 Imports KeyPro
 
@@ -130,62 +128,31 @@ Public Class FingerprintTests
     ''' Remove Keys on cabinet KW1 (the KeyWatcher stand-in, serial 1234, knowing user 12 with PIN
     ''' 1234): the logon window asks only for the user ID and the finger on the reader decides.
     ''' </summary>
-    <Fact(Skip:="Passes alone; in a full run it fails about one time in two (order-dependent state not yet found)")>
+    <Fact>
     Public Sub CabinetFunction_FingerprintLogon_AcceptedAndRefused()
-        Using w As New DbWindow(oFix, AddressOf SeedUser)
+        Using w As New DbWindow(oFix, AddressOf SeedUser), oCabinet As New CabinetProcess("serial 1234", "user 12 1234 1 Alice Smith", "key 1 Van 1 1")
             AddTemplate(OpenBiometrics(w), 6, "alice right index")
-            Dim L As New TcpListener(IPAddress.Loopback, 0)
-            L.Start()
-            Dim iPort As Integer = CType(L.LocalEndpoint, IPEndPoint).Port
-            L.Stop()
-            Dim sData As String = Path.GetTempFileName()
-            File.WriteAllLines(sData, {"serial 1234", "user 12 1234 1 Alice Smith", "key 1 Van 1 1"})
-            Dim T As New Thread(Sub() KeyWatcher.Cabinet.Main(New String() {CStr(iPort), sData}))
-            T.IsBackground = True
-            T.Start()
-            Dim oKpi As New IniMgr(Path.Combine(oFix.ConfigPath, "KW1.kpi"))
-            oKpi.SetKeyValue("KW_Info", "ConnectType", "2")
-            oKpi.SetKeyValue("LAN", "IPAdr", "127.0.0.1")
-            oKpi.SetKeyValue("LAN", "RemotePort", CStr(iPort))
+            oCabinet.PointAt(Path.Combine(oFix.ConfigPath, "KW1.kpi"))
             Dim oCtl As New SCM_ControlMgr
             oCtl.Init(w.DB, True, KeyProParams.KW_Flavor.KW)
-            Dim oLogons As New List(Of Form)
-            w.Dialogs.OnDialog = Sub(oForm As Form)
-                                     Assert.False(DbWindow.Txt(oForm, "UPIN_txt").Visible)
-                                     oLogons.Add(oForm)
-                                     DbWindow.Txt(oForm, "UID_txt").Text = "12"
-                                     ' Clicked after this tick, so the answerer also answers the message boxes the logon shows.
-                                     oForm.BeginInvoke(Sub() DbWindow.ClickOn(oForm, "OK_Cmd"))
-                                 End Sub
-            Dim sInvalid As String = CStr(GetType(CFP_Mgr).Assembly.GetType("KeyPro.modPublic").GetMethod("gf_Get_GlobalString").Invoke(Nothing, {"0957"}))
+            Dim aLogon As Action(Of frmLogin) = Sub(f)
+                                                    Assert.False(DbWindow.Txt(f, "UPIN_txt").Visible)
+                                                    DbWindow.Txt(f, "UID_txt").Text = "12"
+                                                    DbWindow.ClickOn(f, "OK_Cmd")
+                                                End Sub
+            Dim aStart As Action = Sub() oCtl.SCM_FunctionStart("KW1", SCM_ControlMgr.KW_FunctionType.REMOVE_KEY)
 
             PlaceFinger("bob right index")
-            oCtl.SCM_FunctionStart("KW1", SCM_ControlMgr.KW_FunctionType.REMOVE_KEY)
-            WaitFor(Function() w.Dialogs.Messages.Contains(sInvalid))
-            Assert.Empty(Application.OpenForms.OfType(Of frmRemoveReturnKeyMain))
+            w.Dialogs.OnForm(aLogon)
+            w.Dialogs.Run(aStart, Function() Not oCtl.mActiveFunctionFlag)
+            Assert.Equal({Text("0957")}, w.Dialogs.Messages)
 
-            ' The logon window stays open under the Remove Key window; cancelling that ends the function.
+            ' The Remove Key window opens; cancelling it ends the function.
             PlaceFinger("alice right index")
-            WaitFor(Function() Not oCtl.mActiveFunctionFlag)
-            Dim bRemoveKeyShown As Boolean = False
-            Dim oTimer As New Windows.Forms.Timer With {.Interval = 50}
-            AddHandler oTimer.Tick, Sub()
-                                        Dim oRemove As frmRemoveReturnKeyMain = Application.OpenForms.OfType(Of frmRemoveReturnKeyMain).FirstOrDefault()
-                                        If oRemove Is Nothing OrElse Not oRemove.Visible Then Return
-                                        oTimer.Stop()
-                                        bRemoveKeyShown = True
-                                        oRemove.BeginInvoke(Sub() DbWindow.ClickOn(oRemove, "Cancel_Cmd"))
-                                    End Sub
-            oTimer.Start()
-            oCtl.SCM_FunctionStart("KW1", SCM_ControlMgr.KW_FunctionType.REMOVE_KEY)
-            WaitFor(Function() Not oCtl.mActiveFunctionFlag)
-            oTimer.Dispose()
-            Assert.True(bRemoveKeyShown)
-            Assert.Equal(2, oLogons.Count)
-            Assert.Equal({sInvalid}, w.Dialogs.Messages)
-            ' The closed logon windows own the message box; disposed here, not finalized at exit.
-            oLogons.ForEach(Sub(oForm) oForm.Dispose())
-            File.Delete(sData)
+            w.Dialogs.OnForm(aLogon)
+            w.Dialogs.OnForm(Of frmRemoveReturnKeyMain)(Sub(f) DbWindow.ClickOn(f, "Cancel_Cmd"))
+            w.Dialogs.Run(aStart, Function() Not oCtl.mActiveFunctionFlag)
+            Assert.Single(w.Dialogs.Messages)
         End Using
     End Sub
 

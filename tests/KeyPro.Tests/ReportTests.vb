@@ -1,3 +1,4 @@
+Imports System.Text.RegularExpressions
 Imports KeyPro
 
 ''' <summary>
@@ -19,17 +20,9 @@ Public Class ReportTests
 
     Private Shared ReadOnly mDay As Date = #3/4/2025#
     Private mFolder As String
-    Private ReadOnly mMessages As New List(Of String)
-    Private ReadOnly mAnswers As New Queue(Of Action(Of Form))
-    Private ReadOnly mSeen As New Dictionary(Of Form, Date)
-    Private WithEvents mDialogTimer As New Timer With {.Interval = 50}
-
-    Public Sub New()
-        mDialogTimer.Start()
-    End Sub
+    Private ReadOnly oDialogs As New DialogAnswerer
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        mDialogTimer.Stop()
         Environment.CurrentDirectory = Application.StartupPath
         For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray()
             f.Dispose()
@@ -38,37 +31,7 @@ Public Class ReportTests
             IO.Directory.Delete(mFolder, True)
         Catch
         End Try
-    End Sub
-
-    ''' <summary>
-    ''' Answers each modal window the program opens: with the next queued answer, else (a message
-    ''' box) with its default button, noting the message text.
-    ''' </summary>
-    Private Sub mDialogTimer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles mDialogTimer.Tick
-        For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray()
-            If f.Modal AndAlso f.Visible Then
-                If f.GetType().Name = "MessageBoxForm" Then
-                    mMessages.Add(CStr(f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f)))
-                    f.Close()
-                ElseIf Not mSeen.ContainsKey(f) OrElse (Now - mSeen(f)).TotalMilliseconds < 700 Then
-                    ' A file dialog lists its folder on a thread of its own: each answer waits for it.
-                    If Not mSeen.ContainsKey(f) Then mSeen(f) = Now
-                ElseIf mAnswers.Count > 0 Then
-                    ' Answered after this tick, so that a message box the answer brings up is answered too.
-                    Dim aAnswer As Action(Of Form) = mAnswers.Dequeue()
-                    mSeen(f) = Now
-                    f.BeginInvoke(New Action(Sub()
-                                                 Try
-                                                     aAnswer(f)
-                                                 Catch ex As Exception
-                                                     Console.WriteLine("ANSWER " & ex.ToString())
-                                                 End Try
-                                             End Sub))
-                Else
-                    f.DialogResult = DialogResult.Cancel
-                End If
-            End If
-        Next
+        oDialogs.Dispose()
     End Sub
 
 #Region "A cabinet with known rows"
@@ -199,7 +162,7 @@ Public Class ReportTests
         For Each s As String In aRadios
             Ctl(Of RadioButton)(frm, s).Checked = True
         Next
-        mMessages.Clear()
+        oDialogs.Messages.Clear()
         Ctl(Of Button)(frm, "ButRptRun").PerformClick()
         Return Ctl(Of RichTextBox)(Viewer(), "rtfReport").Text
     End Function
@@ -213,7 +176,7 @@ Public Class ReportTests
 
     ''' <summary>The transaction lines of a report: those starting with their date and time.</summary>
     Private Shared Function Rows(ByVal sText As String) As Integer
-        Return Text.RegularExpressions.Regex.Matches(sText, "^\d\d/\d\d/\d{4} \d\d:\d\d\|", Text.RegularExpressions.RegexOptions.Multiline).Count
+        Return Regex.Matches(sText, "^\d\d/\d\d/\d{4} \d\d:\d\d\|", RegexOptions.Multiline).Count
     End Function
 
 #End Region
@@ -248,7 +211,7 @@ Public Class ReportTests
         s = Run(frm, 1, "RadRInconKey")
         Assert.Contains("Front door", s)
         Assert.DoesNotContain("Van", s)
-        Assert.Empty(mMessages)
+        Assert.Empty(oDialogs.Messages)
     End Sub
 
     <Fact>
@@ -285,7 +248,7 @@ Public Class ReportTests
         Assert.Contains("Tyres", s)
         Assert.Contains("Fuel", s)
         Assert.DoesNotContain("Oil", s)
-        Assert.Empty(mMessages)
+        Assert.Empty(oDialogs.Messages)
     End Sub
 
     <Fact>
@@ -330,7 +293,7 @@ Public Class ReportTests
         Assert.Matches("Lobby +0005 Front door +Ring A", s)
         s = Run(frm, 4, "RadBtnDBKeyReserv")
         Assert.Matches("Safe.*Lee", s)
-        Assert.Empty(mMessages)
+        Assert.Empty(oDialogs.Messages)
     End Sub
 
     <Fact>
@@ -412,7 +375,7 @@ Public Class ReportTests
         s = Run(frm, 2)
         Assert.Contains("03/04/2025 09:00", s)
         Assert.DoesNotContain("03/04/2025 11:00", s)
-        Assert.Empty(mMessages)
+        Assert.Empty(oDialogs.Messages)
     End Sub
 
 #Region "The report viewer"
@@ -423,21 +386,24 @@ Public Class ReportTests
     End Sub
 
     ''' <summary>
-    ''' Answers for the save dialog: its home folder first (the folder it remembers from an earlier
-    ''' use may be gone), then the file type and full name, then Save.
+    ''' Answers the save dialog: its home folder first (the folder it remembers from an earlier use
+    ''' may be gone), then the file type and full name, then Save. The dialog lists a folder on a
+    ''' thread of its own: each answer waits for it.
     ''' </summary>
     Private Sub SaveAs(ByVal sPath As String, ByVal iType As Integer)
-        mAnswers.Enqueue(Sub(f As Form)
-                             Dim oHome As Control = f.Controls.Cast(Of Control).SelectMany(Function(c) c.Controls.Cast(Of Control)).First(Function(c) c.Text = "Personal")
-                             oHome.GetType().GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(oHome, {EventArgs.Empty})
-                         End Sub)
-        mAnswers.Enqueue(Sub(f As Form)
-                             Dim aCombos() As ComboBox = f.Controls.OfType(Of ComboBox)().Where(Function(c) c.GetType() Is GetType(ComboBox)).ToArray()
-                             Dim cbType As ComboBox = aCombos.First(Function(c) c.Items.Count > 0 AndAlso CStr(c.Items(0)).StartsWith("TEXT"))
-                             cbType.SelectedIndex = iType
-                             aCombos.First(Function(c) c IsNot cbType).Text = sPath
-                             f.Controls.OfType(Of Button)().First(Function(b) b.Text = "Save").PerformClick()
-                         End Sub)
+        oDialogs.OnForm(Of Form)(Sub(f)
+                                     Dim oHome As Control = f.Controls.Cast(Of Control).SelectMany(Function(c) c.Controls.Cast(Of Control)).First(Function(c) c.Text = "Personal")
+                                     oHome.GetType().GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(oHome, {EventArgs.Empty})
+                                     Dim dListed As Date = Now.AddMilliseconds(700)
+                                     Do While Now < dListed
+                                         Application.DoEvents()
+                                     Loop
+                                     Dim aCombos() As ComboBox = f.Controls.OfType(Of ComboBox)().Where(Function(c) c.GetType() Is GetType(ComboBox)).ToArray()
+                                     Dim cbType As ComboBox = aCombos.First(Function(c) c.Items.Count > 0 AndAlso CStr(c.Items(0)).StartsWith("TEXT"))
+                                     cbType.SelectedIndex = iType
+                                     aCombos.First(Function(c) c IsNot cbType).Text = sPath
+                                     f.Controls.OfType(Of Button)().First(Function(b) b.Text = "Save").PerformClick()
+                                 End Sub, 700)
     End Sub
 
     <Fact>
@@ -513,7 +479,7 @@ Public Class ReportTests
         Dim aTexts As New List(Of String)
         For i As Integer = 1 To 2
             Dim aBefore() As String = Pdfs()
-            mAnswers.Enqueue(Sub(f As Form) f.DialogResult = DialogResult.OK)
+            oDialogs.OnForm(Of Form)(Sub(f) f.DialogResult = DialogResult.OK)
             Toolbar(2)
             aTexts.Add(PdfText(aBefore))
         Next
@@ -577,63 +543,13 @@ Public Class ReportTests
         frm.Close()
     End Sub
 
-    ''' <summary>
-    ''' A small SMTP server on port 25 (the port System.Web.Mail uses) of a loopback address of
-    ''' its own; it keeps each message with its envelope.
-    ''' </summary>
-    Private Shared Function SmtpSink(ByVal sHost As String, ByVal aMail As List(Of String)) As Net.Sockets.TcpListener
-        Dim oListener As New Net.Sockets.TcpListener(Net.IPAddress.Parse(sHost), 25)
-        oListener.Start()
-        Dim t As New Threading.Thread(Sub()
-                                          Try
-                                              Do
-                                                  Using c As Net.Sockets.TcpClient = oListener.AcceptTcpClient()
-                                                      Dim r As New IO.StreamReader(c.GetStream())
-                                                      Dim w As New IO.StreamWriter(c.GetStream()) With {.AutoFlush = True, .NewLine = vbCrLf}
-                                                      Dim sb As New Text.StringBuilder
-                                                      w.WriteLine("220 sink")
-                                                      Do
-                                                          Dim sLine As String = r.ReadLine()
-                                                          If sLine Is Nothing Then Exit Do
-                                                          sb.AppendLine(sLine)
-                                                          If sLine.ToUpper().StartsWith("DATA") Then
-                                                              w.WriteLine("354 go on")
-                                                              Do
-                                                                  sLine = r.ReadLine()
-                                                                  If sLine Is Nothing OrElse sLine = "." Then Exit Do
-                                                                  sb.AppendLine(sLine)
-                                                              Loop
-                                                              SyncLock aMail
-                                                                  aMail.Add(sb.ToString())
-                                                              End SyncLock
-                                                              w.WriteLine("250 queued")
-                                                          ElseIf sLine.ToUpper().StartsWith("QUIT") Then
-                                                              w.WriteLine("221 bye")
-                                                              Exit Do
-                                                          Else
-                                                              w.WriteLine("250 ok")
-                                                          End If
-                                                      Loop
-                                                  End Using
-                                              Loop
-                                          Catch
-                                          End Try
-                                      End Sub) With {.IsBackground = True}
-        t.Start()
-        Return oListener
-    End Function
-
     <Fact>
     Public Sub AlarmMail_AfterACollection_ToTheCabinetsSmtpServer()
         Dim oDB As KW_DB_Mgr = FillCabinet()
-        Dim oRandom As New Random()
-        Dim sHost As String = "127.0." & oRandom.Next(1, 250) & "." & oRandom.Next(2, 250)
-        Dim aMail As New List(Of String)
-        Dim oSink As Net.Sockets.TcpListener = SmtpSink(sHost, aMail)
-        Try
+        Using oSink As New SmtpSink
             Dim oKpi As New IniMgr(IO.Path.Combine(mFolder, "KW1.kpi"))
             oKpi.SetKeyValue("AutomatedAlert", "EmailAlert", "TRUE")
-            oKpi.SetKeyValue("AutomatedAlert", "SMTPServer", sHost)
+            oKpi.SetKeyValue("AutomatedAlert", "SMTPServer", oSink.Host)
 
             ' The e-mail window: removals of key 5, a recipient and the sender.
             Dim fMail As New frm_EMail_Config
@@ -660,15 +576,13 @@ Public Class ReportTests
             For Each T As DB_Transaction In {Trans(8, 18, Now, 1, 5, "Front door"), Trans(9, 18, Now, 1, 7, "Van")}
                 oMgr.Test_For_AlertNotification(T, "KW1", True)
             Next
-            Assert.Single(aMail)
-            Assert.Matches("(?i)MAIL FROM: ?<keypro@site.test>", aMail(0))
-            Assert.Matches("(?i)RCPT TO: ?<guard@site.test>", aMail(0))
-            Assert.Contains("KW1", aMail(0))
-            Assert.Contains("4321", aMail(0))
-            Assert.Contains("Front door", aMail(0))
-        Finally
-            oSink.Stop()
-        End Try
+            Assert.Single(oSink.Mails)
+            Assert.Matches("(?i)MAIL FROM: ?<keypro@site.test>", oSink.Mails(0))
+            Assert.Matches("(?i)RCPT TO: ?<guard@site.test>", oSink.Mails(0))
+            Assert.Contains("KW1", oSink.Mails(0))
+            Assert.Contains("4321", oSink.Mails(0))
+            Assert.Contains("Front door", oSink.Mails(0))
+        End Using
     End Sub
 #End Region
 End Class
