@@ -573,10 +573,11 @@ Public Class CabinetAdminJobsTests
         Assert.False(oStats.Visible)
         Assert.Equal({"KW2>1st", "KW2>2nd", "KW2>3rd"}, Ctl(Of ListBox)(oStats, "ListBox1").Items.Cast(Of String).Select(Function(t) t.Split({">"c}, 2)(1).Trim).ToArray)
         ' KW2's keypad free again: both cabinets answer, and each is synced once.
+        oCabinets("KW2").Dispose()
         StartCabinet({"serial 222222", "user 7 1234 1 Ann Smith"}, "KW2")
+        oDone.Clear()
         oMgr.SCM_SyncKWSystem()
         LogOn(7, 1234)
-        mDeadline = Now.AddSeconds(20)
         WaitDone()
         Assert.Equal(2, Regex.Matches(CabinetLog(), "KW1 FD SYNC_START_REQ").Count)
         Assert.Equal(1, Regex.Matches(CabinetLog(), "KW2 FD SYNC_START_REQ").Count)
