@@ -515,13 +515,10 @@ Partial Public Class SCM_ControlMgr
                             End If
                         Case OptProc.ProccessTrans
                             ' Only a reply with status empty_nullPacket carries a transaction.
-                            ' Relock events are never pushed, so they never reach the PC database.
                             If oSCMptr.mRx_Msg(0) = KWMsg.MsgStatus.empty_nullPacket Then
                                 oTransRecord.Reset()
                                 oTransRecord.ReHydrate(oSCMptr.mRx_Msg)
-                                If Not (oTransRecord.mEventCode = DBTransCode.Relock_Event) Then
-                                    PushTransRecord(oTransRecord)
-                                End If
+                                PushTransRecord(oTransRecord)
                                 ' TransStats exists only when not run by the scheduler and the
                                 ' count was above zero. A zero count skips streaming, so this call
                                 ' never finds it missing.

@@ -49,6 +49,12 @@ Public Class KeyJob
         Assert.True(Functions.Enabled)
     End Sub
 
+    ''' <summary>Collects the cabinet's transactions as frmMain does for the Transactions window's Collect Transactions, and works the steps until the job ends.</summary>
+    Public Sub Collect()
+        mDone = False
+        Run(Sub() Main.oSCM_Control_Mgr.SCM_FunctionStart("KW1", SCM_ControlMgr.KW_FunctionType.DOWNLOAD_TRANSACTIONS), Function() mDone)
+    End Sub
+
     Public Shared Function Ctl(Of T)(ByVal oOwner As Object, ByVal sName As String) As T
         Return DbWindow.Ctl(Of T)(oOwner, sName)
     End Function
@@ -126,10 +132,10 @@ Public Class CabinetKeyJobsTests
     End Sub
 
     <Fact>
-    Public Sub RemoveKeys_DualAndTripleKeys_SecondAndThirdUserLogOn()
+    Public Sub RemoveAndReturnKeys_DualAndTripleKeys_SecondAndThirdUserLogOn_AllThreeCollected()
         Dim f As frmRemoveReturnKeyMain = Nothing
         Using j As New KeyJob(oFix, Sub(db) SeedKeys(db, "Safe", "Vault"),
-                              "serial 2345", "user 7 1234 1 Ann Smith", "user 8 4321 1 Bob Jones", "user 9 5555 1 Cy Brown",
+                              "serial 1234", "user 7 1234 1 Ann Smith", "user 8 4321 1 Bob Jones", "user 9 5555 1 Cy Brown", "option 3 2",
                               "key 1 Safe 1 1 dual", "key 2 Vault 1 2 trip")
             j.Logon(7, 1234)
             j.OnForm(Of frmRemoveReturnKeyMain)(Sub(w)
@@ -145,6 +151,17 @@ Public Class CabinetKeyJobsTests
             Assert.Equal(New Dictionary(Of Integer, Integer) From {{1, 7}, {2, 7}}, j.Cabinet.KeysOut())
             ' Logged as dual (32, 33) and triple (34, 35, 36) removals by users 7, 8 and 9.
             Assert.Equal({"32 7 1", "33 8 1", "34 7 2", "35 8 2", "36 9 2"}, j.Cabinet.Transactions().Where(Function(t) t(0) >= 32).Select(Function(t) t(0) & " " & t(1) & " " & t(2)).ToArray)
+            ' User 7 puts the triple key back with users 8 and 9; the collected return names all three.
+            j.Logon(7, 1234)
+            j.OnForm(Of frmRemoveReturnKeyMain)(Sub(w)
+                                                    PickKey(w, 2)
+                                                    KeyJob.Ctl(Of Button)(w, "OK_Cmd").PerformClick()
+                                                End Sub)
+            j.Logon(8, 4321)
+            j.Logon(9, 5555)
+            j.Run("ReturnKeyCmd")
+            j.Collect()
+            Assert.Equal({"34|7|8|9", "39|7|8|9"}, j.DB.GetReportData("SELECT EventCode, User1ID, User2ID, User3ID FROM Transactions WHERE KeyNo=2 ORDER BY KWTransactionNo", True).Rows.Cast(Of DataRow).Select(Function(r) String.Join("|", r.ItemArray)).ToArray)
         End Using
     End Sub
 
