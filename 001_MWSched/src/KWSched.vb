@@ -210,6 +210,10 @@ Public Class KWSched
                 End If
             End If
         Next
+        ' The next tick is placed half way into the minute after this tick's minute, or at once when
+        ' a slow handler ran past that point, so every minute gets one tick even when ticks arrive
+        ' somewhat early or late.
+        MainTmr.Interval = Math.Max(1, 90000 - (td.Second * 1000 + td.Millisecond) - CInt((Now() - td).TotalMilliseconds))
         ' The timer is restored from mOnOff_Switch, not simply turned on, so an Enabled(False)
         ' call made inside a handler still stops it.
         MainTmr.Enabled = mOnOff_Switch
