@@ -407,7 +407,9 @@ Public Class MelvaRen
             ' The stored status is what FindAvailableRemoveSlot, the list functions and the hover
             ' timers read on later calls.
             Me.KeySlotStatus(i) = KP_Key_Status
-            Me.KeySlotNo(i) = KeyNo
+            If KP_Key_Status <> KPKeyStatus.KeySlotNull Then
+                Me.KeySlotNo(i) = KeyNo
+            End If
             StatusFlag = True
         Else
             StatusFlag = False
@@ -771,7 +773,9 @@ Public Class MelvaRen
             ' Stored for every case, so FindAvailableReturnSlot and GetTotalReturnKeyList see the
             ' new state on their next call.
             Me.KeySlotStatus(Slot) = KP_Key_Status
-            Me.KeySlotNo(Slot) = KeyNo
+            If KP_Key_Status <> KPKeyStatus.KeySlotNull Then
+                Me.KeySlotNo(Slot) = KeyNo
+            End If
             StatusFlag = True
         Else
             StatusFlag = False
