@@ -819,7 +819,7 @@ Public Class Bio_DB_Mgr
                         If aUser2.mUserID = aUser.mUserID And _
                         aUser2.mUserFName = aUser.mUserFName And _
                         aUser2.mUserLName = aUser.mUserLName Then
-                            BioDB.StoreBioUserTmplate(UID, Tmplate, KW_DB_Mgr.KWDBType.BioKWUsersMod)
+                            BioDB.StoreBioUserTmplateMOD(UID, Tmplate)
                         End If
                     End If
                 End If
