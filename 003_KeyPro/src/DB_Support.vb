@@ -144,8 +144,11 @@ Public Class DB_Resv_Record
         mDataByteArray(9) = gf_GetLowByte(mResvDurationHr)
         mDataByteArray(10) = gf_GetLowByte(mResvDurationMin)
         '-------------------------------------------
-        mDataByteArray(11) = gf_GetHighByte((Calc_ChkSum())) 'One and the same all messages are 14 bytes
-        mDataByteArray(12) = gf_GetLowByte((Calc_ChkSum()))
+        mDataByteArray(11) = 0
+        mDataByteArray(12) = 0
+        Dim chkSum As Integer = Calc_ChkSum()
+        mDataByteArray(11) = gf_GetHighByte(chkSum) 'One and the same all messages are 14 bytes
+        mDataByteArray(12) = gf_GetLowByte(chkSum)
     End Sub
     '--------------------------------------
     Private Function Calc_ChkSum() As Integer
