@@ -1330,6 +1330,7 @@ Public Class DB_Transaction
             C_String = C_String.PadRight(C_String.Length + N1, CChar(" "))
             Return (C_String)
         End If
+        Return D
 
     End Function
 
