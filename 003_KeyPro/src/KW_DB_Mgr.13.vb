@@ -683,7 +683,7 @@ Partial Public Class KW_DB_Mgr
 			SQLStr = SQLStr + "Field8            char(50) NOT NULL, "
 			SQLStr = SQLStr + "Field9            char(50) NOT NULL, "
 			SQLStr = SQLStr + "Field10           char(50) NOT NULL, "
-			SQLStr = SQLStr + "Field11           varchar) "
+			SQLStr = SQLStr + "Field11           varchar(max)) "
 
 			If cnnOpen() Then
 				SQLComm = New OleDbCommand(SQLStr, cnn)
