@@ -26,10 +26,11 @@ Partial Public Class KW_DB_Mgr
                         " and N5=" & SSID_N5
         End Select
 
+        Dim drStatic As OleDbDataReader = Nothing
         Try
             If cnnOpen() Then
                 Dim cmdStatic As New OleDbCommand(sSQL, cnn)
-                Dim drStatic As OleDbDataReader = cmdStatic.ExecuteReader
+                drStatic = cmdStatic.ExecuteReader
                 If drStatic.HasRows Then
                     drStatic.Read()
                     ' Concatenating with "" turns a Null text column into an empty string.
@@ -53,6 +54,8 @@ Partial Public Class KW_DB_Mgr
             Return rsStatic
         Catch ex As Exception
             oLogger.AddLogEntry("DBErr205: " & Err.Number & ">" & Err.Description)
+            If drStatic IsNot Nothing Then drStatic.Close()
+            If cnn IsNot Nothing Then cnn.Close()
         End Try
     End Function
 
@@ -103,6 +106,7 @@ Partial Public Class KW_DB_Mgr
     ''' connection does not open or after an error is logged.
     ''' </summary>
     Public Function GetStaticKeyNoteCollection() As Collection
+        Dim drStatic As OleDbDataReader = Nothing
         Try
             Dim sStaticSQL As String
             sStaticSQL = "SELECT * FROM KW_Static WHERE StaticVarID =" & 2
@@ -110,7 +114,7 @@ Partial Public Class KW_DB_Mgr
             sStaticSQL = sStaticSQL & " ORDER BY N5"
             If cnnOpen() Then
                 Dim cmdStatic As New OleDbCommand(sStaticSQL, cnn)
-                Dim drStatic As OleDbDataReader = cmdStatic.ExecuteReader
+                drStatic = cmdStatic.ExecuteReader
                 Dim colStaticVar As New Collection
                 Dim keyStaticVar As DB_StaticVar
                 While drStatic.Read
@@ -134,6 +138,8 @@ Partial Public Class KW_DB_Mgr
             End If
         Catch ex As Exception
             oLogger.AddLogEntry("DBErr206: " & Err.Number & ">" & Err.Description)
+            If drStatic IsNot Nothing Then drStatic.Close()
+            If cnn IsNot Nothing Then cnn.Close()
         End Try
     End Function
 
@@ -143,12 +149,13 @@ Partial Public Class KW_DB_Mgr
     ''' provider.
     ''' </summary>
     Public Function GetStaticCollection(ByVal iType As DB_StaticVar.StaticVarTypes) As Collection
+        Dim drStatic As OleDbDataReader = Nothing
         Try
             Dim sStaticSQL As String
             sStaticSQL = "SELECT * FROM KW_Static WHERE StaticVarID =" & iType
             If cnnOpen() Then
                 Dim cmdStatic As New OleDbCommand(sStaticSQL, cnn)
-                Dim drStatic As OleDbDataReader = cmdStatic.ExecuteReader
+                drStatic = cmdStatic.ExecuteReader
                 Dim colStaticVar As New Collection
                 Dim keyStaticVar As DB_StaticVar
                 While drStatic.Read
@@ -172,6 +179,8 @@ Partial Public Class KW_DB_Mgr
             End If
         Catch ex As Exception
             oLogger.AddLogEntry("DBErr207: " & Err.Number & ">" & Err.Description)
+            If drStatic IsNot Nothing Then drStatic.Close()
+            If cnn IsNot Nothing Then cnn.Close()
         End Try
     End Function
 
