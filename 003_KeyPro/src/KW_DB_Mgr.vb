@@ -660,6 +660,7 @@ Partial Public Class KW_DB_Mgr
 
         Catch ex As Exception
             oLogger.AddLogEntry("DBErr013: " & Err.Number & ">" & Err.Description)
+            cnnClose()
         End Try
     End Function
 
