@@ -144,7 +144,10 @@ Public Class KW_PW_DB
                 Return True
             End If
         Catch ex As Exception
+            MessageBox.Show(ex.Message)
             Return False  'assume MSG had been issued on Open error.
+        Finally
+            cnnClose()
         End Try
     End Function 'UpdatePCUserTable- STD.
 
@@ -165,6 +168,8 @@ Public Class KW_PW_DB
             End If
         Catch ex As Exception
             Return False  'assume MSG had been issued on Open error.
+        Finally
+            cnnClose()
         End Try
     End Function 'deletePCUser -STD.
 #End Region
@@ -205,6 +210,7 @@ Public Class KW_PW_DB
         If OpenCNN() Then
             Dim command As New OleDbCommand(SQLChkListstr, PCPWConnection)
             RevName = command.ExecuteScalar
+            cnnClose()
             If RevName <> "" Then
                 Return True
             Else : Return False
@@ -852,6 +858,7 @@ Public Class DB_User_Record
         mSingleKeyAccFlag = User.mSingleKeyAccFlag
         mCardAccessFlag = User.mCardAccessFlag
         mBiometricAccessFlag = User.mBiometricAccessFlag
+        mBiometric_PC_AccessFlag = User.mBiometric_PC_AccessFlag
         mEmerRelFlag = User.mEmerRelFlag
         mOneTimeAccFlag = User.mOneTimeAccFlag
         mBiometricModFlag = User.mBiometricModFlag
