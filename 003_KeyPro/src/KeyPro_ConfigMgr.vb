@@ -706,6 +706,10 @@ Public Class KeyPro_ConfigMgr
         Array.Clear(mKW_List, 0, mKW_List.Length)
         mTotalKWCount = 0
 
+        If Not System.IO.Directory.Exists(KeyPro_Info.mMainConfigPath) Then
+            Return False
+        End If
+
         FileNames = System.IO.Directory.GetFiles(KeyPro_Info.mMainConfigPath, "*.kpi")
         For KW_Index = 0 To FileNames.Length - 1
             ' add any *.kpi files to existing kw name list
