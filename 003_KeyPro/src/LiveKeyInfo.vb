@@ -56,12 +56,12 @@ Public Class LiveKeyInfo
 		' Extra user names get their own lines only when non-empty, so callers must skip Nothing
 		' slots.
 		If mUserName2 <> "" Then
-			iLine(1) = Space(54)
+			iLine(1) = Space(56)
 			iLine(1) = iLine(1) & GetFormattedString(mUserName2, 22, StringPosition.StrLeft)
 			iLine(1) = iLine(1) & vbNewLine
 		End If
 		If mUserName3 <> "" Then
-			iLine(2) = Space(54)
+			iLine(2) = Space(56)
 			iLine(2) = iLine(2) & GetFormattedString(mUserName3, 22, StringPosition.StrLeft)
 			iLine(2) = iLine(2) & vbNewLine
 		End If
