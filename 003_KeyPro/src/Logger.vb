@@ -23,6 +23,7 @@ Public Class Logger
             Dim oStream As System.IO.FileStream
             Dim oWriter As System.IO.StreamWriter
             oStream = New System.IO.FileStream(mLogFilePath, IO.FileMode.OpenOrCreate)
+            Try
             oWriter = New System.IO.StreamWriter(oStream)
 
             oDataLine = Now()
@@ -52,7 +53,9 @@ Public Class Logger
                 oWriter.WriteLine(LogEntry)
             End If
             oWriter.Close()
+            Finally
             oStream.Close()
+            End Try
 
             oLogPtr = oLogPtr + 1
             ' After slot 10000 the pointer returns to 0, so the ring holds about 10,001 records.
@@ -82,6 +85,7 @@ Public Class Logger
                 oDBLogFileInfo.Delete()
             End If
             oStream = New System.IO.FileStream(mDBLogFilePath, IO.FileMode.Append)
+            Try
             oWriter = New System.IO.StreamWriter(oStream)
 
             oDataLine = Now()
@@ -92,7 +96,9 @@ Public Class Logger
             oWriter.WriteLine(LogEntry)
 
             oWriter.Close()
+            Finally
             oStream.Close()
+            End Try
 
         Catch
         End Try
