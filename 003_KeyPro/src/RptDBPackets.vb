@@ -434,9 +434,9 @@ Public Class rptDBUserListPackect
             End If
 
         End With
-        ' One header line plus one line per pair of fields. The "/" gives a Double that is rounded
-        ' on assignment. For example 4 filled fields give 2 + 1 = 3 lines.
-        iCt = (iCt / 2) + 1 'Patch up the line count  
+        ' One header line plus one line per pair of fields, where an odd last field takes its own
+        ' line. For example 4 filled fields give 2 + 1 = 3 lines.
+        iCt = ((iCt + 1) \ 2) + 1 'Patch up the line count  
         GetUserInfoLineCount = iCt
     End Function
     ''' <summary>
