@@ -113,17 +113,25 @@ Partial Public Class SCM_ControlMgr
     Partial Private Class SCM_Release_LocationBot
         Implements IDisposable
 
+        Private mInWait As Boolean
+        Private mWaitCancelled As Boolean
 
         Public Sub WaitOnMsg(ByVal WaitCmd As KWMsg.Cmds, ByVal NextState As FuncSt, ByVal ErrorState As FuncSt, ByVal OP As OptProc)
             SetBotNextState(WaitCmd, NextState, ErrorState, OP)
-            ' Spins on DoEvents until a valid reply arrives or BotMsgTimeout sets the timeout
-            ' flag. Form events such as Cancel can run while this call is still on the stack.
-            Do Until (oSCMptr.mValidMsgFlag Or mMsgTimeOutFlag)
+            ' Spins on DoEvents until a valid reply arrives, BotMsgTimeout sets the timeout
+            ' flag or a form's Cancel ends the wait. Form events can run while this call is
+            ' still on the stack.
+            mWaitCancelled = False
+            mInWait = True
+            Do Until (oSCMptr.mValidMsgFlag Or mMsgTimeOutFlag Or mWaitCancelled)
                 System.Windows.Forms.Application.DoEvents()
             Loop
+            mInWait = False
 
-            ' When both flags are set, the timeout wins and the received message is ignored.
-            If mMsgTimeOutFlag Then
+            ' A cancel keeps the state the Cancel handler set. When both flags are set, the
+            ' timeout wins and the received message is ignored.
+            If mWaitCancelled Then
+            ElseIf mMsgTimeOutFlag Then
                 oBotStateControl.mActiveState = FuncSt.Msg_TimeOut
             Else
                 If oSCMptr.mRx_Msg.mCommand = oBotStateControl.mWaitOnCmd Then
@@ -260,6 +268,10 @@ Partial Public Class SCM_ControlMgr
         Private Sub frm_KWLogin_Cancel() Handles frm_KWLogin.Cancel
             oBotStateControl.mActiveState = FuncSt.BotExit
             mBotExitCode = KW_BotEventType.UserCancel
+            If mInWait Then
+                mWaitCancelled = True
+                Exit Sub
+            End If
             BotStateControler()
         End Sub
 
@@ -285,6 +297,10 @@ Partial Public Class SCM_ControlMgr
 
         Private Sub mfrmRel_Loc_Cancel() Handles mfrmRel_Loc.Cancel
             oBotStateControl.mActiveState = FuncSt.UserCancel
+            If mInWait Then
+                mWaitCancelled = True
+                Exit Sub
+            End If
             BotStateControler()
         End Sub
 
