@@ -158,7 +158,7 @@ Partial Public Class SCM_ControlMgr
                             For i As Integer = 0 To 44
                                 ComPacket.mData(i + 3) = oKeyRecord.mDataByteArray(i)
                             Next
-                            ComPacket.mMsgSize = 46
+                            ComPacket.mMsgSize = 48
                             frmDLStatus.PingProgress()
                             oSCMptr.Send_KW_Msg(ComPacket, True)
                             WaitOnMsg(KWMsg.Cmds.AUX_UPD_KEY_DB_RECORD_REPLY, FuncSt.StreamKeys, FuncSt.CommError, OptProc.ParseKeyResponce)
@@ -223,7 +223,7 @@ Partial Public Class SCM_ControlMgr
                             For i As Integer = 0 To 222
                                 ComPacket.mData(i + 1) = oGroupRecord.mDataByteArray(i)
                             Next
-                            ComPacket.mMsgSize = 223
+                            ComPacket.mMsgSize = 224
                             frmDLStatus.PingProgress()
                             oSCMptr.Send_KW_Msg(ComPacket, True)
                             WaitOnMsg(KWMsg.Cmds.AUX_UPD_GROUP_DB_RECORD_REPLY, FuncSt.StreamGrps, FuncSt.CommError, OptProc.ParseGrpResponce)
