@@ -90,7 +90,7 @@ Partial Public Class SCM_ControlMgr
                         ' is cleared before the next list is collected.
                         mCRCIndexPtr = 0
                         mSyncListCompleteFlag = False
-                        Array.Clear(oKWSync_CRC_DB, 0, 2000)
+                        Array.Clear(oKWSync_CRC_DB, 0, oKWSync_CRC_DB.Length)
                     Case 10 'User Sync down
                         ' The CRC list is fetched in pieces. This state repeats, sending
                         ' mCRCIndexPtr high byte first, until mSyncListCompleteFlag is set. The
@@ -584,7 +584,7 @@ Partial Public Class SCM_ControlMgr
                                 ComPacket.Data(i + 3) = oKeyRecord.mDataByteArray(i)
                                 Debug.WriteLine("[" & i & "]>" & oKeyRecord.mDataByteArray(i))
                             Next
-                            ComPacket.mMsgSize = 46
+                            ComPacket.mMsgSize = 48
                             oSCMptr.Send_KW_Msg(ComPacket, True)
                             WaitOnMsg(KWMsg.Cmds.AUX_UPD_KEY_DB_RECORD_REPLY, FuncSt.DoKeyDB_SyncDown, FuncSt.CommError, OptProc.ParseSyncDownResults)
                         Else
@@ -651,7 +651,7 @@ Partial Public Class SCM_ControlMgr
                             For i = 0 To 222
                                 ComPacket.Data(i + 1) = oGroupRecord.mDataByteArray(i)
                             Next
-                            ComPacket.mMsgSize = 223
+                            ComPacket.mMsgSize = 224
                             oSCMptr.Send_KW_Msg(ComPacket, True)
                             WaitOnMsg(KWMsg.Cmds.AUX_UPD_GROUP_DB_RECORD_REPLY, FuncSt.DoGrpDB_SyncDown, FuncSt.CommError, OptProc.ParseSyncDownResults)
                         Else
