@@ -92,7 +92,7 @@ Public Class frmAlarmView
     Private Sub InitAlarmFilterDropDown()
 
         Dim Alarm As New KWAlarm
-        Dim Alarms(oAlmCollection.Count - 1) As String
+        Dim Alarms(oAlmCollection.Count - 1) As Long
         Dim k As Long
         Dim sDescription As String
         Dim StartAt As Integer
@@ -105,7 +105,7 @@ Public Class frmAlarmView
         For k = 1L To oAlmCollection.Count
             Alarm = CType(oAlmCollection(CLng(k)), KeyPro.KWAlarm)
             'To avoid the repeat of same alarm type in the alarm drop down
-            Alarms(k - 1) = CStr(Alarm.mAlarmID)
+            Alarms(k - 1) = Alarm.mAlarmID
         Next
 
         Array.Sort(Alarms)
