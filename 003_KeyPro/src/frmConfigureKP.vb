@@ -68,6 +68,10 @@ Public Class frmConfigureKP
             If varResponse = MsgBoxResult.Yes Then
                 bSaveDirty = True
                 SaveSettings()
+                If Not mUserCloseFlag Then
+                    e.Cancel = True
+                    Exit Sub
+                End If
             Else
                 bSaveDirty = False
             End If
@@ -748,6 +752,7 @@ Public Class frmConfigureKP
 
                 End With
             End If
+            mChangeDetectFlag = True
             Me.GrpPCUsers.Visible = False
             Me.GrpDeleteUser.Visible = False
 
@@ -857,6 +862,7 @@ Public Class frmConfigureKP
                 For i = 0 To .Items.Count - 1
                     If UCase(iUserName) = UCase(.Items(i).Text) Then
                         .Items(i).Remove()
+                        mChangeDetectFlag = True
                         Exit For
 
                     End If
@@ -1030,7 +1036,7 @@ Public Class frmConfigureKP
             KP_Include_LB.Items.Remove(kw_str)
             KP_Exclude_LB.Items.Add(kw_str)
             oKPConfigMgr.SetKWExclusion(kw_str, True)
-        Else
+        ElseIf kw_str <> "" Then
             MsgBox("Can not remove last KW system!", MsgBoxStyle.Information)
         End If
 
