@@ -51,6 +51,8 @@ Partial Public Class frmDBUserInt
                 If oConfig.KeyPro_Info.mHideUserInfoTab Then
                     UserTab.TabPages.RemoveAt(1)
                 End If
+            ElseIf oConfig.KeyPro_Info.mHideUserInfoTab Then
+                UserTab.TabPages.RemoveAt(2)
             End If
             mFirstLoad_Flag = False
         End If
