@@ -443,18 +443,22 @@ Partial Public Class frmDBUserInt
         ' boxes are read from the highest number down. For example, "1F" becomes "&H1F", which is
         ' 31.
         If iCardType = 1 Then
-            oCardInfo.mCardData1 = Convert.ToInt32(CDec("&H" & CD_7.Text))
-            oCardInfo.mCardData2 = Convert.ToInt32(CDec("&H" & CD_6.Text))
-            oCardInfo.mCardData3 = Convert.ToInt32(CDec("&H" & CD_5.Text))
-            oCardInfo.mCardData4 = Convert.ToInt32(CDec("&H" & CD_4.Text))
-            oCardInfo.mCardData5 = Convert.ToInt32(CDec("&H" & CD_3.Text))
-            oCardInfo.mCardData6 = Convert.ToInt32(CDec("&H" & CD_2.Text))
-            oCardInfo.mCardData7 = Convert.ToInt32(CDec("&H" & CD_1.Text))
-            oCardInfo.mCardData8 = Convert.ToInt32(CDec("&H" & CD_0.Text))
+            oCardInfo.mCardData1 = HexBoxValue(CD_7.Text)
+            oCardInfo.mCardData2 = HexBoxValue(CD_6.Text)
+            oCardInfo.mCardData3 = HexBoxValue(CD_5.Text)
+            oCardInfo.mCardData4 = HexBoxValue(CD_4.Text)
+            oCardInfo.mCardData5 = HexBoxValue(CD_3.Text)
+            oCardInfo.mCardData6 = HexBoxValue(CD_2.Text)
+            oCardInfo.mCardData7 = HexBoxValue(CD_1.Text)
+            oCardInfo.mCardData8 = HexBoxValue(CD_0.Text)
 
         Else
             ' Val reads only the leading number and gives 0 for empty text, so "123abc" gives 123.
-            ' Masked "********" text also reads as 0.
+            ' Masked "********" text is not read; new values must be entered.
+            If InStr(FC_txt.Text, "*") > 0 Or InStr(CardID_txt.Text, "*") > 0 Then
+                MsgBox("Please enter the card information", MsgBoxStyle.Information)
+                Exit Sub
+            End If
             oCardInfo.mFacilityCode = CInt(Val(FC_txt.Text))
             oCardInfo.mRawData = CDec(Val(CardID_txt.Text))
         End If
@@ -607,6 +611,11 @@ Partial Public Class frmDBUserInt
 			e.Handled = True
 		End If
 	End Sub
+
+	Private Function HexBoxValue(ByVal iText As String) As Integer
+		If Trim(iText) = "" Then Return 0
+		Return Convert.ToInt32(CDec("&H" & Trim(iText)))
+	End Function
 
 	Private Function ValidateHexChar(ByVal e As System.Windows.Forms.KeyPressEventArgs) As Boolean
 
