@@ -558,19 +558,19 @@ getout:
 								If CDbl(mTmpName) = mResvKey Then iActFlag = True : Exit For
 							Next 
 							
-						End If
-						If Not iActFlag Then
-							CombRKey1.SelectedIndex = -1
-							'This reservation was made with the key that does not exist anymore.
-							'Do you want to remove it from the database?
-							Msg = gf_Get_GlobalString("3721")
-							sTitle = gf_Get_GlobalString("3722") 'No Key ID
-							mMsgResult = MessageBox.Show(Msg, sTitle, System.Windows.Forms.MessageBoxButtons.OKCancel)
-							If mMsgResult = System.Windows.Forms.DialogResult.OK Then
-								iResvTrnID = "ReservationNo=" & lbRResv.Text
-								oDBMgrPtr.DeleteTableData(KW_DB_Mgr.KWDBType.KeyReservations, iResvTrnID)
-								LoadReservationScreen()
-								Exit Sub
+							If Not iActFlag Then
+								CombRKey1.SelectedIndex = -1
+								'This reservation was made with the key that does not exist anymore.
+								'Do you want to remove it from the database?
+								Msg = gf_Get_GlobalString("3721")
+								sTitle = gf_Get_GlobalString("3722") 'No Key ID
+								mMsgResult = MessageBox.Show(Msg, sTitle, System.Windows.Forms.MessageBoxButtons.OKCancel)
+								If mMsgResult = System.Windows.Forms.DialogResult.OK Then
+									iResvTrnID = "ReservationNo=" & lbRResv.Text
+									oDBMgrPtr.DeleteTableData(KW_DB_Mgr.KWDBType.KeyReservations, iResvTrnID)
+									LoadReservationScreen()
+									Exit Sub
+								End If
 							End If
 						End If
 					End If
