@@ -454,8 +454,9 @@ Public Class frmRemoveReturnKeyMain
                 If mKeyMode = KeyMode.REMOVE_KEY Then
                     KeyName = oKWDBMgr.GetKeyName(KeyNo)
                     ' Assigning a new instance to the WithEvents field moves NoteAtachment
-                    ' handling to it. An editor opened earlier for another key is no longer
-                    ' listened to.
+                    ' handling to it. An editor opened earlier for another key stays
+                    ' listened to through AddHandler.
+                    If mFrmAptNoteEditor IsNot Nothing Then AddHandler mFrmAptNoteEditor.NoteAtachment, AddressOf mFrmAptNoteEditor_NoteAtachment
                     mFrmAptNoteEditor = New KeyPro.frmApt_Note(oKWDBMgr)
                     mFrmAptNoteEditor.TopMost = True
                     mFrmAptNoteEditor.StartKeyNote(KeyNo, KeyName)
@@ -465,6 +466,7 @@ Public Class frmRemoveReturnKeyMain
                     ' RemoveDueInOverDue does nothing.
                     If KeyStatus = MelvaRen.MelvaRen.KPKeyStatus.ReturnDueOutCheckedIn Or KeyStatus = MelvaRen.MelvaRen.KPKeyStatus.ReturnDueOutOverDue Then
                         KeyName = oKWDBMgr.GetKeyName(KeyNo)
+                        If mFrmAptNoteEditor IsNot Nothing Then AddHandler mFrmAptNoteEditor.NoteAtachment, AddressOf mFrmAptNoteEditor_NoteAtachment
                         mFrmAptNoteEditor = New KeyPro.frmApt_Note(oKWDBMgr)
                         mFrmAptNoteEditor.TopMost = True
                         mFrmAptNoteEditor.StartKeyNote(KeyNo, KeyName)
@@ -481,6 +483,7 @@ Public Class frmRemoveReturnKeyMain
             Case MelvaRen.MelvaRen.KPKeyStatus.P2ReadyReturnMultiManager, MelvaRen.MelvaRen.KPKeyStatus.P2ReadyReturnMultiNonManager
                 If mKeyMode = KeyMode.RETURN_KEY Then
                     KeyName = oKWDBMgr.GetKeyName(KeyNo)
+                    If mFrmAptNoteEditor IsNot Nothing Then AddHandler mFrmAptNoteEditor.NoteAtachment, AddressOf mFrmAptNoteEditor_NoteAtachment
                     mFrmAptNoteEditor = New KeyPro.frmApt_Note(oKWDBMgr)
                     mFrmAptNoteEditor.TopMost = True
                     mFrmAptNoteEditor.StartKeyNote(KeyNo, KeyName)
@@ -507,23 +510,22 @@ Public Class frmRemoveReturnKeyMain
             Case MelvaRen.MelvaRen.KPKeyStatus.RemoveDueInOverDue
                 If mKeyMode = KeyMode.REMOVE_KEY Then
                     KeyName = oKWDBMgr.GetKeyName(KeyNo)
+                    If mFrmAptNoteEditor IsNot Nothing Then AddHandler mFrmAptNoteEditor.NoteAtachment, AddressOf mFrmAptNoteEditor_NoteAtachment
                     mFrmAptNoteEditor = New KeyPro.frmApt_Note(oKWDBMgr)
                     mFrmAptNoteEditor.TopMost = True
                     mFrmAptNoteEditor.StartKeyNote(KeyNo, KeyName)
                     mFrmAptNoteEditor.Show()
                 End If
             ' This control's handler opens the note editor only for RemoveDueInOverDue in remove
-            ' mode and P2ReadyReturnMultiManager in return mode. Every other listed status is
-            ' ignored here.
+            ' mode and the overdue, checked-in and multi-user statuses in return mode. Every other
+            ' listed status is ignored here.
             Case MelvaRen.MelvaRen.KPKeyStatus.P2ReqBlank
             Case MelvaRen.MelvaRen.KPKeyStatus.P2ReqOutOfBounds
             Case MelvaRen.MelvaRen.KPKeyStatus.P2ReqSlamOK
-            Case MelvaRen.MelvaRen.KPKeyStatus.ReturnDueOutOverDue
-            Case MelvaRen.MelvaRen.KPKeyStatus.ReturnDueOutCheckedIn
-            Case MelvaRen.MelvaRen.KPKeyStatus.vbaReturnedPastDue
-            Case MelvaRen.MelvaRen.KPKeyStatus.P2ReadyReturnMultiManager
+            Case MelvaRen.MelvaRen.KPKeyStatus.ReturnDueOutOverDue, MelvaRen.MelvaRen.KPKeyStatus.ReturnDueOutCheckedIn, MelvaRen.MelvaRen.KPKeyStatus.P2ReadyReturnMultiManager, MelvaRen.MelvaRen.KPKeyStatus.P2ReadyReturnMultiNonManager
                 If mKeyMode = KeyMode.RETURN_KEY Then
                     KeyName = oKWDBMgr.GetKeyName(KeyNo)
+                    If mFrmAptNoteEditor IsNot Nothing Then AddHandler mFrmAptNoteEditor.NoteAtachment, AddressOf mFrmAptNoteEditor_NoteAtachment
                     mFrmAptNoteEditor = New KeyPro.frmApt_Note(oKWDBMgr)
                     mFrmAptNoteEditor.TopMost = True
 
@@ -582,6 +584,7 @@ Public Class frmRemoveReturnKeyMain
 
 #Region "Ping timer"
     Private WithEvents oPingTimer As System.Timers.Timer
+    Private mPingOn As Boolean
 
     Private Sub oPingTimer_Elapsed(ByVal sender As Object, ByVal e As System.Timers.ElapsedEventArgs) Handles oPingTimer.Elapsed
         ' The timer is stopped while PingPlease is raised, so a slow handler cannot overlap the
@@ -590,11 +593,12 @@ Public Class frmRemoveReturnKeyMain
         Me.oPingTimer.Enabled = False
         RaiseEvent PingPlease()
         oPingTimer.Interval = 20000
-        ' This restarts a full 20 second interval after the handlers return, so pings are spaced
-        ' from the end of each handler, not from a fixed clock.
-        oPingTimer.Enabled = True
+        ' Unless the host stopped the ping meanwhile, this restarts a full 20 second interval after
+        ' the handlers return, so pings are spaced from the end of each handler, not from a fixed clock.
+        oPingTimer.Enabled = mPingOn
     End Sub
     Public Sub ActivatePingTmr(ByVal OnFlag As Boolean)
+        mPingOn = OnFlag
         oPingTimer.Enabled = OnFlag
     End Sub
 
@@ -655,6 +659,7 @@ Public Class frmRemoveReturnKeyMain
             ' SelectedText is the highlighted part of the edit text. FindString selects the first
             ' item whose text starts with it, ignoring case.
             strText = Key_List.SelectedText
+            If strText = "" Then strText = Key_List.Text
             ipos = Key_List.FindString(strText)
             If ipos >= 0 Then
                 Key_List.SelectedIndex = ipos
