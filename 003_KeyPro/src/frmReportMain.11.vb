@@ -99,6 +99,8 @@ Partial Public Class frmReportMain
         End If
 
         UserOrderS = GetUserOrderByString() ' -get User Order
+        ' -Keep each user's rows together when the sort value is shared
+        If UserOrderS <> "" Then UserOrderS = UserOrderS & ", Users.UserID"
 
         ' -SQL for selecting all user records out
         SQLStr = "SELECT DISTINCT Users.UserID, Users.UserFName, Users.UserLName, "
