@@ -50,7 +50,7 @@ ByVal e As System.EventArgs) Handles CombTransDB.SelectedIndexChanged
     ''' never left selected. Only live databases enable it.
     ''' </summary>
     Private Sub LivekeyEnable(ByVal iFlag As Boolean)
-        If RadRLiveKey.Checked Then
+        If Not iFlag AndAlso RadRLiveKey.Checked Then
             RadRKey.Checked = True
         End If
         RadRLiveKey.Enabled = iFlag
