@@ -122,6 +122,7 @@ Partial Public Class frmReportMain
                     Or rptPackPtr.CurrentReportType = ReportPackect.ReportType.LiveKeyInUse Then
                     frmRptScreen.CmdCancel.Visible = False 'cannot cancel the live key report
                 Else
+                    frmRptScreen.CmdCancel.Visible = True
                     frmRptScreen.CmdCancel.InitializeLifetimeService()
                     ' This lets pending window messages run, so the viewer can draw before the
                     ' loading below blocks the screen.
