@@ -565,6 +565,7 @@ Partial Public Class frmReportMain
             ' Clears a last packet that ended with no detail rows.
             If j >= 0 AndAlso rptDetailPackPtr(j).TrKeyDetails Is Nothing Then
                 rptDetailPackPtr(j) = Nothing
+                j = j - 1
             End If
             ' In the inconsistent-key mode the packets are still handed over, but RecordCount is
             ' forced to 0.
