@@ -21,6 +21,7 @@ Public Class frmSyncAllStats
 
     Private FrameCtr As Integer
     Private oAnimationTmr As Timers.Timer
+    Private bAnimating As Boolean
 
     Public Enum SyncStatus
         SS_SyncPending = 0              ' 0
@@ -82,6 +83,7 @@ Public Class frmSyncAllStats
     ''' Stops the timer and draws frame 0 once, leaving FrameCtr at 1.
     ''' </summary>
     Public Sub ComReset()
+        bAnimating = False
         oAnimationTmr.Enabled = False
         FrameCtr = 0
         IconAnimate()
@@ -93,6 +95,12 @@ Public Class frmSyncAllStats
 
     End Sub
 
+    Private Sub frmSyncAllStats_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Disposed
+        bAnimating = False
+        RemoveHandler oAnimationTmr.Elapsed, AddressOf oAnimationTmr_OnTimer
+        oAnimationTmr.Dispose()
+    End Sub
+
     ''' <summary>
     ''' Disabled while drawing so a second Elapsed cannot start before this frame finishes.
     ''' </summary>
@@ -100,16 +108,18 @@ Public Class frmSyncAllStats
 
         'Disable timer:
         oAnimationTmr.Enabled = False
+        If Not bAnimating Then Exit Sub
 
         'do something on timer
         IconAnimate()
 
         'Enable timer:
-        oAnimationTmr.Enabled = True
+        If bAnimating Then oAnimationTmr.Enabled = True
 
     End Sub
 
     Public Sub Start()
+        bAnimating = True
         oAnimationTmr.Enabled = True
         Show()
     End Sub
@@ -117,6 +127,7 @@ Public Class frmSyncAllStats
     Public Sub EndDisplay()
 
         ' Stopped before Close so no tick draws on a closing form.
+        bAnimating = False
         oAnimationTmr.Enabled = False
         Me.Close()
 
