@@ -629,6 +629,7 @@ Public Class frm_EMail_Config
         ' Ticking AllAlarmCB here raises AllAlarmCB_CheckedChanged, which saves the flag again and
         ' ticks and locks every alarm box.
         If oEM_Mgr.oKP_ConfigMgr.KW_Info.mEmailAlarmAll = True Then
+            If AllAlarmCB.Checked Then AllAlarmCB_CheckedChanged(AllAlarmCB, System.EventArgs.Empty)
             AllAlarmCB.Checked = True
         Else
             AllAlarmCB.Checked = False
