@@ -52,6 +52,10 @@ Public Class frmConfigure_SQL_KP
 			If response = MsgBoxResult.Yes Then
 				ReInitFlag = True
 				Call SaveSettings()
+				If Not mUserCloseFlag Then
+					e.Cancel = True
+					Exit Sub
+				End If
 			Else
 				ReInitFlag = False
 			End If
@@ -496,6 +500,7 @@ Public Class frmConfigure_SQL_KP
 				.Items.Item(i).SubItems.Item(2).Text = CombPCUserLevel.Text
 			End With
 		End If
+		mChangeDetectFlag = True
 		
 		GrpPCUsers.Visible = False
 		GrpDeleteUser.Visible = False
@@ -560,6 +565,10 @@ Public Class frmConfigure_SQL_KP
 		End If
 	End Sub
 	
+	Private Sub ServerFields_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SQL_Server_txt.TextChanged, SA_Login_txt.TextChanged, SA_PW_txt.TextChanged
+		mChangeDetectFlag = True
+	End Sub
+	
 	Private Sub CkPWPretect_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CkPWPretect.CheckedChanged
 		If Not initLoadFlag Then
 			mChangeDetectFlag = True
@@ -578,6 +587,7 @@ Public Class frmConfigure_SQL_KP
 				' here. When no name matches, nothing changes, but the panels are still hidden.
 				If UCase(iUser) = UCase(.Items.Item(i).Text) Then
 					.Items.Item(i).Remove()
+					mChangeDetectFlag = True
 					Exit For
 				End If
 				
