@@ -28,7 +28,7 @@ Module modPublic
     Public Declare Function BII_Get_Template Lib "bii_V1100.dll" (ByVal template_number As Integer, ByVal template_index As Integer, ByRef the_template As BII_Template) As Integer
     Public Declare Function BII_Set_PC_Baud_Rate Lib "bii_V1100.dll" (ByVal BaudRate As Integer) As Integer
     Public Declare Function BII_Verify Lib "bii_V1100.dll" (ByVal Template_ID As Integer, ByRef Score As Integer, ByVal Num_Templates_Compare As Integer, ByVal Async As Integer) As Integer
-    Public Declare Function BII_Start_FPREnroll Lib "bii_V1100.dll" (ByVal TemplateID As Long, ByVal Async As Integer) As Integer
+    Public Declare Function BII_Start_FPREnroll Lib "bii_V1100.dll" (ByVal TemplateID As Integer, ByVal Async As Integer) As Integer
     Public Declare Function BII_Finish_FPREnroll Lib "bii_V1100.dll" (ByRef Quality As Integer, ByRef Content As Integer, ByVal Async As Integer) As Integer
     Public Declare Function BII_Start_FPREnroll_Transfer Lib "bii_V1100.dll" (ByVal TemplateID As Integer) As Integer
     Public Declare Function BII_Finish_FPREnroll_Transfer Lib "bii_V1100.dll" (ByRef FPTemplate As BII_Template, ByRef Quality As Integer, ByRef Content As Integer) As Integer
@@ -111,17 +111,17 @@ Module modPublic
     Public Const TEMPLATE_SIZE As Integer = 284
 
     Public Structure BII_DownRaw
-        Dim nx_pix As Long
-        Dim ny_pix As Long
-        Dim bits_per_pixel As Long
-        Dim p_image As Long
+        Dim nx_pix As Integer
+        Dim ny_pix As Integer
+        Dim bits_per_pixel As Integer
+        Dim p_image As Integer
     End Structure
 
     Public Structure BII_Raw
-        Dim nx_pix As Long
-        Dim ny_pix As Long
-        Dim bits_per_pixel As Long
-        Dim p_image As Long
+        Dim nx_pix As Integer
+        Dim ny_pix As Integer
+        Dim bits_per_pixel As Integer
+        Dim p_image As Integer
     End Structure
 
     Public Enum LockState

@@ -152,12 +152,12 @@ int32_t BII_Set_PC_Baud_Rate(int32_t BaudRate)
     return 1;
 }
 
-int32_t BII_Start_FPREnroll(int64_t TemplateID, int32_t Async)
+int32_t BII_Start_FPREnroll(int32_t TemplateID, int32_t Async)
 {
     if (!port) return -1;
     uint64_t finger = finger_on_sensor();
     if (!finger) return -16;
-    int32_t id = (int32_t)TemplateID;
+    int32_t id = TemplateID;
     int index = 0;
     while (index < 256 && find(id, index) >= 0) index++;
     if (count >= MAX_TEMPLATES || index > 255) return -6;
