@@ -124,7 +124,7 @@ Public Class rptDBKeyListPacket
             tempStr = GetFormattedString(mTrim(DBKeyGrp(i)), 6, StringPosition.StrLeft)
             If i = 0 Or i = 1 Or i = 2 Or i = 3 Then
                 FormattedStr(j) = FormattedStr(j) & tempStr
-            ElseIf i Mod 4 = 1 Then
+            ElseIf i Mod 4 = 0 Then
                 FormattedStr(j) = FormattedStr(j) & vbNewLine
                 j = j + 1
                 ' The indent is 58 = 6 + 1 + 26 + 10 + 15, the width of the number, name, access
