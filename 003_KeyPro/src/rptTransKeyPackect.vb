@@ -97,7 +97,7 @@ Public Class rptTransKeyPackect
 				If iHeaderDone = True Then
 				Else
 					' A check-in without a pending check-out starts its own row, except at row 1.
-					If iCurrentOutLine > 1 Then
+					If iCurrentOutLine > 1 Or iLastOutLine > 1 Then
 						iCurrentOutLine = iCurrentOutLine + 1
 						iLastOutLine = iCurrentOutLine
 					End If
@@ -129,7 +129,7 @@ Public Class rptTransKeyPackect
 						If iLastOutLine + 1 = iCurrentOutLine Then
 							aLine(iLastOutLine + 1) = aLine(iLastOutLine + 1) & vbNewLine
 						Else
-							aLine(iLastOutLine + 2) = aLine(iLastOutLine + 2) & vbNewLine
+							aLine(iLastOutLine + 1) = aLine(iLastOutLine + 1) & vbNewLine
 						End If
 					End If
 				End If
@@ -145,6 +145,8 @@ Public Class rptTransKeyPackect
 						aLine(iLastOutLine + 2) = aLine(iLastOutLine + 2) & Space(21)
 						aLine(iLastOutLine + 2) = aLine(iLastOutLine + 2) & GetFormattedString(iTmpCluster2 & ", " & iTmpCluster1, 21, StringPosition.StrLeft) & vbNewLine
 					End If
+				ElseIf iLastOutLine + 2 = iCurrentOutLine Then
+					aLine(iLastOutLine + 2) = aLine(iLastOutLine + 2) & vbNewLine
 				End If
 				' Moves the target row past the finished block, so a following check-in without
 				' its own check-out gets a fresh row.
