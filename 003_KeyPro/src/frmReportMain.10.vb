@@ -215,13 +215,13 @@ Partial Public Class frmReportMain
             Case 2
                 sTmp = " ORDER BY Keys.KeyNo DESC"
             Case 11
-                sTmp = " ORDER BY Keys.KeyName"
+                sTmp = " ORDER BY Keys.KeyName, Keys.KeyNo"
             Case 12
-                sTmp = " ORDER BY Keys.KeyName DESC"
+                sTmp = " ORDER BY Keys.KeyName DESC, Keys.KeyNo"
             Case 21
-                sTmp = " ORDER BY Keys.KeyName2"
+                sTmp = " ORDER BY Keys.KeyName2, Keys.KeyNo"
             Case 22
-                sTmp = " ORDER BY Keys.KeyName2 DESC"
+                sTmp = " ORDER BY Keys.KeyName2 DESC, Keys.KeyNo"
         End Select
         Return sTmp
     End Function
