@@ -391,6 +391,7 @@ Partial Public Class KW_DB_Mgr
             GetDBSignature = RP
         Catch ex As Exception
             oLogger.AddLogEntry("DBErr202: " & Err.Number & ">" & Err.Description)
+            cnnClose()
         End Try
     End Function
     ''' <summary>
