@@ -177,11 +177,13 @@ Public Class CabinetAdminJobsTests
         StartCabinet()
         NewMgr()
         Dim aBefore, aAfter As String() : aBefore = Nothing : aAfter = Nothing
+        Dim iFilters As Integer
         LogOn(7, 1234)
         WhenThen(Function() Shown(Of frmAlarmView)() IsNot Nothing,
                  Sub()
                      Dim oList As ListView = Ctl(Of ListView)(Shown(Of frmAlarmView)(), "AlmListView")
                      aBefore = Rows(oList)
+                     iFilters = Ctl(Of ComboBox)(Shown(Of frmAlarmView)(), "ddwnAlarmFilter").Items.Count
                      For Each oItem As ListViewItem In oList.Items
                          oItem.Selected = (oItem.Text <> "2")
                      Next
@@ -198,6 +200,8 @@ Public Class CabinetAdminJobsTests
         Assert.Equal("1|2|2|", aBefore(1).Split({"|"c}, 4)(3))
         Assert.All(aBefore, Sub(r) Assert.Equal(Now.Year, CDate(r.Split("|"c)(2)).Year))
         Assert.Equal({aBefore(0)}, aAfter)
+        ' The filter offers all alarms and each of the three types (7, 3 and 14).
+        Assert.Equal(4, iFilters)
         Assert.Contains("KW1 FD LOGOFF(0)", CabinetLog())
         Assert.Empty(oDialogs.Messages)
     End Sub
@@ -425,6 +429,38 @@ Public Class CabinetAdminJobsTests
         Next
     End Sub
 
+    ''' <summary>Record number, CRC and checksum of each record of a cabinet table (1 keys, 3 groups), as a sync asks for them.</summary>
+    Private Function CabinetChecksums(ByVal iTable As Byte) As String()
+        Dim aRows As New List(Of String)
+        CabinetSession(Sub(oSCM, Reply)
+                           oSCM.LogOn(7, 1234)
+                           Reply()
+                           Dim Msg As New KWMsg With {.mCommand = KWMsg.Cmds.AUX_REQ_CRC_DATA, .mMsgSize = 3}
+                           Msg(0) = iTable
+                           oSCM.Send_KW_Msg(Msg, True)
+                           Dim R As KWMsg = Reply()
+                           For p As Integer = 0 To R.mMsgSize - 1 Step 6
+                               aRows.Add(R.GetInteger(p) & "|" & R.GetInteger(p + 2) & "|" & R.GetInteger(p + 4))
+                           Next
+                           oSCM.LogOff()
+                           Reply()
+                       End Sub)
+        Return aRows.ToArray
+    End Function
+
+    ''' <summary>The same of the PC's records, packed as the sync packs them to compare.</summary>
+    Private Function PCChecksums(ByVal eTable As KW_DB_Mgr.KWDBType) As String()
+        Dim aRows As New List(Of String)
+        Dim aList As Object() = oDB.BuildSyncList(eTable, False)
+        For i As Integer = 0 To aList.Length - 1
+            If aList(i) IsNot Nothing Then
+                aList(i).FreezeDry()
+                aRows.Add(i & "|" & aList(i).mCRC & "|" & aList(i).mChkSum)
+            End If
+        Next
+        Return aRows.ToArray
+    End Function
+
     <Fact>
     Public Sub DownloadDB_ThePCsDatabaseIntoTheCabinet()
         StartCabinet()
@@ -435,6 +471,9 @@ Public Class CabinetAdminJobsTests
         LogOn(7, 1234)
         Run(SCM_ControlMgr.KW_FunctionType.DOWNLOAD_DB)
         Assert.Empty(oDialogs.Messages)
+        ' Each key and group record arrived whole: its CRC and checksum, as a sync asks for them, are the PC's.
+        Assert.Equal(PCChecksums(KW_DB_Mgr.KWDBType.Keys), CabinetChecksums(1))
+        Assert.Equal(PCChecksums(KW_DB_Mgr.KWDBType.Groups), CabinetChecksums(3))
         ' What the cabinet holds now, read back.
         LogOn(7, 1234)
         Run(SCM_ControlMgr.KW_FunctionType.UPLOAD_DB)

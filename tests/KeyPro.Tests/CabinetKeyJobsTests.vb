@@ -132,6 +132,23 @@ Public Class CabinetKeyJobsTests
     End Sub
 
     <Fact>
+    Public Sub RemoveKeys_KeyNumberTypedAndEnter_ThatKeyReleased()
+        Using j As New KeyJob(oFix, Sub(db) SeedKeys(db, "Van", "Truck"),
+                              "serial 2345", "user 7 1234 1 Ann Smith", "key 1 Van 1 1", "key 2 Truck 1 2")
+            j.Logon(7, 1234)
+            j.OnForm(Of frmRemoveReturnKeyMain)(Sub(w)
+                                                    Dim oList As ComboBox = KeyJob.Ctl(Of ComboBox)(w, "Key_List")
+                                                    oList.Text = "2"
+                                                    oList.SelectionStart = 1
+                                                    DbWindow.Raise(oList, "OnKeyPress", New KeyPressEventArgs(ChrW(13)))
+                                                    KeyJob.Ctl(Of Button)(w, "OK_Cmd").PerformClick()
+                                                End Sub)
+            j.Run("RemoveKeyCmd")
+            Assert.Equal(New Dictionary(Of Integer, Integer) From {{2, 7}}, j.Cabinet.KeysOut())
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub RemoveAndReturnKeys_DualAndTripleKeys_SecondAndThirdUserLogOn_AllThreeCollected()
         Dim f As frmRemoveReturnKeyMain = Nothing
         Using j As New KeyJob(oFix, Sub(db) SeedKeys(db, "Safe", "Vault"),
@@ -315,6 +332,24 @@ Public Class CabinetKeyJobsTests
             j.Run("Rel_Loc_Cmd")
             Assert.Equal(New Dictionary(Of Integer, Integer) From {{2, 7}}, j.Cabinet.KeysOut())
             Assert.Empty(j.Messages)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ReleaseLocation_CancelledWhileTheCabinetAnswers_TheJobEndsOnce()
+        Using j As New KeyJob(oFix, Nothing, "serial 2345", "user 7 1234 1 Ann Smith", "key 2 Truck 2 5")
+            Dim iEnded As Integer
+            AddHandler j.Main.oSCM_Control_Mgr.KWFunctionComplete, Sub(f) iEnded += 1
+            j.Logon(7, 1234)
+            j.OnForm(Of frmRelLocation)(Sub(w)
+                                            KeyJob.Ctl(Of ComboBox)(w, "MaxVboxCmbo").SelectedIndex = 1
+                                            KeyJob.Ctl(Of TextBox)(w, "Slot_txt").Text = "5"
+                                            ' Cancel is clicked while the release waits for the cabinet's reply.
+                                            w.BeginInvoke(New MethodInvoker(Sub() KeyJob.Ctl(Of Button)(w, "Cancel_Cmd").PerformClick()))
+                                            KeyJob.Ctl(Of Button)(w, "OK_Cmd").PerformClick()
+                                        End Sub)
+            j.Run("Rel_Loc_Cmd")
+            Assert.Equal(1, iEnded)
         End Using
     End Sub
 

@@ -183,7 +183,7 @@ Public Class ReportTests
 
     <Fact>
     Public Sub TransactionReports_ListAlarmsByUserByKeyInconsistent()
-        FillCabinet()
+        Dim oDB As KW_DB_Mgr = FillCabinet()
         ' Started from another folder: Key-Pro.ini beside the program still gives the serial.
         Environment.CurrentDirectory = mFolder
         Dim frm As frmReportMain = OpenReports()
@@ -211,6 +211,13 @@ Public Class ReportTests
         s = Run(frm, 1, "RadRInconKey")
         Assert.Contains("Front door", s)
         Assert.DoesNotContain("Van", s)
+
+        ' Key 9 returned by Ann at 7 and by Bob at 7:30, then taken by Cid at 8: each keeps its row.
+        oDB.StoreTransactions({Trans(7, 17, mDay.AddHours(7), 1, 9, "Safe"), Trans(8, 17, mDay.AddHours(7.5), 2, 9, "Safe"), Trans(9, 18, mDay.AddHours(8), 3, 9, "Safe"), Nothing})
+        oDB.cnnClose()
+        s = Run(frm, 1, "RadRKey")
+        Assert.Matches("03/04/2025 07:30 +Ray, Bob", s)
+        Assert.Matches("03/04/2025 08:00 +Fox, Cid", s)
         Assert.Empty(oDialogs.Messages)
     End Sub
 
@@ -262,10 +269,15 @@ Public Class ReportTests
         Dim s As String = Run(frm, 4, "RadBtnDBUser")
         Assert.Contains("Ray, Bob", s)
         Assert.DoesNotContain("Lee, Ann", s)
+        ' Bob's personal information: three fields, the last on a line of its own.
+        Sql("INSERT INTO UsersInfo VALUES (2, 'E-2', 'Clerk', '555-0102', '', '', '', '', '', '', '', '')")
+        Ctl(Of CheckBox)(frm, "CkUserInfo").Checked = True
         s = Run(frm, 4, "RadBtnDBUserDetail")
         Assert.Contains("Ray, Bob", s)
         Assert.Contains("Safe", s)
+        Assert.Contains("555-0102", s)
         Assert.DoesNotContain("Fox, Cid", s)
+        Ctl(Of CheckBox)(frm, "CkUserInfo").Checked = False
         Ctl(Of ComboBox)(frm, "CombRDeactiveEquel").Text = ""
 
         ' Keys sorted by the third column, the stock number: Van S-10, Safe S-20, Front door S-30.

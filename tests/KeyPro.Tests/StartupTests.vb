@@ -119,6 +119,13 @@ Public Class StartupTests
     End Sub
 
     <Fact>
+    Public Sub Start_CabinetFolderGone_NoCabinetConfigured()
+        FirstRun("Lobby")
+        Directory.Delete(mDB, True)
+        Assert.Equal(KeyPro_ConfigMgr.InitStatus.NoKWIni, New KeyPro_ConfigMgr().Init())
+    End Sub
+
+    <Fact>
     Public Sub Logon_EnablesTheButtonsOfTheUsersLevel_LogoffDisablesThem()
         FirstRun("Lobby", New String()() {New String() {"Admin", "secret", "1"}, New String() {"Clerk", "pw4", "4"}, New String() {"Keyman", "pw3", "3"}})
         Dim sButtons As String() = {"KPConfig_Cmd", "KWConfig_Cmd", "KWDB_Cmd", "KWFunctions_Cmd", "KWReports_Cmd", "KWTransactions_Cmd", "Scheduler_Cb"}
