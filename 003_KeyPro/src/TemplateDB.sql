@@ -1,7 +1,7 @@
 -- TemplateDB.mdb: the empty database copied for each new cabinet (KW_DB_Mgr.NewDatabase).
 -- The build makes it with Debian's sqlite3 (an .mdb is an SQLite file for the Jet stand-in in
--- stubs/Jet). Columns, order and keys as KW_DB_Mgr.13.vb/14.vb create them for SQL Server; Jet
--- types: BIT is Yes/No, TEXT compares without regard to case. KW_Static.ID is the one AutoNumber.
+-- stubs/Jet). Columns, order and keys as KW_DB_Mgr.SQLServerTables.vb and SQLLoginsAndImport.vb
+-- create them for SQL Server; Jet types: BIT is Yes/No, TEXT compares without regard to case. KW_Static.ID is the one AutoNumber.
 PRAGMA page_size = 1024;
 CREATE TABLE Users (UserID SMALLINT PRIMARY KEY, UserFName TEXT(50) COLLATE NOCASE, UserLName TEXT(50) COLLATE NOCASE,
   UserPIN INT, UserAccessLevel TINYINT, RestKeyFlag BIT, SingleKeyAccFlag BIT, CardAccessFlag BIT,

@@ -96,7 +96,7 @@ Partial Public Class SCM_ControlMgr
             Msg_TimeOut = 254
             CommError = 255
 
-            '*** The names BotStateControler (SCM_ControlMgr.11.vb) uses for the same states
+            '*** The names BotStateControler (SCM_ControlMgr.ReturnKeyBot.vb) uses for the same states
             BotStart = Init                                 ' Start sets mNextState only, so the first state must be 0
             LoadReturnKeyForm = User1Validated
             Addition_BD_LogonProc = User2Validated
