@@ -1,7 +1,7 @@
 /*
  * Stand-in for the fingerprint reader's driver library bii_V1100.dll (a serial-port reader that
  * enrols, stores and verifies fingerprint templates). It exports the BII_* entry points of
- * 003_KeyPro/src/modPublic.vb that KeyPro calls, with the same arguments and structures, and does
+ * KeyPro/src/modPublic.vb that KeyPro calls, with the same arguments and structures, and does
  * the reader's work here:
  *   - the templates the reader holds are kept in bii_templates.dat beside this library
  *     (a 4-byte global threshold, then BII_Template records);
