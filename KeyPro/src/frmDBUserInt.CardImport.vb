@@ -442,7 +442,7 @@ Partial Public Class frmDBUserInt
         ' ID 1 takes eight hex boxes. CD_7 fills mCardData1 and CD_0 fills mCardData8, so the
         ' boxes are read from the highest number down. For example, "1F" becomes "&H1F", which is
         ' 31.
-        If iCardType = 1 Then
+        If iCardType = CardInfo.UserCardType.Standard_64Bit_Raw Then
             oCardInfo.mCardData1 = HexBoxValue(CD_7.Text)
             oCardInfo.mCardData2 = HexBoxValue(CD_6.Text)
             oCardInfo.mCardData3 = HexBoxValue(CD_5.Text)
@@ -510,19 +510,19 @@ Partial Public Class frmDBUserInt
     End Sub
 
 	' Sort direction toggles of lvwRest and LvwGrpKey: 1 ascending, 2 descending.
-	Dim t, u As Integer
+	Dim mRestSortOrder, mGrpKeySortOrder As Integer
 
 	Private Sub lvwRest_ColumnClick(ByVal sender As Object, ByVal e As System.Windows.Forms.ColumnClickEventArgs) Handles lvwRest.ColumnClick
 		Dim AcendingSort As Boolean
 
 		' One shared flag sets the direction, so it alternates on every click, whatever column is
 		' clicked.
-		If t = 1 Then
+		If mRestSortOrder = 1 Then
 			AcendingSort = False
-			t = 2
+			mRestSortOrder = 2
 		Else
 			AcendingSort = True
-			t = 1
+			mRestSortOrder = 1
 		End If
 
 		' Create an instance of the ListView column sorter and
@@ -538,12 +538,12 @@ Partial Public Class frmDBUserInt
 	Private Sub LvwGrpKey_ColumnClick(ByVal sender As Object, ByVal e As System.Windows.Forms.ColumnClickEventArgs) Handles LvwGrpKey.ColumnClick
 		Dim AcendingSort As Boolean
 
-		If u = 1 Then
+		If mGrpKeySortOrder = 1 Then
 			AcendingSort = False
-			u = 2
+			mGrpKeySortOrder = 2
 		Else
 			AcendingSort = True
-			u = 1
+			mGrpKeySortOrder = 1
 		End If
 
 		' Create an instance of the ListView column sorter and
