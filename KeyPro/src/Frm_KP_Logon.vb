@@ -49,7 +49,7 @@ Public Class frm_KP_Logon
             myDoneResponsePtr = oScurMgr.UserKP_Login(myUserNameStr, myPasswordStr)
             RaiseEvent Done(myDoneResponsePtr, False, myUserNameStr)
         Else
-            myErrMsgStr = gf_Get_GlobalString(CStr("0975"))
+            myErrMsgStr = gf_Get_GlobalString("0975")
             MsgBox(myErrMsgStr)
         End If
 

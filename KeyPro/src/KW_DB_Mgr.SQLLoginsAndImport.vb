@@ -64,7 +64,7 @@ Partial Public Class KW_DB_Mgr
         Try
             With sInfo
                 .Init()
-                .LoadKW_Config_Params((DBName))
+                .LoadKW_Config_Params(DBName)
                 ' With Windows authentication the connection string comes from GetSQLParameters;
                 ' otherwise the stored one is used. The master connection always uses the
                 ' configured SQL login.

@@ -209,7 +209,7 @@ Public Class KeyPro_ConfigMgr
         oKW_INI_Mgr.SetKeyValue("LAN", "IPAdr", KW_Params.mIpAddress)
         oKW_INI_Mgr.SetKeyValue("LAN", "RemotePort", CStr(KW_Params.mIPRemotePort))
 
-        oKW_INI_Mgr.SetKeyValue("SCHEDULER", "Enabled", CStr(KW_Params.mTransDownload.ToString))
+        oKW_INI_Mgr.SetKeyValue("SCHEDULER", "Enabled", KW_Params.mTransDownload.ToString)
         oKW_INI_Mgr.SetKeyValue("AutomatedAlert", "EmailAlert", CStr(KW_Params.mEmailAlarmConfigFlag))
 
         oKW_INI_Mgr.SetKeyValue("AutomatedAlert", "SMTPServer", KW_Params.mSMTPServer)

@@ -118,8 +118,8 @@ Public Class frmAlarmView
         For k = 0L To CLng(Alarms.GetLength(0) - 1)
             ' Sorting puts equal IDs together, and only an ID above the last one added gets an
             ' entry. Repeats of a type show once, and IDs of 0 or less never show.
-            If Val(Alarms(CInt(k))) > StartAt Then
-                StartAt = CInt(Val(Alarms(CInt(k))))
+            If Alarms(CInt(k)) > StartAt Then
+                StartAt = CInt(Alarms(CInt(k)))
                 sDescription = Alarm.getAlarmDescriptor(CType(StartAt, KWAlarm.AlarmType))
                 ddwnAlarmFilter.Items.Add(New KWAlarmFilter(StartAt, sDescription))
             End If
@@ -314,7 +314,7 @@ Public Class frmAlarmView
         For Index = 0 To (ItemCount - 1)
             olistitem = selitems.Item(Index)
             ' Val returns 0 when the text is not numeric.
-            AlmCancelList(Index) = CInt(Val(CStr(olistitem.Text)))
+            AlmCancelList(Index) = CInt(Val(olistitem.Text))
         Next
 
         ' The field is created at declaration, so it is never Nothing here. The timer stays off

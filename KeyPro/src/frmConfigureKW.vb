@@ -436,7 +436,7 @@ Public Class frmConfigureKW
         End If
         If SQLServerFlag Then
             If SA_Login_txt.Text = "" Or SA_PW_txt.Text = "" Then
-                MsgBox(("Please enter a SQL Login and Password for this system"))
+                MsgBox("Please enter a SQL Login and Password for this system")
                 bSaveOK = False
                 Exit Function
             End If
@@ -608,13 +608,13 @@ Public Class frmConfigureKW
             ' both messages can appear.
             If Not (SaAccountReady) Then
                 bSaveOK = False
-                MsgBox(("Please Enter SA account name and PW to create database."))
+                MsgBox("Please Enter SA account name and PW to create database.")
             End If
         End If
 
 
         If EmailAlert_CB.Checked And SMTP_Mail_txt.Text = "" Then
-            MsgBox(("Please Enter SMTP Mail Server "))
+            MsgBox("Please Enter SMTP Mail Server ")
             bSaveOK = False
         End If
         If bSaveOK Then

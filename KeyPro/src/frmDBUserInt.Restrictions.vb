@@ -79,9 +79,9 @@ Partial Public Class frmDBUserInt
                 If KeyFlag Then
                     ' Keys are padded to four digits (7 gives "0007") and groups to three (7 gives
                     ' "007"). FindRow matches rows on this exact text.
-                    sFilter = CStr(Format(oRow(0), "0000"))
+                    sFilter = Format(oRow(0), "0000")
                 Else
-                    sFilter = CStr(Format(oRow(0), "000"))
+                    sFilter = Format(oRow(0), "000")
                 End If
 
                 oItem = New ListViewItem(sFilter)
