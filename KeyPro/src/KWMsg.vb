@@ -239,7 +239,7 @@ Public Class KWMsg
     ''' </summary>
     Public Enum MsgStatus
         empty_nullPacket = 0        ' a record follows
-        No_More_Data = 68           ' = KWStatusReply.AUX_TRANSACTION_DB_EMPTY
+        No_More_Data = SCM_ControlMgr.KWStatusReply.AUX_TRANSACTION_DB_EMPTY
         SSN_Invalid = &H60          ' serial number does not match the cabinet
     End Enum
 
@@ -448,8 +448,6 @@ Public Class KWMsg
         mCommand = 0
 
         ' reset message data
-        Dim llIndex As Integer
-        MsgData(llIndex) = 0
         Array.Clear(MsgData, 0, MAX_BUFF_SIZE)
 
     End Sub
