@@ -25,7 +25,7 @@ Imports System.Net.Sockets
 
 Public Module Cabinet
 
-    Enum C
+    Enum Command
         LOGON = 1 : LOGOFF = 3 : MULTI_USER_LOGIN = 5 : SET_SLV_DR_SENSOR_DATA = 18 : GETSET_CARDREADER_TYPE = 20
         GET_SYS_SLAVE_SETTINGS = 22 : CLEAR_RESERVATION_DB = 67 : UPD_RESERVATION = 69 : CLEAR_PREDEFINED_NOTES = 71
         UPD_PREDEFINED_NOTE = 73 : UPD_USER_DB_RECORD = 75 : GET_USER_DB_RECORD = 77 : GET_KEY_DB_RECORD = 80
@@ -53,8 +53,8 @@ Public Module Cabinet
     Const USERS As Integer = 0, KEYS As Integer = 1, GROUPS As Integer = 3, TZS As Integer = 4
     ReadOnly RecLen() As Integer = {56, 45, 106, 223, 27}
     ReadOnly CrcPos() As Integer = {52, 40, 102, 219, 23}
-    ReadOnly RecCmd() As C = {C.GET_USER_DB_RECORD, C.GET_KEY_DB_RECORD, C.GET_RESTRIC_NODE_DB_RECORD, C.GET_GROUP_DB_RECORD, C.GET_TZ_DB_RECORD}
-    ReadOnly UpdCmd() As C = {C.UPD_USER_DB_RECORD, C.UPD_KEY_DB_RECORD, C.UPD_RESTRIC_NODE_DB_RECORD, C.UPD_GROUP_DB_RECORD, C.UPD_TZ_DB_RECORD}
+    ReadOnly RecCmd() As Command = {Command.GET_USER_DB_RECORD, Command.GET_KEY_DB_RECORD, Command.GET_RESTRIC_NODE_DB_RECORD, Command.GET_GROUP_DB_RECORD, Command.GET_TZ_DB_RECORD}
+    ReadOnly UpdCmd() As Command = {Command.UPD_USER_DB_RECORD, Command.UPD_KEY_DB_RECORD, Command.UPD_RESTRIC_NODE_DB_RECORD, Command.UPD_GROUP_DB_RECORD, Command.UPD_TZ_DB_RECORD}
     ' Event codes (KeyPro's DB_Transaction.KW3_T)
     Const EV_LOGON As Integer = 1, EV_RETURN As Integer = 17, EV_REMOVE As Integer = 18, EV_REMOVE_REL_LOC As Integer = 20
     Const EV_TIME_SET As Integer = 48, EV_DATE_SET As Integer = 49, EV_ALARM_CANCEL As Integer = 128
@@ -104,7 +104,7 @@ Public Module Cabinet
         Dim Hdr(5) As Byte
         Dim Data() As Byte
         Dim Size, Cmd As Integer
-        Dim RCmd As C
+        Dim RCmd As Command
         Dim Reply() As Byte
         mUser = -1 : mBackDoor = False : mEvents.Clear()
         Try
@@ -125,13 +125,13 @@ Public Module Cabinet
                 End If
                 Cmd = Hdr(4) * 256 + Hdr(5)
                 ReDim Preserve Data(Size - 1)
-                RCmd = CType(Cmd + 1, C)
+                RCmd = CType(Cmd + 1, Command)
                 Try
-                    Reply = Answer(CType(Cmd, C), Data, RCmd)
+                    Reply = Answer(CType(Cmd, Command), Data, RCmd)
                 Catch ex As Exception                                   ' a request the cabinet cannot read
-                    RCmd = C.ERR : Reply = {66}
+                    RCmd = Command.ERR : Reply = {66}
                 End Try
-                Console.WriteLine("{0} {1}({2}) -> {3}", If(Hdr(0) = &H5A, "BD", "FD"), CType(Cmd, C), Size, If(Reply Is Nothing, "-", RCmd.ToString & " [" & String.Join(" ", Reply.Take(8)) & If(Reply.Length > 8, " ..", "") & "]"))
+                Console.WriteLine("{0} {1}({2}) -> {3}", If(Hdr(0) = &H5A, "BD", "FD"), CType(Cmd, Command), Size, If(Reply Is Nothing, "-", RCmd.ToString & " [" & String.Join(" ", Reply.Take(8)) & If(Reply.Length > 8, " ..", "") & "]"))
                 If Reply IsNot Nothing Then
                     Dim F As New List(Of Byte) From {Hdr(0), Hdr(1)}
                     PutWord(F, Reply.Length) : PutWord(F, RCmd) : F.AddRange(Reply)
@@ -166,87 +166,87 @@ Public Module Cabinet
 #End Region
 
 #Region "Commands"
-    Function Answer(ByVal Cmd As C, ByVal D() As Byte, ByRef RCmd As C) As Byte()
+    Function Answer(ByVal Cmd As Command, ByVal D() As Byte, ByRef RCmd As Command) As Byte()
         Dim R As New List(Of Byte) From {0}
         Dim i, K As Integer
         Select Case Cmd
-            Case C.LOGON, C.LOGOFF, C.BD_LOGON, C.BD_LOGOFF, C.FRONTDOOR_PING_NO_REPLY, C.BACKDOOR_PING_NORESPONCE
+            Case Command.LOGON, Command.LOGOFF, Command.BD_LOGON, Command.BD_LOGOFF, Command.FRONTDOOR_PING_NO_REPLY, Command.BACKDOOR_PING_NORESPONCE
             Case Else
                 ' Back-door commands (4096 and up) need the back door open, the others a user logged on.
-                If If(Cmd >= 4096, Not mBackDoor, mUser < 0) Then RCmd = C.ERR : Return {2}
+                If If(Cmd >= 4096, Not mBackDoor, mUser < 0) Then RCmd = Command.ERR : Return {2}
         End Select
 
         Select Case Cmd
-            Case C.FRONTDOOR_PING_NO_REPLY, C.BACKDOOR_PING_NORESPONCE
+            Case Command.FRONTDOOR_PING_NO_REPLY, Command.BACKDOOR_PING_NORESPONCE
                 Return Nothing
-            Case C.LOGON
-                If mKeypadBusy Then RCmd = C.ERR : Return {3}
+            Case Command.LOGON
+                If mKeypadBusy Then RCmd = Command.ERR : Return {3}
                 K = Word(D, 0)
                 If Not mTables(USERS).ContainsKey(K) OrElse Word(mTables(USERS)(K), 2) <> Word(D, 2) OrElse (mTables(USERS)(K)(47) And &H20) <> 0 Then Return {2}
                 mUser = K : mUser2 = -1 : mUser3 = -1 : mBackDoor = False : mEvents.Clear()
                 R = New List(Of Byte) : PutWord(R, K) : PutWord(R, K) : R.AddRange(UserName(K, 32))
                 AddTrans(EV_LOGON, R)
                 Return {0}
-            Case C.LOGOFF
+            Case Command.LOGOFF
                 mUser = -1
                 Return {0}
-            Case C.BD_LOGON
+            Case Command.BD_LOGON
                 If D.Length < 4 OrElse Serial(D, 0) <> mSerial Then Return {&H60}
                 mBackDoor = True
                 Return {0}
-            Case C.BD_LOGOFF
+            Case Command.BD_LOGOFF
                 mBackDoor = False
                 Return {0}
 
                 ' ----- users 2 and 3, key status
-            Case C.CONFIRM_USER_PIN, C.QUERY_MU_LOGIN_4_KEYLIST
-                If mKeypadBusy And Cmd = C.CONFIRM_USER_PIN Then RCmd = C.ERR : Return {3}
+            Case Command.CONFIRM_USER_PIN, Command.QUERY_MU_LOGIN_4_KEYLIST
+                If mKeypadBusy And Cmd = Command.CONFIRM_USER_PIN Then RCmd = Command.ERR : Return {3}
                 K = UserByCrc(D, 1)
                 If K < 0 Then Return {2}
-                If Cmd = C.CONFIRM_USER_PIN Then Return {0}
+                If Cmd = Command.CONFIRM_USER_PIN Then Return {0}
                 If D(0) = 2 Then mUser2 = K Else mUser3 = K
                 R.Add(D(0)) : PutWord(R, K) : R.Add(D(5))
                 For i = 6 To D.Length - 2 Step 2
                     PutWord(R, Word(D, i)) : R.Add(If(mTables(KEYS).ContainsKey(Word(D, i)), 1, 0))
                 Next
-            Case C.MULTI_USER_LOGIN
+            Case Command.MULTI_USER_LOGIN
                 mUser2 = UserByCrc(D, 0) : mUser3 = UserByCrc(D, 4)
-            Case C.GET_USER_KEY_STATUS, C.GET_SKR_STATUS
+            Case Command.GET_USER_KEY_STATUS, Command.GET_SKR_STATUS
                 K = Word(D, 2)
                 R.Add(0) : PutWord(R, K)
                 If Not mTables(KEYS).ContainsKey(K) Then
                     R.Add(6)
-                ElseIf Cmd = C.GET_USER_KEY_STATUS Then
+                ElseIf Cmd = Command.GET_USER_KEY_STATUS Then
                     R.Add(If(mOutBy.ContainsKey(K), 0, {1, 3, 4}(MultiUser(K))))    ' 0 out (by), 1 in, 3/4 in for 2/3 users
                 Else
                     R.Add(If(mOutBy.ContainsKey(K), ReturnStatus(K), 1))             ' returning a key that is in: 1
                 End If
                 PutWord(R, If(mOutBy.ContainsKey(K), mOutBy(K), 0))
-            Case C.GET_SKR23_STATUS
+            Case Command.GET_SKR23_STATUS
                 R.Add(0) : R.Add(0)
                 For i = 7 To D.Length - 2 Step 2
                     K = Word(D, i)
                     PutWord(R, K) : R.Add(If(mOutBy.ContainsKey(K) AndAlso mTables(KEYS).ContainsKey(K), ReturnStatus(K), 0))
                 Next
-            Case C.GET_KEY_RETURN_MODE
+            Case Command.GET_KEY_RETURN_MODE
                 R = New List(Of Byte) From {CByte({2, 1, 3}(mOptions(3) Mod 3)), CByte(MaxBox()), CByte(If(mOptions(11) <> 0, 1, 0))}
 
                 ' ----- key removal and return
-            Case C.REMOVE_KEY_START, C.REMOVE_GROUP_START, C.RETURN_KEY_AUTO_START, C.RETURN_KEY_MANUAL_START, C.RETURN_KEY_NONRANDOM_START
+            Case Command.REMOVE_KEY_START, Command.REMOVE_GROUP_START, Command.RETURN_KEY_AUTO_START, Command.RETURN_KEY_MANUAL_START, Command.RETURN_KEY_NONRANDOM_START
                 mEvents.Clear()
-            Case C.REMOVE_KEY_LIST
+            Case Command.REMOVE_KEY_LIST
                 mUser2 = UserByCrc(D, 0) : mUser3 = UserByCrc(D, 4)
                 Return ReleaseKeys(Enumerable.Range(0, (D.Length - 9) \ 4).ToDictionary(Function(n) Word(D, 9 + 4 * n), Function(n) Word(D, 11 + 4 * n)))
-            Case C.REMOVE_GROUP_DATA
+            Case Command.REMOVE_GROUP_DATA
                 If Not mTables(GROUPS).ContainsKey(D(0)) Then Return {1}
                 Dim G() As Byte = mTables(GROUPS)(D(0))
                 Return ReleaseKeys(Enumerable.Range(0, 100).Select(Function(n) Word(G, 17 + 2 * n)).Where(Function(n) n > 0).ToDictionary(Function(n) n, Function(n) 0))
-            Case C.RETURN_KEY_AUTO_KEY_CT, C.RETURN_KEY_MANUAL_BOXNO, C.RETURN_KEY_LIST
+            Case Command.RETURN_KEY_AUTO_KEY_CT, Command.RETURN_KEY_MANUAL_BOXNO, Command.RETURN_KEY_LIST
                 Dim Notes As Dictionary(Of Integer, Integer) = Enumerable.Range(0, (D.Length - 1) \ 4).ToDictionary(Function(n) Word(D, 1 + 4 * n), Function(n) Word(D, 3 + 4 * n))
                 Dim KeyList As IEnumerable(Of Integer) = Notes.Keys.ToList
                 ' Without a list the user puts back his keys: any D(0) of them, or those of box D(0).
-                If Not KeyList.Any And Cmd = C.RETURN_KEY_AUTO_KEY_CT Then KeyList = mOutBy.Keys.OrderBy(Function(n) If(mOutBy(n) = mUser, 0, 1)).Take(D(0)).ToList
-                If Not KeyList.Any And Cmd = C.RETURN_KEY_MANUAL_BOXNO Then KeyList = mOutBy.Keys.Where(Function(n) mOutBy(n) = mUser And mTables(KEYS)(n)(36) = D(0)).ToList
+                If Not KeyList.Any And Cmd = Command.RETURN_KEY_AUTO_KEY_CT Then KeyList = mOutBy.Keys.OrderBy(Function(n) If(mOutBy(n) = mUser, 0, 1)).Take(D(0)).ToList
+                If Not KeyList.Any And Cmd = Command.RETURN_KEY_MANUAL_BOXNO Then KeyList = mOutBy.Keys.Where(Function(n) mOutBy(n) = mUser And mTables(KEYS)(n)(36) = D(0)).ToList
                 For Each K In KeyList
                     If mOutBy.ContainsKey(K) Then
                         KeyTrans({EV_RETURN, 37, 39}(MultiUser(K)), K, If(Notes.ContainsKey(K), Notes(K), 0))
@@ -254,13 +254,13 @@ Public Module Cabinet
                         mEvents.Enqueue(KeyEvent(K))
                     End If
                 Next
-            Case C.GET_SM_STATUS_SLASH_CONT
+            Case Command.GET_SM_STATUS_SLASH_CONT
                 ' One key taken or put back per reply (bit 1, event 5, key); then done (bits 1 and 0).
                 Return If(mEvents.Count > 0, mEvents.Dequeue(), New Byte() {3, 0, 0, 0, 0})
-            Case C.REL_LOCATION_REQ
-                RCmd = C.REL_LOCATION_REPLY
+            Case Command.REL_LOCATION_REQ
+                RCmd = Command.REL_LOCATION_REPLY
                 R.Add(CByte(MaxBox()))
-            Case C.REL_LOCATION_DATA
+            Case Command.REL_LOCATION_DATA
                 If D(0) < 1 Or D(0) > MaxBox() Or Word(D, 1) < 1 Then Return {71}
                 For Each K In mTables(KEYS).Keys.Where(Function(n) Not mOutBy.ContainsKey(n) And (mTables(KEYS)(n)(36) And &H3F) = D(0) And mTables(KEYS)(n)(37) = Word(D, 1)).ToList
                     KeyTrans(EV_REMOVE_REL_LOC, K, 0)
@@ -268,39 +268,39 @@ Public Module Cabinet
                 Next
 
                 ' ----- settings
-            Case C.SETUP_START
+            Case Command.SETUP_START
                 R.Add(0) : R.AddRange(Text(Format(mSerial, "000000"), 6)) : R.Add(2)
-            Case C.GET_SYSTEM_TIME_DATE
+            Case Command.GET_SYSTEM_TIME_DATE
                 R = New List(Of Byte) : PutWord(R, DateWord(Clock())) : PutWord(R, TimeWord(Clock()))
                 R.Add(CByte(Clock().Second)) : R.Add(CByte(mTimeFormat)) : R.Add(mOptions(1))
-            Case C.UPD_SYSTEM_TIME
+            Case Command.UPD_SYSTEM_TIME
                 mClockOffset = Clock().Date.AddHours(D(0)).AddMinutes(D(1)).AddSeconds(D(2)) - Date.Now
                 mTimeFormat = D(3)
                 MiscTrans(EV_TIME_SET)
-            Case C.UPD_SYSTEM_DATE
+            Case Command.UPD_SYSTEM_DATE
                 mClockOffset = New Date(2000 + D(2), D(1), D(0)).Add(Clock().TimeOfDay) - Date.Now
                 mOptions(1) = D(3)
                 MiscTrans(EV_DATE_SET)
-            Case C.GETSET_SETUP_OPTIONS
+            Case Command.GETSET_SETUP_OPTIONS
                 If D(0) = 1 Then Array.Copy(D, 1, mOptions, 1, Math.Min(51, D.Length - 1)) Else R.AddRange(mOptions.Skip(1))
-            Case C.GETSET_CARDREADER_TYPE
+            Case Command.GETSET_CARDREADER_TYPE
                 If D(0) = 1 Then mCardReader = D(1) Else R.Add(0) : R.Add(CByte(mCardReader))
-            Case C.GET_SYS_SLAVE_SETTINGS
+            Case Command.GET_SYS_SLAVE_SETTINGS
                 R.Add(CByte(MaxBox())) : R.AddRange(mDoorSensor.Skip(1).Take(MaxBox()))
-            Case C.SET_SLV_DR_SENSOR_DATA
+            Case Command.SET_SLV_DR_SENSOR_DATA
                 mDoorSensor(D(0) And 63) = D(1)
-            Case C.INDENTIFY
+            Case Command.INDENTIFY
                 R.Add(0) : R.AddRange(Text(Format(mSerial, "000000"), 6)) : R.AddRange(Text("SIM 1.0", 7)) : R.AddRange(Text("10", 2))
                 R.AddRange(New Byte(5) {}) : R.AddRange(Text("0100ENG ", 8)) : R.AddRange(Text(New String("0"c, 33), 33))
 
                 ' ----- alarms
-            Case C.GET_ALARM_LIST_START
+            Case Command.GET_ALARM_LIST_START
                 mCursor = 0
-            Case C.GET_ALARM_RECORD
+            Case Command.GET_ALARM_RECORD
                 If D(0) = 1 Then mCursor = 0
                 If mCursor >= mAlarms.Count Then Return {69}
                 R.AddRange(mAlarms(mCursor)) : mCursor += 1
-            Case C.CANCEL_ALARM_LIST_REQ
+            Case Command.CANCEL_ALARM_LIST_REQ
                 For i = 0 To D.Length - 2 Step 2
                     Dim ID As Integer = Word(D, i)
                     For Each A In mAlarms.Where(Function(x) ID > 0 And Word(x, 0) = ID).ToList
@@ -311,72 +311,72 @@ Public Module Cabinet
                 Next
 
                 ' ----- transactions
-            Case C.REQ_UNREPORTED_TRANS_CNT
+            Case Command.REQ_UNREPORTED_TRANS_CNT
                 R = New List(Of Byte) : PutWord(R, mTrans.Count - mReported)
-            Case C.REQ_TRANSACTION_DL_START
+            Case Command.REQ_TRANSACTION_DL_START
                 If Serial(D, 0) <> mSerial Then Return {&H60}
                 mCursor = mReported
-            Case C.GET_TRANSACTION
+            Case Command.GET_TRANSACTION
                 If mCursor >= mTrans.Count Then Return {68}
                 R.AddRange(mTrans(mCursor)) : mCursor += 1
-            Case C.PC_ARCHIVE_CONFIRM
+            Case Command.PC_ARCHIVE_CONFIRM
                 mReported = Math.Max(mReported, mCursor)
 
                 ' ----- database: backup, restore, sync
-            Case C.BACKUP_START, C.RESTORE_START, C.SYNC_START_REQ
+            Case Command.BACKUP_START, Command.RESTORE_START, Command.SYNC_START_REQ
                 If Serial(D, 0) <> mSerial Then Return {&H60}
                 R.Add(0)                                                ' not biometric
-                If Cmd = C.BACKUP_START Then
+                If Cmd = Command.BACKUP_START Then
                     For Each T In {0, 1, 3, 4, 2}
                         PutWord(R, mTables(T).Count)
                     Next
                 End If
-            Case C.BU_STARTFILE
+            Case Command.BU_STARTFILE
                 mTable = D(0) : mCursor = 0
-            Case C.BU_GETNEXTRECORD
+            Case Command.BU_GETNEXTRECORD
                 RCmd = RecCmd(mTable) + 1
                 If mCursor >= mTables(mTable).Count Then Return {1}
                 R.AddRange(mTables(mTable).Values.ElementAt(mCursor)) : mCursor += 1
-            Case C.GET_USER_DB_RECORD, C.GET_KEY_DB_RECORD, C.GET_RESTRIC_NODE_DB_RECORD, C.GET_GROUP_DB_RECORD, C.GET_TZ_DB_RECORD
+            Case Command.GET_USER_DB_RECORD, Command.GET_KEY_DB_RECORD, Command.GET_RESTRIC_NODE_DB_RECORD, Command.GET_GROUP_DB_RECORD, Command.GET_TZ_DB_RECORD
                 Dim T As Integer = Array.IndexOf(RecCmd, Cmd)
                 K = If(T >= GROUPS, D(0), Word(D, 0))
                 If Not mTables(T).ContainsKey(K) Then Return {1}
                 R.AddRange(mTables(T)(K))
-            Case C.SELECT_DB_RESET
+            Case Command.SELECT_DB_RESET
                 mTables(D(0)).Clear()
                 If D(0) = KEYS Then mOutBy.Clear()
-            Case C.UPD_USER_DB_RECORD, C.UPD_KEY_DB_RECORD, C.UPD_RESTRIC_NODE_DB_RECORD, C.UPD_GROUP_DB_RECORD, C.UPD_TZ_DB_RECORD
+            Case Command.UPD_USER_DB_RECORD, Command.UPD_KEY_DB_RECORD, Command.UPD_RESTRIC_NODE_DB_RECORD, Command.UPD_GROUP_DB_RECORD, Command.UPD_TZ_DB_RECORD
                 Dim T As Integer = Array.IndexOf(UpdCmd, Cmd)
                 Dim Rec(RecLen(T) - 1) As Byte
                 Array.Copy(D, If(T >= GROUPS, 1, 3), Rec, 0, Math.Min(RecLen(T), D.Length - If(T >= GROUPS, 1, 3)))
                 K = RecNo(T, Rec)
                 If D(0) = 2 Then mTables(T).Remove(K) Else mTables(T)(K) = Rec      ' 2 = delete
-            Case C.GET_DB_FLAG_SIGS
+            Case Command.GET_DB_FLAG_SIGS
                 R.AddRange(mSigs)                                       ' no table changed here
-            Case C.SET_DB_FLAG_SIGS
+            Case Command.SET_DB_FLAG_SIGS
                 Array.Copy(D, 1, mSigs, 0, 10)
-            Case C.REQ_CRC_DATA
+            Case Command.REQ_CRC_DATA
                 R.Clear()
                 For Each Pair In mTables(D(0)).Where(Function(x) x.Key >= Word(D, 1)).Take(80)
                     PutWord(R, Pair.Key) : PutWord(R, Word(Pair.Value, CrcPos(D(0)))) : PutWord(R, Word(Pair.Value, CrcPos(D(0)) + 2))
                 Next
-            Case C.BIO_GETUSERTEMPLATE
+            Case Command.BIO_GETUSERTEMPLATE
                 Return {1}
-            Case C.CLR_BIO_FLAG, C.BIO_CLR_USER_TEMPLATE, C.BIO_CLR_ALL_TEMPLATES, C.UPD_BIO_TEMPLATE
-            Case C.CLEAR_PREDEFINED_NOTES
+            Case Command.CLR_BIO_FLAG, Command.BIO_CLR_USER_TEMPLATE, Command.BIO_CLR_ALL_TEMPLATES, Command.UPD_BIO_TEMPLATE
+            Case Command.CLEAR_PREDEFINED_NOTES
                 mNotes.Clear()
-            Case C.UPD_PREDEFINED_NOTE
+            Case Command.UPD_PREDEFINED_NOTE
                 mNotes(D(0)) = Str(D, 1, 40)
-            Case C.CLEAR_RESERVATION_DB
+            Case Command.CLEAR_RESERVATION_DB
                 mReservations.Clear()
-            Case C.UPD_RESERVATION
+            Case Command.UPD_RESERVATION
                 mReservations.Add(D.Skip(1).ToArray)
 
                 ' ----- live reports: keys out, keys in, each key and alarm
-            Case C.LIVE_KEY_START
+            Case Command.LIVE_KEY_START
                 mCursor = 0
-            Case C.KEY_KEY_IN_USE_GET, C.KEY_INVENTORY_GET
-                Dim Out As Boolean = (Cmd = C.KEY_KEY_IN_USE_GET)
+            Case Command.KEY_KEY_IN_USE_GET, Command.KEY_INVENTORY_GET
+                Dim Out As Boolean = (Cmd = Command.KEY_KEY_IN_USE_GET)
                 Dim List = mTables(KEYS).Keys.Where(Function(n) mOutBy.ContainsKey(n) = Out).Skip(mCursor).Take(If(Out, 24, 120)).ToList
                 If List.Count = 0 Then Return {1}
                 R.Add(CByte(List.Count))                                ' records from byte 2
@@ -389,7 +389,7 @@ Public Module Cabinet
                     End If
                 Next
                 mCursor += List.Count
-            Case C.LIVE_KEY_GET
+            Case Command.LIVE_KEY_GET
                 ' One key or alarm a reply: 2 transaction, 3 alarm, 4 key in, 5 box, 6 slot, 8 key, 10 date,
                 ' 12 time, 14 seconds, 15 user 1, 17 user 2, 19 user 3, 21 flags.
                 If mCursor >= mTables(KEYS).Count + mAlarms.Count Then Return {1}
@@ -411,7 +411,7 @@ Public Module Cabinet
                 End If
                 mCursor += 1
             Case Else
-                RCmd = C.ERR : Return {1}                               ' unknown command
+                RCmd = Command.ERR : Return {1}                               ' unknown command
         End Select
         Return R.ToArray
     End Function
