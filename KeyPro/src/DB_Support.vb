@@ -146,9 +146,9 @@ Public Class DB_Resv_Record
         '-------------------------------------------
         mDataByteArray(11) = 0
         mDataByteArray(12) = 0
-        Dim chkSum As Integer = Calc_ChkSum()
-        mDataByteArray(11) = gf_GetHighByte(chkSum) 'One and the same all messages are 14 bytes
-        mDataByteArray(12) = gf_GetLowByte(chkSum)
+        mChkSum = Calc_ChkSum()
+        mDataByteArray(11) = gf_GetHighByte(mChkSum) 'One and the same all messages are 14 bytes
+        mDataByteArray(12) = gf_GetLowByte(mChkSum)
     End Sub
     '--------------------------------------
     Private Function Calc_ChkSum() As Integer

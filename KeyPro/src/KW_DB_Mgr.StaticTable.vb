@@ -55,7 +55,7 @@ Partial Public Class KW_DB_Mgr
         Catch ex As Exception
             oLogger.AddLogEntry("DBErr205: " & Err.Number & ">" & Err.Description)
             If drStatic IsNot Nothing Then drStatic.Close()
-            If cnn IsNot Nothing Then cnn.Close()
+            cnnClose()
         End Try
     End Function
 
@@ -139,7 +139,7 @@ Partial Public Class KW_DB_Mgr
         Catch ex As Exception
             oLogger.AddLogEntry("DBErr206: " & Err.Number & ">" & Err.Description)
             If drStatic IsNot Nothing Then drStatic.Close()
-            If cnn IsNot Nothing Then cnn.Close()
+            cnnClose()
         End Try
     End Function
 
@@ -180,7 +180,7 @@ Partial Public Class KW_DB_Mgr
         Catch ex As Exception
             oLogger.AddLogEntry("DBErr207: " & Err.Number & ">" & Err.Description)
             If drStatic IsNot Nothing Then drStatic.Close()
-            If cnn IsNot Nothing Then cnn.Close()
+            cnnClose()
         End Try
     End Function
 
