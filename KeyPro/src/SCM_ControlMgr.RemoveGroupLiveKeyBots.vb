@@ -367,8 +367,8 @@ Partial Class SCM_ControlMgr
                       OptProc.ParsePollingStatus)
 
             ' After a poll, a finished task moves on to logoff. A poll still in progress re-arms
-            ' the timer at 333 ms. Any other outcome, such as CommError or Msg_TimeOut, is routed
-            ' to GrpRemoveActionComplete, which ends with FunctionComplete.
+            ' the timer at 333 ms. CommError and Msg_TimeOut re-enter the state machine, which
+            ' reports them and logs off where the cabinet still answers.
             If oBotStateControl.mActiveState = FuncSt.GrpRemoveActionComplete Then
                 oBotStateControl.mActiveState = FuncSt.LogOff_FD
                 BotStateControler()
@@ -377,7 +377,6 @@ Partial Class SCM_ControlMgr
                 oPollingTimer.Enabled = True
 
             Else
-                oBotStateControl.mActiveState = FuncSt.GrpRemoveActionComplete
                 BotStateControler()
             End If
         End Sub

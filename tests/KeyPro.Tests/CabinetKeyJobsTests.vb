@@ -377,7 +377,7 @@ Public Class CabinetKeyJobsTests
     End Sub
 
     <Fact>
-    Public Sub CabinetStopsAnswering_RemoveKeysWhileReleasing_PollingEndsNotResponding()
+    Public Sub CabinetStopsAnswering_RemoveKeysOrGroupWhileReleasing_PollingEndsNotResponding()
         Using j As New KeyJob(oFix, Sub(db) SeedKeys(db, "Van"), "serial 2345", "user 7 1234 1 Ann Smith", "key 1 Van 1 1")
             j.Logon(7, 1234)
             j.OnForm(Of frmRemoveReturnKeyMain)(Sub(w)
@@ -386,6 +386,22 @@ Public Class CabinetKeyJobsTests
                                                     j.Cabinet.Halt()
                                                 End Sub)
             j.Run("RemoveKeyCmd")
+            Assert.Equal({Text("0956")}, j.Messages)
+        End Using
+        Using j As New KeyJob(oFix, Sub(db)
+                                        SeedKeys(db, "Van")
+                                        Dim oGrp As New DB_Group_Record With {.mGrpNo = 3, .mGrpName = "Night"}
+                                        oGrp.mGrpKeyList(0) = 1
+                                        db.StoreGroup(oGrp, True)
+                                    End Sub,
+                              "serial 2345", "user 7 1234 1 Ann Smith", "key 1 Van 1 1", "group 3 Night 1")
+            j.Logon(7, 1234)
+            j.OnForm(Of frmRemoveGrp)(Sub(w)
+                                          KeyJob.Ctl(Of ComboBox)(w, "GrpListCombo").SelectedIndex = 0
+                                          KeyJob.Ctl(Of Button)(w, "OK_Cmd").PerformClick()
+                                          j.Cabinet.Halt()
+                                      End Sub)
+            j.Run("RemoveGrpCmd")
             Assert.Equal({Text("0956")}, j.Messages)
         End Using
     End Sub
