@@ -582,13 +582,13 @@ Partial Public Class SCM_ControlMgr
 
             frm_SyncAllStstus.Refresh()
             frm_SyncAllStstus.EndDisplay()
+            mActiveFunctionFlag = False
         Else
 
             lMsg = gf_Get_GlobalString("0952")
             MsgBox(lMsg, vbSystemModal)
 
         End If
-        mActiveFunctionFlag = False
     End Sub
 
     Private Sub oKW_Scheduler_Task_KWStart(ByVal KW As String) Handles oKW_Scheduler.Task_KWStart

@@ -624,6 +624,24 @@ Public Class CabinetAdminJobsTests
 
 
     <Fact>
+    Public Sub SyncAllCabinets_WhileSetupRuns_RefusedAndSetupKeepsTheCabinet()
+        StartCabinet()
+        NewMgr()
+        LogOn(7, 1234)
+        Dim bSetupActive As Boolean
+        WhenThen(Function() Shown(Of frmSetup)() IsNot Nothing, Sub() oMgr.SCM_SyncKWSystem())
+        LogOn(7, 1234)
+        WhenThen(Function() oDialogs.Messages.Count > 0,
+                 Sub()
+                     bSetupActive = oMgr.mActiveFunctionFlag
+                     Click(Shown(Of frmSetup)(), "CloseCmd")
+                 End Sub)
+        Run(SCM_ControlMgr.KW_FunctionType.SETUP)
+        Assert.Equal({Text("0952")}, oDialogs.Messages)
+        Assert.True(bSetupActive)
+    End Sub
+
+    <Fact>
     Public Sub Setup_CabinetStopsAnsweringWhilePolled_NotResponding()
         StartCabinet()
         NewMgr()
