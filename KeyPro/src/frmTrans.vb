@@ -178,9 +178,9 @@ Public Class frmTrans
                 Exit Sub
             End If
 
-            ' Keys continue from the current count, so a key is never reused within the same
+            ' Keys continue after the current count, so a key is never reused within the same
             ' collection.
-            i = colTrans.Count
+            i = colTrans.Count + 1
             TempTable = TransDBMgr.LoadTable(KW_DB_Mgr.KWDBType.Transactions, mysql)
             For Each iRow In TempTable.Rows
 
@@ -256,9 +256,13 @@ Public Class frmTrans
                         Trans.mAlarmEvent = 9
                     End If
                     ' Holds the collection to about 5000 entries; the replacement collection
-                    ' starts its keys at 1.
+                    ' starts its keys at 1. The rows loaded so far are printed first, and the
+                    ' counters start again with the new collection, as Clear does.
                     If i > 5000 Then        ' reset the colTrans collection
+                        PrintTransGrid()
                         colTrans = New Collection
+                        LastTransPrintNumber = 0
+                        mAlarmSoundReadyNumber = 0
                         i = 1
                     End If
                     colTrans.Add(Trans, CStr(i))                 ' Add new trans to collection

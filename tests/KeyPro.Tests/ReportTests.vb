@@ -556,6 +556,22 @@ Public Class ReportTests
     End Sub
 
     <Fact>
+    Public Sub TransactionMonitor_PastFiveThousandRows_TheListGoesOn()
+        Dim oDB As KW_DB_Mgr = FillCabinet()
+        Dim frm As New frmTrans
+        frm.Init("KW1")
+        Dim lv As ListView = Ctl(Of ListView)(frm, "lvwTransactions")
+        ' One collection of 5002 rows: the monitor holds 5000 and starts a new collection for the rest.
+        Collected(oDB, Enumerable.Range(101, 5002).Select(Function(n) Trans(n, 17, Now, 2, 7, "Van")).ToArray())
+        frm.RefreshTrans(False)
+        Assert.Equal(5002, lv.Items.Count)
+        Collected(oDB, Trans(5103, 17, Now, 2, 9, "Safe"))
+        frm.RefreshTrans(False)
+        Assert.Equal("Safe", lv.Items(lv.Items.Count - 1).SubItems(6).Text)
+        frm.Close()
+    End Sub
+
+    <Fact>
     Public Sub AlarmMail_AfterACollection_ToTheCabinetsSmtpServer()
         Dim oDB As KW_DB_Mgr = FillCabinet()
         Using oSink As New SmtpSink
