@@ -61,12 +61,13 @@ Public Class KPImportMain
             'now read the csv file and get the cards for processing
             UserTable = oImportDBMgr.LoadTable(KW_DB_Mgr.KWDBType.Users, "")
             Dim strCSVLine As String
-            Dim oStream As New IO.StreamReader(SourcePath_txt.Text)
+            Dim oStream As IO.StreamReader
             Dim oCardInfoP As New CardInfo
             Dim i As Integer
             i = 0
             colCardInfoP = New Collection
             Try
+                oStream = New IO.StreamReader(SourcePath_txt.Text)
                 ImportLineCount = 0
                 ' The first line is taken as headers and never imported. An empty file gives no
                 ' cards.

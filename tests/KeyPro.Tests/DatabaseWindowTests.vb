@@ -734,6 +734,16 @@ Public Class DatabaseWindowTests
                 Assert.True(CBool(oRow("BiometricAccessFlag")))
                 Assert.True(CBool(oRow("BioPCAccessFlag")))
             Next
+
+            ' A source path typed wrong: told, and the window stays.
+            w.Ctl(Of MenuItem)("MenuItem3").PerformClick()
+            f = DbWindow.Open(Of KPImportMain)()
+            DbWindow.Ctl(Of ListBox)(f, "KW_Combo").SelectedItem = "KW1"
+            DbWindow.Txt(f, "SourcePath_txt").Text = sFile & ".gone"
+            DbWindow.Ctl(Of ComboBox)(f, "CardTypeCombo").SelectedIndex = 1
+            DbWindow.ClickOn(f, "Continue_Cmd")
+            Assert.StartsWith(Text("3004"), w.Dialogs.Messages.Last)
+            f.Close()
         End Using
     End Sub
 
