@@ -197,13 +197,14 @@ Public Class DB_Group_Record
     End Function
 
     ''' <summary>
-    ''' Copies number, name and the 100 keys. mGrpRelType, mCRC, mChkSum, mModType and the frame are
-    ''' not copied.
+    ''' Copies number, name, release type and the 100 keys. mCRC, mChkSum, mModType and the frame
+    ''' are not copied.
     ''' </summary>
     Public Sub mClone(ByVal Grp As DB_Group_Record)
         Dim i As Integer
         mGrpNo = Grp.mGrpNo
         mGrpName = Grp.mGrpName
+        mGrpRelType = Grp.mGrpRelType
         For i = 0 To 99
             mGrpKeyList(i) = Grp.mGrpKeyList(i)
         Next

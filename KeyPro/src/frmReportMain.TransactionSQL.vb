@@ -491,7 +491,7 @@ Partial Public Class frmReportMain
                         End If
 
                         If rptPackPtr.RStartFilterTime > rptPackPtr.REndFilterTime Then
-                            If iTime >= rptPackPtr.RStartFilterTime And iTime >= rptPackPtr.RStartTime Then
+                            If (iTime >= rptPackPtr.RStartFilterTime Or iTime <= rptPackPtr.REndFilterTime) And iTime >= rptPackPtr.RStartTime Then
                                 bGetRecord = True
                             End If
                         End If
@@ -503,13 +503,13 @@ Partial Public Class frmReportMain
 
                             If rptPackPtr.RStartFilterTime < rptPackPtr.REndFilterTime Then
 
-                                If iTime >= rptPackPtr.RStartTime And iTime >= rptPackPtr.RStartFilterTime And iTime <= rptPackPtr.REndFilterTime Then
+                                If iTime <= rptPackPtr.REndTime And iTime >= rptPackPtr.RStartFilterTime And iTime <= rptPackPtr.REndFilterTime Then
                                     bGetRecord = True
                                 End If
                             End If
 
                             If rptPackPtr.RStartFilterTime > rptPackPtr.REndFilterTime Then
-                                If iTime <= rptPackPtr.RStartFilterTime And iTime <= rptPackPtr.RStartTime Or iTime >= rptPackPtr.REndFilterTime And iTime >= rptPackPtr.REndTime Then
+                                If (iTime >= rptPackPtr.RStartFilterTime Or iTime <= rptPackPtr.REndFilterTime) And iTime <= rptPackPtr.REndTime Then
                                     bGetRecord = True
                                 End If
                             End If

@@ -452,9 +452,9 @@ Public Class frmReportViewer
             End If
 
             sTemp = RptDetails.RptDetailPrintLine
-            ' Mid from Len-1 gives the last two characters. For example "abc" gives "bc", so CrLf
-            ' is appended.
-            If Mid(sTemp, Len(sTemp) - 1) <> vbCrLf Then
+            ' Strings.Right gives the last two characters. For example "abc" gives "bc", so CrLf is
+            ' appended.
+            If Strings.Right(sTemp, 2) <> vbCrLf Then
                 sTemp = sTemp & vbCrLf
             End If
             mPrintScreen(10, 0, False, False, sTemp)

@@ -125,8 +125,8 @@ Public Class frmConfigure_SQL_KP
 				MkDir(UserDataPath)
 			End If
 			MainConfigPathTxt.Text = UserDataPath
-			SA_Login_txt.Text = "DalleTo"
-			SA_PW_txt.Text = "<password>"
+			SA_Login_txt.Text = ""
+			SA_PW_txt.Text = ""
 		End If
 		If KP_Info.mPCBioMetricEnabled Then
 			BioEnabledKP_CB.Checked = True
