@@ -200,10 +200,12 @@ Partial Public Class SCM_ControlMgr
                             End If
 
                         ' Only the logon form is shown here; the sync passes themselves run in
-                        ' SyncKWSystem.
+                        ' SyncKWSystem, which sets the flag and connects each cabinet itself, so
+                        ' the flag is cleared here and the link closed below.
                         Case KW_FunctionType.SYNC_ALL_KWS
                             frm_KW_SyncAll_Login = New frmLogin(oKWConfigMgr.KeyPro_Info.mPCBioMetricEnabled)
                             frm_KW_SyncAll_Login.Show()
+                            mActiveFunctionFlag = False
 
                         Case KW_FunctionType.SETUP
                             Response = oDBMgrPtr.DBini(KW_Name)

@@ -357,7 +357,7 @@ Partial Public Class SCM_ControlMgr
                                 ' Entries are 3 bytes each, starting at index 5 (5, 8, 11, ...).
                                 ' The key number is read at j and the status at j+2. Key number 0
                                 ' is skipped, and status 1 marks the key True.
-                                For j = 5 To oSCMptr.mRx_Msg.mMsgSize Step 3
+                                For j = 5 To oSCMptr.mRx_Msg.mMsgSize - 3 Step 3
                                     nKeyNo = CType(oSCMptr.mRx_Msg.GetInteger(j), Integer)
                                     mKeyStatus = oSCMptr.mRx_Msg.mData(j + 2)
                                     System.Diagnostics.Debug.WriteLine("KeyNo>" & nKeyNo & " KeyStatus>" & mKeyStatus)
@@ -376,7 +376,7 @@ Partial Public Class SCM_ControlMgr
                             End If
                         Case OptProc.User3_ParseKeyListAccess
                             If oSCMptr.mRx_Msg.mData(0) = 0 Then 'Good Exit, parse returned list from SM
-                                For j = 5 To oSCMptr.mRx_Msg.mMsgSize Step 3
+                                For j = 5 To oSCMptr.mRx_Msg.mMsgSize - 3 Step 3
                                     nKeyNo = CType(oSCMptr.mRx_Msg.GetInteger(j), Integer)
                                     mKeyStatus = oSCMptr.mRx_Msg.mData(j + 2)
                                     System.Diagnostics.Debug.WriteLine("KeyNo>" & nKeyNo & " KeyStatus>" & mKeyStatus)

@@ -188,7 +188,7 @@ Partial Public Class SCM_ControlMgr
                                 ' read by DataInt, then a status byte. Status 1 marks the key as
                                 ' allowed and any other value as not allowed. Key number 0 is
                                 ' skipped.
-                                For i = 5 To oSCMptr.mRx_Msg.mMsgSize Step 3
+                                For i = 5 To oSCMptr.mRx_Msg.mMsgSize - 3 Step 3
                                     KeyNo = oSCMptr.mRx_Msg.DataInt(i)
                                     KeyStatus = oSCMptr.mRx_Msg.Data(i + 2)
                                     Debug.WriteLine("KeyNo>" & KeyNo & " KeyStatus>" & KeyStatus)
@@ -218,7 +218,7 @@ Partial Public Class SCM_ControlMgr
                             Dim KeyStatus As Integer
                             'AUX_GET_SKR_STATUS_CONT
                             If oSCMptr.mRx_Msg.Data(0) = KWMsg.ParamType.Success Then
-                                For i = 5 To oSCMptr.mRx_Msg.mMsgSize Step 3
+                                For i = 5 To oSCMptr.mRx_Msg.mMsgSize - 3 Step 3
                                     KeyNo = oSCMptr.mRx_Msg.DataInt(i)
                                     KeyStatus = oSCMptr.mRx_Msg.Data(i + 2)
                                     Debug.WriteLine("KeyNo>" & KeyNo & " KeyStatus>" & KeyStatus)

@@ -249,12 +249,16 @@ Partial Public Class SCM_ControlMgr
         Public Sub WaitOnMsg(ByVal WaitCmd As KWMsg.Cmds, ByVal NextState As SCM_SetupBot.FuncSt, _
                     ByVal ErrorState As SCM_SetupBot.FuncSt, ByVal OP As SCM_SetupBot.OptProc)
             SetBotNextState(WaitCmd, NextState, ErrorState, OP)
-            ' The wait spins on Application.DoEvents, so form and timer events can run while it
-            ' waits. It ends only when a valid message arrives or BotMsgTimeout sets the timeout
-            ' flag.
+            ' The wait spins on Application.DoEvents, so form events can run while it waits. The
+            ' polling timer is held off meanwhile, as its poll or ping would take over the wait,
+            ' and runs again after it. The wait ends only when a valid message arrives or
+            ' BotMsgTimeout sets the timeout flag.
+            Dim TimerWasOn As Boolean = oPollingTimer.Enabled
+            oPollingTimer.Enabled = False
             While oSCMptr.mValidMsgFlag = False And mMsgTimeOutFlag = False
                 Application.DoEvents()
             End While
+            oPollingTimer.Enabled = TimerWasOn
             ' The timeout is checked first, so a timeout wins even if a message also arrived.
             If mMsgTimeOutFlag = True Then
                 oBotStateControl.mActiveState = FuncSt.Msg_TimeOut

@@ -301,8 +301,9 @@ Partial Public Class frmMainDB
                             '[DBVer1.1]Change the logic to check to make sure it's not OverLap. 12/07/2008
                             ' -check one day boundary
                             ' -check multiple days boundary
-                            '1-day
-                            If ResvRecord.mResvDateOut = ResvRecord.mResvDateIn And LbRStartDate.Text = LbREndDate.Text Then
+                            '1-day, both on the same date
+                            If ResvRecord.mResvDateOut = ResvRecord.mResvDateIn And LbRStartDate.Text = LbREndDate.Text And _
+                               ResvRecord.mResvDateOut = CDate(LbRStartDate.Text) Then
                                 'Apply minutes buffer time after return
                                 Dim CheckOut As Date
                                 Dim CheckIn As Date

@@ -235,6 +235,10 @@ Public Class CabinetAdminJobsTests
                      Ctl(Of TextBox)(F, "BoxIDTXT").Text = "2"
                      Ctl(Of RadioButton)(F, "Door_Enable_Rad").Checked = True
                      Click(F, "UpdateDoorSensorCmd")
+                     ' The cabinet is slow to take the card reader again: the door change's status
+                     ' poll comes due while the bot waits for that answer.
+                     oCabinet.Pause(2500)
+                     Click(F, "UpdateCR_Cmd")
                  End Sub)
         ' The door sensor list is read again once the cabinet reports the change done.
         WhenThen(Function() Ctl(Of Button)(Shown(Of frmSetup)(), "UpdateDoorSensorCmd").Enabled,
@@ -620,6 +624,13 @@ Public Class CabinetAdminJobsTests
         WaitDone()
         Assert.Equal(2, Regex.Matches(CabinetLog(), "KW1 FD SYNC_START_REQ").Count)
         Assert.Equal(1, Regex.Matches(CabinetLog(), "KW2 FD SYNC_START_REQ").Count)
+        ' Started by name as the other functions are: the sync runs after the logon.
+        oDone.Clear()
+        oMgr.SCM_FunctionStart("KW1", SCM_ControlMgr.KW_FunctionType.SYNC_ALL_KWS)
+        LogOn(7, 1234)
+        WaitDone()
+        Assert.Equal(3, Regex.Matches(CabinetLog(), "KW1 FD SYNC_START_REQ").Count)
+        Assert.Empty(oDialogs.Messages)
     End Sub
 
 

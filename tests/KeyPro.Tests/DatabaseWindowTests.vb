@@ -661,6 +661,9 @@ Public Class DatabaseWindowTests
             Reserve(w, dDay.AddHours(11), dDay.AddHours(14).AddMinutes(50))
             Assert.Equal(3, w.Rows("SELECT * FROM Reservations").Count)
             Assert.Equal(Text("3734").TrimEnd(), w.Dialogs.Messages.Last())
+            ' The next day at the first booking's hours: another date, so the key is free.
+            Reserve(w, dDay.AddDays(1).AddHours(8), dDay.AddDays(1).AddHours(9))
+            Assert.Equal(4, w.Rows("SELECT * FROM Reservations").Count)
         End Using
     End Sub
 

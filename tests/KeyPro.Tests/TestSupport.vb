@@ -192,6 +192,15 @@ Public Class CabinetProcess
         oProc.WaitForExit()
     End Sub
 
+    ''' <summary>The cabinet stops for iMs milliseconds, then answers what came meanwhile.</summary>
+    Public Sub Pause(ByVal iMs As Integer)
+        Process.Start("kill", "-STOP " & oProc.Id).WaitForExit()
+        Call New Thread(Sub()
+                            Thread.Sleep(iMs)
+                            Process.Start("kill", "-CONT " & oProc.Id).WaitForExit()
+                        End Sub).Start()
+    End Sub
+
     ''' <summary>Back-door replies to the requests, in one session.</summary>
     Private Function Ask(ByVal oRequests As IEnumerable(Of KWMsg)) As List(Of KWMsg)
         Dim oSCM As New SCM
